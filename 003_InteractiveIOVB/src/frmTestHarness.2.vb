@@ -1,0 +1,241 @@
+Imports System.IO
+Imports System.Runtime.InteropServices
+
+Partial Public Class frmTestHarness
+
+    ''' <summary>
+    ''' InitializeComponent must run before any code touches a designer control. All field
+    ''' initializers in this class run before this line, including those written below it, so none
+    ''' of them may read a control.
+    ''' </summary>
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Dim at class level makes this field Private, unlike the Public fields that follow. It starts
+    ''' at 8, and because it is Long, passing it to an API that takes Single or Integer needs a
+    ''' conversion.
+    ''' </summary>
+    Dim currFontSize As Long = 8
+    ''' <summary>
+    ''' This is Long while devIdx is Integer, so the two cannot be assigned to each other freely. It
+    ''' starts at zero before anything fills it in.
+    ''' </summary>
+    Public devCnt As Long = 0
+    ''' <summary>
+    ''' This is Integer while devCnt is Long. Copying devCnt into devIdx is a narrowing conversion,
+    ''' which Option Strict On rejects without CInt. At run time it overflows above
+    ''' Integer.MaxValue.
+    ''' </summary>
+    Public devIdx As Integer = 0
+    ''' <summary>
+    ''' This stays Nothing until a path is assigned. Calling a member on it, such as devPath.Length,
+    ''' throws NullReferenceException in that state, while Len(devPath) returns 0. A VB "="
+    ''' comparison against "" is True for both Nothing and an empty string, so that test cannot tell
+    ''' them apart.
+    ''' </summary>
+    Public devPath As String = Nothing
+    ''' <summary>
+    ''' This starts at zero. Being Long, it can count far past Integer.MaxValue before it overflows.
+    ''' </summary>
+    Public cmdCntr As Long = 0
+    ''' <summary>
+    ''' Both flags are declared on one line but are separate fields, each starting False. Setting
+    ''' one never changes the other.
+    ''' </summary>
+    Public bln_cboDeviceListDroppedOnce As Boolean = False, bln_cboCommandsDroppedOnce As Boolean = False
+    ''' <summary>
+    ''' This starts False and is Public, so any code holding the form can set or clear it.
+    ''' </summary>
+    Public doneTyping As Boolean = False
+
+    ''' <summary>
+    ''' The field initializer runs before the body of Sub New, so this CMacros instance is built
+    ''' before InitializeComponent creates any control. The CMacros constructor therefore cannot
+    ''' reach the form's controls. A new instance is made for each form instance.
+    ''' </summary>
+    Public macroManager As New CMacros
+    ''' <summary>
+    ''' This starts False and is Public, so other code can switch it on and off while the form is
+    ''' open.
+    ''' </summary>
+    Public spoolText As Boolean = False
+
+    ''' <summary>
+    ''' ReadOnly only stops the field from being pointed at another array. Elements can still be
+    ''' overwritten in place, and any change is visible to every caller because the field is Public.
+    ''' Each entry is a bare header with no parameter value, so anything that needs an argument must
+    ''' have it added before sending. Entries ending in "?" are query forms that draw a response
+    ''' from the device. Entries starting with "*" are IEEE 488.2 common commands, and the rest use
+    ''' colon-separated SCPI short-form mnemonics. Many headers come in pairs with and without a
+    ''' numeric suffix, such as "SENS" and "SENS1". Both spellings are kept as separate entries, so
+    ''' the list is not deduplicated by meaning.
+    ''' </summary>
+    Public ReadOnly cmds() As String = {"*CLS", "*DDT", "*DDT?", "*ESE", "*ESE?", "*ESR?", "*IDN?", "*OPC", "*OPC?", "*OPT?", _
+        "*RCL", "*RST", "*SAV", "*SRE", "*SRE?", "*STB?", "*TRG", "*TST?", "*WAI", "ABOR", "ABOR1", _
+        "AVER", "AVER:COUN", "AVER:COUN:AUTO", "AVER:COUN:AUTO?", "AVER:COUN?", "AVER:SDET", "AVER:SDET?", "AVER:STAT", _
+        "AVER:STAT?", "AVER?", "BUFF:COUN", "BUFF:COUN?", "CAL", "CAL:ALL", "CAL:ALL?", "CAL:ZERO:AUTO", _
+        "CAL:ZERO:AUTO?", "CAL:ZERO:NORM:AUTO", "CAL:ZERO:NORM:AUTO?", "CAL:ZERO:TYPE", "CAL:ZERO:TYPE?", "CAL?", "CAL1", "CAL1:ALL", _
+        "CAL1:ALL?", "CAL1:ZERO:AUTO", "CAL1:ZERO:AUTO?", "CAL1:ZERO:NORM:AUTO", "CAL1:ZERO:NORM:AUTO?", "CAL1:ZERO:TYPE", "CAL1:ZERO:TYPE?", "CAL1?", _
+        "CALC:FEED", "CALC:FEED?", "CALC:FEED1", "CALC:FEED1?", "CALC:LIM:CLE", "CALC:LIM:CLE:AUTO", "CALC:LIM:CLE:AUTO?", "CALC:LIM:CLE:IMM", _
+        "CALC:LIM:FAIL?", "CALC:LIM:FCO?", "CALC:LIM:LOW", "CALC:LIM:LOW:DATA", "CALC:LIM:LOW:DATA?", "CALC:LIM:LOW?", "CALC:LIM:STAT", "CALC:LIM:STAT?", _
+        "CALC:LIM:UPP", "CALC:LIM:UPP:DATA", "CALC:LIM:UPP:DATA?", "CALC:LIM:UPP?", "CALC:MATH", "CALC:MATH:CAT?", "CALC:MATH:EXPR", "CALC:MATH:EXPR:CAT?", _
+        "CALC:MATH:EXPR?", "CALC:MATH?", "CALC:PHOL:CLE", "CALC1:FEED", "CALC1:FEED?", "CALC1:FEED1", "CALC1:FEED1?", "CALC1:LIM:CLE", _
+        "CALC1:LIM:CLE:AUTO", "CALC1:LIM:CLE:AUTO?", "CALC1:LIM:CLE:IMM", "CALC1:LIM:FAIL?", "CALC1:LIM:FCO?", "CALC1:LIM:LOW", "CALC1:LIM:LOW:DATA", "CALC1:LIM:LOW:DATA?", _
+        "CALC1:LIM:LOW?", "CALC1:LIM:STAT", "CALC1:LIM:STAT?", "CALC1:LIM:UPP", "CALC1:LIM:UPP:DATA", "CALC1:LIM:UPP:DATA?", "CALC1:LIM:UPP?", "CALC1:MATH", _
+        "CALC1:MATH:CAT?", "CALC1:MATH:EXPR", "CALC1:MATH:EXPR:CAT?", "CALC1:MATH:EXPR?", "CALC1:MATH?", "CALC1:PHOL:CLE", "CONF", "CONF:AC", _
+        "CONF:POW", "CONF:POW:AC", "CONF:SCAL", "CONF:SCAL:AC", "CONF:SCAL:POW", "CONF:SCAL:POW:AC", "CONF?", "CONF1", _
+        "CONF1:AC", "CONF1:POW", "CONF1:POW:AC", "CONF1:SCAL", "CONF1:SCAL:AC", "CONF1:SCAL:POW", "CONF1:SCAL:POW:AC", "CONF1?", "CORR:CSET", _
+        "CORR:CSET:SEL", "CORR:CSET:SEL?", "CORR:CSET:STAT", "CORR:CSET:STAT?", "CORR:CSET?", "CORR:CSET1", "CORR:CSET1:SEL", "CORR:CSET1:SEL?", _
+        "CORR:CSET1:STAT", "CORR:CSET1:STAT?", "CORR:CSET1?", "CORR:CSET2", "CORR:CSET2:SEL", "CORR:CSET2:SEL?", "CORR:CSET2:STAT", "CORR:CSET2:STAT?", _
+        "CORR:CSET2?", "CORR:DCYC", "CORR:DCYC:INP", "CORR:DCYC:INP:MAGN", "CORR:DCYC:INP:MAGN?", "CORR:DCYC:INP?", "CORR:DCYC:MAGN", "CORR:DCYC:MAGN?", _
+        "CORR:DCYC:STAT", "CORR:DCYC:STAT?", "CORR:DCYC?", "CORR:FDOF:INP:MAGN?", "CORR:FDOF:INP?", "CORR:FDOF:MAGN?", "CORR:FDOF?", "CORR:GAIN2", _
+        "CORR:GAIN2:INP", "CORR:GAIN2:INP:MAGN", "CORR:GAIN2:INP:MAGN?", "CORR:GAIN2:INP?", "CORR:GAIN2:MAGN", "CORR:GAIN2:MAGN?", "CORR:GAIN2:STAT", "CORR:GAIN2:STAT?", _
+        "CORR:GAIN2?", "CORR:GAIN3", "CORR:GAIN3:INP", "CORR:GAIN3:INP:MAGN", "CORR:GAIN3:INP:MAGN?", "CORR:GAIN3:INP?", "CORR:GAIN3:MAGN", "CORR:GAIN3:MAGN?", _
+        "CORR:GAIN3:STAT", "CORR:GAIN3:STAT?", "CORR:GAIN3?", "CORR:GAIN4:INP:MAGN?", "CORR:GAIN4:INP?", "CORR:GAIN4:MAGN?", "CORR:GAIN4?", "DCL", _
+        "DET:FUNC", "DET:FUNC?", "FETC:AC?", "FETC:POW:AC?", "FETC:POW?", "FETC:SCAL:AC?", "FETC:SCAL:POW:AC?", "FETC:SCAL:POW?", _
+        "FETC:SCAL?", "FETC?", "FETC1:AC?", "FETC1:POW:AC?", "FETC1:POW?", "FETC1:SCAL:AC?", "FETC1:SCAL:POW:AC?", "FETC1:SCAL:POW?", _
+        "FETC1:SCAL?", "FETC1?", "FORM", "FORM:BORD", "FORM:BORD?", "FORM:DATA", "FORM:DATA?", "FORM:READ", _
+        "FORM:READ:BORD", "FORM:READ:BORD?", "FORM:READ:DATA", "FORM:READ:DATA?", "FORM:READ?", "FORM?", "FREQ", "FREQ:CW", _
+        "FREQ:CW:STAR", "FREQ:CW:STAR?", "FREQ:CW:STEP", "FREQ:CW:STEP?", "FREQ:CW:STOP", "FREQ:CW:STOP?", "FREQ:CW?", "FREQ:FIX", _
+        "FREQ:FIX:STAR", "FREQ:FIX:STAR?", "FREQ:FIX:STEP", "FREQ:FIX:STEP?", "FREQ:FIX:STOP", "FREQ:FIX:STOP?", "FREQ:FIX?", "FREQ:STAR", _
+        "FREQ:STAR?", "FREQ:STEP", "FREQ:STEP?", "FREQ:STOP", "FREQ:STOP?", "FREQ?", "INIT", "INIT:ALL", _
+        "INIT:CONT", "INIT:CONT:ALL", "INIT:CONT:ALL?", "INIT:CONT:SEQ", "INIT:CONT:SEQ?", "INIT:CONT:SEQ1", "INIT:CONT:SEQ1?", "INIT:CONT?", _
+        "INIT:IMM", "INIT:IMM:ALL", "INIT:IMM:SEQ", "INIT:IMM:SEQ1", "INIT:SEQ", "INIT:SEQ1", "INIT1", "INIT1:ALL", _
+        "INIT1:CONT", "INIT1:CONT:ALL", "INIT1:CONT:ALL?", "INIT1:CONT:SEQ", "INIT1:CONT:SEQ?", "INIT1:CONT:SEQ1", "INIT1:CONT:SEQ1?", "INIT1:CONT?", _
+        "INIT1:IMM", "INIT1:IMM:ALL", "INIT1:IMM:SEQ", "INIT1:IMM:SEQ1", "INIT1:SEQ", "INIT1:SEQ1", "INP:TRIG:IMP", "INP:TRIG:IMP?", _
+        "MEAS:AC?", "MEAS:POW:AC?", "MEAS:POW?", "MEAS:SCAL:AC?", "MEAS:SCAL:POW:AC?", "MEAS:SCAL:POW?", "MEAS:SCAL?", "MEAS?", _
+        "MEAS1:AC?", "MEAS1:POW:AC?", "MEAS1:POW?", "MEAS1:SCAL:AC?", "MEAS1:SCAL:POW:AC?", "MEAS1:SCAL:POW?", "MEAS1:SCAL?", "MEAS1?", _
+        "MEM:CAT:ALL?", "MEM:CAT:STAT?", "MEM:CAT:TABL?", "MEM:CAT?", "MEM:CLE", "MEM:CLE:NAME", "MEM:CLE:TABL", "MEM:FREE:ALL?", _
+        "MEM:FREE:STAT?", "MEM:FREE:TABL?", "MEM:FREE?", "MEM:NST?", "MEM:STAT:CAT?", "MEM:STAT:DEF", "MEM:STAT:DEF?", "MEM:TABL:FREQ", _
+        "MEM:TABL:FREQ:POIN?", "MEM:TABL:FREQ?", "MEM:TABL:GAIN", "MEM:TABL:GAIN:MAGN", "MEM:TABL:GAIN:MAGN:POIN?", "MEM:TABL:GAIN:MAGN?", "MEM:TABL:GAIN:POIN?", "MEM:TABL:GAIN?", _
+        "MEM:TABL:MOVE", "MEM:TABL:SEL", "MEM:TABL:SEL?", "MRAT", "MRAT?", "OUTP:REC:FEED", "OUTP:REC:FEED?", "OUTP:REC:LIM:LOW", _
+        "OUTP:REC:LIM:LOW?", "OUTP:REC:LIM:UPP", "OUTP:REC:LIM:UPP?", "OUTP:REC:STAT", "OUTP:REC:STAT?", "OUTP:REC1:FEED", "OUTP:REC1:FEED?", "OUTP:REC1:LIM:LOW", _
+        "OUTP:REC1:LIM:LOW?", "OUTP:REC1:LIM:UPP", "OUTP:REC1:LIM:UPP?", "OUTP:REC1:STAT", "OUTP:REC1:STAT?", "OUTP:TRIG", "OUTP:TRIG:SLOP", "OUTP:TRIG:SLOP?", _
+        "OUTP:TRIG:STAT", "OUTP:TRIG:STAT?", "OUTP:TRIG?", "POW:AC:RANG", "POW:AC:RANG:AUTO", "POW:AC:RANG:AUTO?", "POW:AC:RANG?", "READ:AC?", _
+        "READ:POW:AC?", "READ:POW?", "READ:SCAL:AC?", "READ:SCAL:POW:AC?", "READ:SCAL:POW?", "READ:SCAL?", "READ?", "READ1:AC?", _
+        "READ1:POW:AC?", "READ1:POW?", "READ1:SCAL:AC?", "READ1:SCAL:POW:AC?", "READ1:SCAL:POW?", "READ1:SCAL?", "READ1?", "SENS:AVER", _
+        "SENS:AVER:COUN", "SENS:AVER:COUN:AUTO", "SENS:AVER:COUN:AUTO?", "SENS:AVER:COUN?", "SENS:AVER:SDET", "SENS:AVER:SDET?", "SENS:AVER:STAT", "SENS:AVER:STAT?", _
+        "SENS:AVER?", "SENS:BUFF:COUN", "SENS:BUFF:COUN?", "SENS:CORR:CSET", "SENS:CORR:CSET:SEL", "SENS:CORR:CSET:SEL?", "SENS:CORR:CSET:STAT", "SENS:CORR:CSET:STAT?", _
+        "SENS:CORR:CSET?", "SENS:CORR:CSET1", "SENS:CORR:CSET1:SEL", "SENS:CORR:CSET1:SEL?", "SENS:CORR:CSET1:STAT", "SENS:CORR:CSET1:STAT?", "SENS:CORR:CSET1?", "SENS:CORR:CSET2", _
+        "SENS:CORR:CSET2:SEL", "SENS:CORR:CSET2:SEL?", "SENS:CORR:CSET2:STAT", "SENS:CORR:CSET2:STAT?", "SENS:CORR:CSET2?", "SENS:CORR:DCYC", "SENS:CORR:DCYC:INP", "SENS:CORR:DCYC:INP:MAGN", _
+        "SENS:CORR:DCYC:INP:MAGN?", "SENS:CORR:DCYC:INP?", "SENS:CORR:DCYC:MAGN", "SENS:CORR:DCYC:MAGN?", "SENS:CORR:DCYC:STAT", "SENS:CORR:DCYC:STAT?", "SENS:CORR:DCYC?", "SENS:CORR:FDOF:INP:MAGN?", _
+        "SENS:CORR:FDOF:INP?", "SENS:CORR:FDOF:MAGN?", "SENS:CORR:FDOF?", "SENS:CORR:GAIN2", "SENS:CORR:GAIN2:INP", "SENS:CORR:GAIN2:INP:MAGN", "SENS:CORR:GAIN2:INP:MAGN?", "SENS:CORR:GAIN2:INP?", _
+        "SENS:CORR:GAIN2:MAGN", "SENS:CORR:GAIN2:MAGN?", "SENS:CORR:GAIN2:STAT", "SENS:CORR:GAIN2:STAT?", "SENS:CORR:GAIN2?", "SENS:CORR:GAIN3", "SENS:CORR:GAIN3:INP", "SENS:CORR:GAIN3:INP:MAGN", _
+        "SENS:CORR:GAIN3:INP:MAGN?", "SENS:CORR:GAIN3:INP?", "SENS:CORR:GAIN3:MAGN", "SENS:CORR:GAIN3:MAGN?", "SENS:CORR:GAIN3:STAT", "SENS:CORR:GAIN3:STAT?", "SENS:CORR:GAIN3?", "SENS:CORR:GAIN4:INP:MAGN?", _
+        "SENS:CORR:GAIN4:INP?", "SENS:CORR:GAIN4:MAGN?", "SENS:CORR:GAIN4?", "SENS:DET:FUNC", "SENS:DET:FUNC?", "SENS:FREQ", "SENS:FREQ:CW", "SENS:FREQ:CW:STAR", _
+        "SENS:FREQ:CW:STAR?", "SENS:FREQ:CW:STEP", "SENS:FREQ:CW:STEP?", "SENS:FREQ:CW:STOP", "SENS:FREQ:CW:STOP?", "SENS:FREQ:CW?", "SENS:FREQ:FIX", "SENS:FREQ:FIX:STAR", _
+        "SENS:FREQ:FIX:STAR?", "SENS:FREQ:FIX:STEP", "SENS:FREQ:FIX:STEP?", "SENS:FREQ:FIX:STOP", "SENS:FREQ:FIX:STOP?", "SENS:FREQ:FIX?", "SENS:FREQ:STAR", "SENS:FREQ:STAR?", _
+        "SENS:FREQ:STEP", "SENS:FREQ:STEP?", "SENS:FREQ:STOP", "SENS:FREQ:STOP?", "SENS:FREQ?", "SENS:MRAT", "SENS:MRAT?", "SENS:POW:AC:RANG", _
+        "SENS:POW:AC:RANG:AUTO", "SENS:POW:AC:RANG:AUTO?", "SENS:POW:AC:RANG?", "SENS:SPE", "SENS:SPE?", "SENS:SWE:OFFS:TIME", "SENS:SWE:OFFS:TIME?", "SENS:SWE:TIME", _
+        "SENS:SWE:TIME?", "SENS:SWE1:OFFS:TIME", "SENS:SWE1:OFFS:TIME?", "SENS:SWE1:TIME", "SENS:SWE1:TIME?", "SENS:TEMP?", "SENS:TRAC:DATA?", "SENS:TRAC:OFFS:TIME", _
+        "SENS:TRAC:OFFS:TIME?", "SENS:TRAC:STAT", "SENS:TRAC:STAT?", "SENS:TRAC:TIME", "SENS:TRAC:TIME?", "SENS:TRAC:UNIT", "SENS:TRAC:UNIT?", "SENS:TRAC?", _
+        "SENS:TRAC1:DATA?", "SENS:TRAC1:STAT", "SENS:TRAC1:STAT?", "SENS:TRAC1:UNIT", "SENS:TRAC1:UNIT?", "SENS:TRAC1?", "SENS1:AVER", "SENS1:AVER:COUN", _
+        "SENS1:AVER:COUN:AUTO", "SENS1:AVER:COUN:AUTO?", "SENS1:AVER:COUN?", "SENS1:AVER:SDET", "SENS1:AVER:SDET?", "SENS1:AVER:STAT", "SENS1:AVER:STAT?", "SENS1:AVER?", _
+        "SENS1:BUFF:COUN", "SENS1:BUFF:COUN?", "SENS1:CORR:CSET", "SENS1:CORR:CSET:SEL", "SENS1:CORR:CSET:SEL?", "SENS1:CORR:CSET:STAT", "SENS1:CORR:CSET:STAT?", "SENS1:CORR:CSET?", _
+        "SENS1:CORR:CSET1", "SENS1:CORR:CSET1:SEL", "SENS1:CORR:CSET1:SEL?", "SENS1:CORR:CSET1:STAT", "SENS1:CORR:CSET1:STAT?", "SENS1:CORR:CSET1?", "SENS1:CORR:CSET2", "SENS1:CORR:CSET2:SEL", _
+        "SENS1:CORR:CSET2:SEL?", "SENS1:CORR:CSET2:STAT", "SENS1:CORR:CSET2:STAT?", "SENS1:CORR:CSET2?", "SENS1:CORR:DCYC", "SENS1:CORR:DCYC:INP", "SENS1:CORR:DCYC:INP:MAGN", "SENS1:CORR:DCYC:INP:MAGN?", _
+        "SENS1:CORR:DCYC:INP?", "SENS1:CORR:DCYC:MAGN", "SENS1:CORR:DCYC:MAGN?", "SENS1:CORR:DCYC:STAT", "SENS1:CORR:DCYC:STAT?", "SENS1:CORR:DCYC?", "SENS1:CORR:FDOF:INP:MAGN?", "SENS1:CORR:FDOF:INP?", _
+        "SENS1:CORR:FDOF:MAGN?", "SENS1:CORR:FDOF?", "SENS1:CORR:GAIN2", "SENS1:CORR:GAIN2:INP", "SENS1:CORR:GAIN2:INP:MAGN", "SENS1:CORR:GAIN2:INP:MAGN?", "SENS1:CORR:GAIN2:INP?", "SENS1:CORR:GAIN2:MAGN", _
+        "SENS1:CORR:GAIN2:MAGN?", "SENS1:CORR:GAIN2:STAT", "SENS1:CORR:GAIN2:STAT?", "SENS1:CORR:GAIN2?", "SENS1:CORR:GAIN3", "SENS1:CORR:GAIN3:INP", "SENS1:CORR:GAIN3:INP:MAGN", "SENS1:CORR:GAIN3:INP:MAGN?", _
+        "SENS1:CORR:GAIN3:INP?", "SENS1:CORR:GAIN3:MAGN", "SENS1:CORR:GAIN3:MAGN?", "SENS1:CORR:GAIN3:STAT", "SENS1:CORR:GAIN3:STAT?", "SENS1:CORR:GAIN3?", "SENS1:CORR:GAIN4:INP:MAGN?", "SENS1:CORR:GAIN4:INP?", _
+        "SENS1:CORR:GAIN4:MAGN?", "SENS1:CORR:GAIN4?", "SENS1:DET:FUNC", "SENS1:DET:FUNC?", "SENS1:FREQ", "SENS1:FREQ:CW", "SENS1:FREQ:CW:STAR", "SENS1:FREQ:CW:STAR?", _
+        "SENS1:FREQ:CW:STEP", "SENS1:FREQ:CW:STEP?", "SENS1:FREQ:CW:STOP", "SENS1:FREQ:CW:STOP?", "SENS1:FREQ:CW?", "SENS1:FREQ:FIX", "SENS1:FREQ:FIX:STAR", "SENS1:FREQ:FIX:STAR?", _
+        "SENS1:FREQ:FIX:STEP", "SENS1:FREQ:FIX:STEP?", "SENS1:FREQ:FIX:STOP", "SENS1:FREQ:FIX:STOP?", "SENS1:FREQ:FIX?", "SENS1:FREQ:STAR", "SENS1:FREQ:STAR?", "SENS1:FREQ:STEP", _
+        "SENS1:FREQ:STEP?", "SENS1:FREQ:STOP", "SENS1:FREQ:STOP?", "SENS1:FREQ?", "SENS1:MRAT", "SENS1:MRAT?", "SENS1:POW:AC:RANG", "SENS1:POW:AC:RANG:AUTO", _
+        "SENS1:POW:AC:RANG:AUTO?", "SENS1:POW:AC:RANG?", "SENS1:SPE", "SENS1:SPE?", "SENS1:SWE:OFFS:TIME", "SENS1:SWE:OFFS:TIME?", "SENS1:SWE:TIME", "SENS1:SWE:TIME?", _
+        "SENS1:SWE1:OFFS:TIME", "SENS1:SWE1:OFFS:TIME?", "SENS1:SWE1:TIME", "SENS1:SWE1:TIME?", "SENS1:TEMP?", "SENS1:TRAC:DATA?", "SENS1:TRAC:OFFS:TIME", "SENS1:TRAC:OFFS:TIME?", _
+        "SENS1:TRAC:STAT", "SENS1:TRAC:STAT?", "SENS1:TRAC:TIME", "SENS1:TRAC:TIME?", "SENS1:TRAC:UNIT", "SENS1:TRAC:UNIT?", "SENS1:TRAC?", "SENS1:TRAC1:DATA?", _
+        "SENS1:TRAC1:STAT", "SENS1:TRAC1:STAT?", "SENS1:TRAC1:UNIT", "SENS1:TRAC1:UNIT?", "SENS1:TRAC1?", "SERV:BIST:TRIG:LEV:STAT?", "SERV:OPT", "SERV:OPT?", _
+        "SERV:SENS:CDAT?", "SERV:SENS:CDUE", "SERV:SENS:CDUE?", "SERV:SENS:CORR:STAT", "SERV:SENS:CORR:STAT?", "SERV:SENS:CPL", "SERV:SENS:CPL?", "SERV:SENS:FREQ:MAX?", _
+        "SERV:SENS:FREQ:MIN?", "SERV:SENS:POW:AVER:MAX?", "SERV:SENS:POW:PEAK:MAX?", "SERV:SENS:POW:USAB:MAX?", "SERV:SENS:POW:USAB:MIN?", "SERV:SENS:RADC?", "SERV:SENS:SNUM?", "SERV:SENS:TNUM", _
+        "SERV:SENS:TNUM?", "SERV:SENS:TYPE?", "SERV:SENS1:CDAT?", "SERV:SENS1:CDUE", "SERV:SENS1:CDUE?", "SERV:SENS1:CORR:STAT", "SERV:SENS1:CORR:STAT?", "SERV:SENS1:CPL", _
+        "SERV:SENS1:CPL?", "SERV:SENS1:FREQ:MAX?", "SERV:SENS1:FREQ:MIN?", "SERV:SENS1:POW:AVER:MAX?", "SERV:SENS1:POW:PEAK:MAX?", "SERV:SENS1:POW:USAB:MAX?", "SERV:SENS1:POW:USAB:MIN?", "SERV:SENS1:RADC?", _
+        "SERV:SENS1:SNUM?", "SERV:SENS1:TNUM", "SERV:SENS1:TNUM?", "SERV:SENS1:TYPE?", "SERV:SNUM?", "SERV:VERS:PROC?", "SERV:VERS:SYST:DFU", "SERV:VERS:SYST?", _
+        "SPE", "SPE?", "STAT:DEV:COND?", "STAT:DEV:ENAB", "STAT:DEV:ENAB?", "STAT:DEV:EVEN?", "STAT:DEV:NTR", "STAT:DEV:NTR?", _
+        "STAT:DEV:PTR", "STAT:DEV:PTR?", "STAT:DEV?", "STAT:OPER:CAL:COND?", "STAT:OPER:CAL:ENAB", "STAT:OPER:CAL:ENAB?", "STAT:OPER:CAL:EVEN?", "STAT:OPER:CAL:NTR", _
+        "STAT:OPER:CAL:NTR?", "STAT:OPER:CAL:PTR", "STAT:OPER:CAL:PTR?", "STAT:OPER:CAL:SUMM:COND?", "STAT:OPER:CAL:SUMM:ENAB", "STAT:OPER:CAL:SUMM:ENAB?", "STAT:OPER:CAL:SUMM:EVEN?", "STAT:OPER:CAL:SUMM:NTR", _
+        "STAT:OPER:CAL:SUMM:NTR?", "STAT:OPER:CAL:SUMM:PTR", "STAT:OPER:CAL:SUMM:PTR?", "STAT:OPER:CAL:SUMM?", "STAT:OPER:CAL?", "STAT:OPER:COND?", "STAT:OPER:ENAB", "STAT:OPER:ENAB?", _
+        "STAT:OPER:EVEN?", "STAT:OPER:LLF:COND?", "STAT:OPER:LLF:ENAB", "STAT:OPER:LLF:ENAB?", "STAT:OPER:LLF:EVEN?", "STAT:OPER:LLF:NTR", "STAT:OPER:LLF:NTR?", "STAT:OPER:LLF:PTR", _
+        "STAT:OPER:LLF:PTR?", "STAT:OPER:LLF:SUMM:COND?", "STAT:OPER:LLF:SUMM:ENAB", "STAT:OPER:LLF:SUMM:ENAB?", "STAT:OPER:LLF:SUMM:EVEN?", "STAT:OPER:LLF:SUMM:NTR", "STAT:OPER:LLF:SUMM:NTR?", "STAT:OPER:LLF:SUMM:PTR", _
+        "STAT:OPER:LLF:SUMM:PTR?", "STAT:OPER:LLF:SUMM?", "STAT:OPER:LLF?", "STAT:OPER:MEAS:COND?", "STAT:OPER:MEAS:ENAB", "STAT:OPER:MEAS:ENAB?", "STAT:OPER:MEAS:EVEN?", "STAT:OPER:MEAS:NTR", _
+        "STAT:OPER:MEAS:NTR?", "STAT:OPER:MEAS:PTR", "STAT:OPER:MEAS:PTR?", "STAT:OPER:MEAS:SUMM:COND?", "STAT:OPER:MEAS:SUMM:ENAB", "STAT:OPER:MEAS:SUMM:ENAB?", "STAT:OPER:MEAS:SUMM:EVEN?", "STAT:OPER:MEAS:SUMM:NTR", _
+        "STAT:OPER:MEAS:SUMM:NTR?", "STAT:OPER:MEAS:SUMM:PTR", "STAT:OPER:MEAS:SUMM:PTR?", "STAT:OPER:MEAS:SUMM?", "STAT:OPER:MEAS?", "STAT:OPER:NTR", "STAT:OPER:NTR?", "STAT:OPER:PTR", _
+        "STAT:OPER:PTR?", "STAT:OPER:SENS:COND?", "STAT:OPER:SENS:ENAB", "STAT:OPER:SENS:ENAB?", "STAT:OPER:SENS:EVEN?", "STAT:OPER:SENS:NTR", "STAT:OPER:SENS:NTR?", "STAT:OPER:SENS:PTR", _
+        "STAT:OPER:SENS:PTR?", "STAT:OPER:SENS:SUMM:COND?", "STAT:OPER:SENS:SUMM:ENAB", "STAT:OPER:SENS:SUMM:ENAB?", "STAT:OPER:SENS:SUMM:EVEN?", "STAT:OPER:SENS:SUMM:NTR", "STAT:OPER:SENS:SUMM:NTR?", "STAT:OPER:SENS:SUMM:PTR", _
+        "STAT:OPER:SENS:SUMM:PTR?", "STAT:OPER:SENS:SUMM?", "STAT:OPER:SENS?", "STAT:OPER:TRIG:COND?", "STAT:OPER:TRIG:ENAB", "STAT:OPER:TRIG:ENAB?", "STAT:OPER:TRIG:EVEN?", "STAT:OPER:TRIG:NTR", _
+        "STAT:OPER:TRIG:NTR?", "STAT:OPER:TRIG:PTR", "STAT:OPER:TRIG:PTR?", "STAT:OPER:TRIG:SUMM:COND?", "STAT:OPER:TRIG:SUMM:ENAB", "STAT:OPER:TRIG:SUMM:ENAB?", "STAT:OPER:TRIG:SUMM:EVEN?", "STAT:OPER:TRIG:SUMM:NTR", _
+        "STAT:OPER:TRIG:SUMM:NTR?", "STAT:OPER:TRIG:SUMM:PTR", "STAT:OPER:TRIG:SUMM:PTR?", "STAT:OPER:TRIG:SUMM?", "STAT:OPER:TRIG?", "STAT:OPER:ULF:COND?", "STAT:OPER:ULF:ENAB", "STAT:OPER:ULF:ENAB?", _
+        "STAT:OPER:ULF:EVEN?", "STAT:OPER:ULF:NTR", "STAT:OPER:ULF:NTR?", "STAT:OPER:ULF:PTR", "STAT:OPER:ULF:PTR?", "STAT:OPER:ULF:SUMM:COND?", "STAT:OPER:ULF:SUMM:ENAB", "STAT:OPER:ULF:SUMM:ENAB?", _
+        "STAT:OPER:ULF:SUMM:EVEN?", "STAT:OPER:ULF:SUMM:NTR", "STAT:OPER:ULF:SUMM:NTR?", "STAT:OPER:ULF:SUMM:PTR", "STAT:OPER:ULF:SUMM:PTR?", "STAT:OPER:ULF:SUMM?", "STAT:OPER:ULF?", "STAT:OPER?", _
+        "STAT:PRES", "STAT:QUES:CAL:COND?", "STAT:QUES:CAL:ENAB", "STAT:QUES:CAL:ENAB?", "STAT:QUES:CAL:EVEN?", "STAT:QUES:CAL:NTR", "STAT:QUES:CAL:NTR?", "STAT:QUES:CAL:PTR", _
+        "STAT:QUES:CAL:PTR?", "STAT:QUES:CAL:SUMM:COND?", "STAT:QUES:CAL:SUMM:ENAB", "STAT:QUES:CAL:SUMM:ENAB?", "STAT:QUES:CAL:SUMM:EVEN?", "STAT:QUES:CAL:SUMM:NTR", "STAT:QUES:CAL:SUMM:NTR?", "STAT:QUES:CAL:SUMM:PTR", _
+        "STAT:QUES:CAL:SUMM:PTR?", "STAT:QUES:CAL:SUMM?", "STAT:QUES:CAL?", "STAT:QUES:COND?", "STAT:QUES:ENAB", "STAT:QUES:ENAB?", "STAT:QUES:EVEN?", "STAT:QUES:NTR", _
+        "STAT:QUES:NTR?", "STAT:QUES:POW:COND?", "STAT:QUES:POW:ENAB", "STAT:QUES:POW:ENAB?", "STAT:QUES:POW:EVEN?", "STAT:QUES:POW:NTR", "STAT:QUES:POW:NTR?", "STAT:QUES:POW:PTR", _
+        "STAT:QUES:POW:PTR?", "STAT:QUES:POW:SUMM:COND?", "STAT:QUES:POW:SUMM:ENAB", "STAT:QUES:POW:SUMM:ENAB?", "STAT:QUES:POW:SUMM:EVEN?", "STAT:QUES:POW:SUMM:NTR", "STAT:QUES:POW:SUMM:NTR?", "STAT:QUES:POW:SUMM:PTR", _
+        "STAT:QUES:POW:SUMM:PTR?", "STAT:QUES:POW:SUMM?", "STAT:QUES:POW?", "STAT:QUES:PTR", "STAT:QUES:PTR?", "STAT:QUES?", "SWE:OFFS:TIME", "SWE:OFFS:TIME?", _
+        "SWE:TIME", "SWE:TIME?", "SWE1:OFFS:TIME", "SWE1:OFFS:TIME?", "SWE1:TIME", "SWE1:TIME?", "SYST:BLIN", "SYST:BLIN1", _
+        "SYST:DATE", "SYST:DATE?", "SYST:EMUL", "SYST:ERR?", "SYST:HELP:HEAD?", "SYST:PERS:MAN", "SYST:PERS:MAN:DEF", "SYST:PERS:MAN:DEF?", _
+        "SYST:PERS:MOD", "SYST:PERS:MOD:DEF", "SYST:PERS:MOD:DEF?", "SYST:PRES", "SYST:TIME", "SYST:TIME?", "SYST:VERS?", "TEMP?", _
+        "TRAC:DATA?", "TRAC:OFFS:TIME", "TRAC:OFFS:TIME?", "TRAC:STAT", "TRAC:STAT?", "TRAC:TIME", "TRAC:TIME?", "TRAC:UNIT", _
+        "TRAC:UNIT?", "TRAC?", "TRAC1:DATA?", "TRAC1:STAT", "TRAC1:STAT?", "TRAC1:UNIT", "TRAC1:UNIT?", "TRAC1?", _
+        "TRIG", "TRIG:COUN", "TRIG:COUN?", "TRIG:DEL", "TRIG:DEL:AUTO", "TRIG:DEL:AUTO?", "TRIG:DEL?", "TRIG:DTIME", _
+        "TRIG:DTIME?", "TRIG:HOLD", "TRIG:HOLD?", "TRIG:HYST", "TRIG:HYST?", "TRIG:IMM", "TRIG:LEV", "TRIG:LEV:AUTO", _
+        "TRIG:LEV:AUTO?", "TRIG:LEV?", "TRIG:QUAL:TIME", "TRIG:QUAL:TIME?", "TRIG:SEQ:COUN", "TRIG:SEQ:COUN?", "TRIG:SEQ:DEL", "TRIG:SEQ:DEL:AUTO", _
+        "TRIG:SEQ:DEL:AUTO?", "TRIG:SEQ:DEL?", "TRIG:SEQ:HOLD", "TRIG:SEQ:HOLD?", "TRIG:SEQ:HYST", "TRIG:SEQ:HYST?", "TRIG:SEQ:IMM", "TRIG:SEQ:LEV", _
+        "TRIG:SEQ:LEV:AUTO", "TRIG:SEQ:LEV:AUTO?", "TRIG:SEQ:LEV?", "TRIG:SEQ:QUAL:TIME", "TRIG:SEQ:QUAL:TIME?", "TRIG:SEQ:SLOP", "TRIG:SEQ:SLOP?", "TRIG:SEQ:SOUR", _
+        "TRIG:SEQ:SOUR?", "TRIG:SEQ1:COUN", "TRIG:SEQ1:COUN?", "TRIG:SEQ1:DEL", "TRIG:SEQ1:DEL:AUTO", "TRIG:SEQ1:DEL:AUTO?", "TRIG:SEQ1:DEL?", "TRIG:SEQ1:HOLD", _
+        "TRIG:SEQ1:HOLD?", "TRIG:SEQ1:HYST", "TRIG:SEQ1:HYST?", "TRIG:SEQ1:IMM", "TRIG:SEQ1:LEV", "TRIG:SEQ1:LEV:AUTO", "TRIG:SEQ1:LEV:AUTO?", "TRIG:SEQ1:LEV?", _
+        "TRIG:SEQ1:QUAL:TIME", "TRIG:SEQ1:QUAL:TIME?", "TRIG:SEQ1:SLOP", "TRIG:SEQ1:SLOP?", "TRIG:SEQ1:SOUR", "TRIG:SEQ1:SOUR?", "TRIG:SLOP", "TRIG:SLOP?", _
+        "TRIG:SOUR", "TRIG:SOUR?", "TRIG1", "TRIG1:DEL:AUTO", "TRIG1:DEL:AUTO?", "TRIG1:IMM", "TRIG1:QUAL:TIME", "TRIG1:QUAL:TIME?", _
+        "TRIG1:SEQ:QUAL:TIME", "TRIG1:SEQ:QUAL:TIME?", "TRIG1:SEQ1:QUAL:TIME", "TRIG1:SEQ1:QUAL:TIME?", "TRIG1:SOUR", "TRIG1:SOUR?", "UNIT:POW", "UNIT:POW?", _
+        "UNIT1:POW", "UNIT1:POW?", "UOP:ACT", "UOP:ACT?", "UOP:ADV:MEAS:INTERVAL", "UOP:ADV:MEAS:INTERVAL?", "UOP:ADV:MEAS:PCOM", "UOP:ADV:MEAS:PCOM?", _
+        "UOP:ADV:MEAS:PLEV", "UOP:ADV:MEAS:PLEV?", "UOP:ADV:MEAS:PREC", "UOP:ADV:MEAS:PREC?", "UOP:ADV:MEAS:REP", "UOP:ADV:MEAS:REP?", "UOP:ADV:MEAS:TYPE", "UOP:ADV:MEAS:TYPE?", _
+        "UOP:ADV:MSET:ETYPE", "UOP:ADV:MSET:ETYPE?", "UOP:ADV:MSET:ICOU", "UOP:ADV:MSET:ICOU?", "UOP:ADV:MSET:MCOU", "UOP:ADV:MSET:MCOU?", "UOP:ADV:MSET:PCOM", "UOP:ADV:MSET:PCOM?", _
+        "UOP:ADV:MSET:PLEV", "UOP:ADV:MSET:PLEV?", "UOP:ADV:MSET:PREC", "UOP:ADV:MSET:PREC?", "UOP:ADV:MSET:REC", "UOP:ADV:MSET:REC?", "UOP:ADV:MSET:REP", "UOP:ADV:MSET:REP?", _
+        "UOP:ADV:MSET:TIME:END", "UOP:ADV:MSET:TIME:END?", "UOP:ADV:MSET:TIME:INT", "UOP:ADV:MSET:TIME:INT?", "UOP:ADV:MSET:TIME:ROEN", "UOP:ADV:MSET:TIME:ROEN?", "UOP:ADV:MSET:TIME:SLEE", "UOP:ADV:MSET:TIME:SLEE?", _
+        "UOP:ADV:MSET:TIME:STAR", "UOP:ADV:MSET:TIME:STAR?", "UOP:ADV:MSET:TOUT", "UOP:ADV:MSET:TOUT?", "UOP:ADV:MSET:TSO", "UOP:ADV:MSET:TSO?", "UOP:ADV:MSET:TYPE", "UOP:ADV:MSET:TYPE?", _
+        "UOP:ADV:SESSION:DAYS", "UOP:ADV:SESSION:DAYS?", "UOP:ADV:SESSION:LIM:COU", "UOP:ADV:SESSION:LIM:COU?", "UOP:ADV:SESSION:LIM:SPAN", "UOP:ADV:SESSION:LIM:SPAN?", "UOP:ADV:SESSION:LIM:TIME", "UOP:ADV:SESSION:LIM:TIME?", _
+        "UOP:ADV:SESSION:LTYPE", "UOP:ADV:SESSION:LTYPE?", "UOP:BAS:INT", "UOP:BAS:INT?", "UOP:BAS:RBAC?", "UOP:BAS:REC", "UOP:BAS:REC?", "UOP:BAS:ROEN", _
+        "UOP:BAS:ROEN?", "UOP:BAS:TYPE", "UOP:BAS:TYPE?", "UOP:INT", "UOP:INT?", "UOP:MEAS:INTERVAL", "UOP:MEAS:INTERVAL?", "UOP:MEAS:PCOM", _
+        "UOP:MEAS:PCOM?", "UOP:MEAS:PLEV", "UOP:MEAS:PLEV?", "UOP:MEAS:PREC", "UOP:MEAS:PREC?", "UOP:MEAS:REP", "UOP:MEAS:REP?", "UOP:MEAS:TYPE", _
+        "UOP:MEAS:TYPE?", "UOP:MSET:ETYPE", "UOP:MSET:ETYPE?", "UOP:MSET:ICOU", "UOP:MSET:ICOU?", "UOP:MSET:MCOU", "UOP:MSET:MCOU?", "UOP:MSET:PCOM", _
+        "UOP:MSET:PCOM?", "UOP:MSET:PLEV", "UOP:MSET:PLEV?", "UOP:MSET:PREC", "UOP:MSET:PREC?", "UOP:MSET:REC", "UOP:MSET:REC?", "UOP:MSET:REP", _
+        "UOP:MSET:REP?", "UOP:MSET:TIME:END", "UOP:MSET:TIME:END?", "UOP:MSET:TIME:INT", "UOP:MSET:TIME:INT?", "UOP:MSET:TIME:ROEN", "UOP:MSET:TIME:ROEN?", "UOP:MSET:TIME:SLEE", _
+        "UOP:MSET:TIME:SLEE?", "UOP:MSET:TIME:STAR", "UOP:MSET:TIME:STAR?", "UOP:MSET:TOUT", "UOP:MSET:TOUT?", "UOP:MSET:TSO", "UOP:MSET:TSO?", "UOP:MSET:TYPE", _
+        "UOP:MSET:TYPE?", "UOP:RBAC?", "UOP:REC", "UOP:REC?", "UOP:ROEN", "UOP:ROEN?", "UOP:SESSION:DAYS", "UOP:SESSION:DAYS?", _
+        "UOP:SESSION:LIM:COU", "UOP:SESSION:LIM:COU?", "UOP:SESSION:LIM:SPAN", "UOP:SESSION:LIM:SPAN?", "UOP:SESSION:LIM:TIME", "UOP:SESSION:LIM:TIME?", "UOP:SESSION:LTYPE", "UOP:SESSION:LTYPE?", _
+        "UOP:TYPE", "UOP:TYPE?"}
+    ''' <summary>
+    ''' This starts False on every new form instance. It is Public, so code outside the form can set
+    ''' or clear it as well.
+    ''' </summary>
+    Public readComplete As Boolean = False
+    ''' <summary>
+    ''' The leader is ten characters long, seven dashes followed by three spaces. Text aligned
+    ''' against it must allow for that width. The field is Public and not constant, so other code
+    ''' can swap in a different leader at run time.
+    ''' </summary>
+    Public non_command_leader As String = "-------   "     ' current non-command leader for addr/data command stream
+    ''' <summary>
+    ''' Nine entries at indices 0 to 8, ordered from the largest value to the smallest. A higher
+    ''' index always gives a smaller value: index 0 is 10000, index 4 is 500 and index 8 is 20. Any
+    ''' index outside 0 to 8 throws IndexOutOfRangeException. The field is not ReadOnly, so the
+    ''' whole array can be replaced as well as edited.
+    ''' </summary>
+    Public timerLatency() As Integer = {10000, 5000, 2000, 1000, 500, 200, 100, 50, 20}
+    ' used as a global variable
+    Public logData As Boolean = False, logDataFile As StreamWriter = Nothing, logDataIndex As Long = 1
+
+#Region "INITIAL FORM AND IO LOAD CODE"
+    ''' <summary>
+    ''' VB declares arrays by upper bound, so (10) gives indices 0 through 10, which is the 11 slots
+    ''' the comment counts. Every slot is Nothing until a Button is assigned, so a loop over the
+    ''' whole array must skip empty slots.
+    ''' </summary>
+    Dim blinkingButton(10) As Windows.Forms.Button ' 11 buttons to blink
+
+#End Region
+
+End Class

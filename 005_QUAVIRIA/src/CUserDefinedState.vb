@@ -1,0 +1,6 @@
+''' <summary>
+''' Has no members; instances carry no state.
+''' </summary>
+Public Class CUserDefinedState
+
+End Class

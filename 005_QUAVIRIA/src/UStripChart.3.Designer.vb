@@ -1,0 +1,4 @@
+Partial Class UStripChart
+    Inherits System.Windows.Forms.UserControl
+
+End Class

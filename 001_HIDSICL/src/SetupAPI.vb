@@ -63,3 +63,23 @@ Public Structure HIDD_ATTRIBUTES
     Public ProductID As UShort
     Public VersionNumber As UShort
 End Structure
+
+'The capabilities of a HID device, filled in by HidP_GetCaps (Win32 layout, 64 bytes).
+Public Structure HIDP_CAPS
+    Public Usage As Short
+    Public UsagePage As Short
+    Public InputReportByteLength As Short
+    Public OutputReportByteLength As Short
+    Public FeatureReportByteLength As Short
+    <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=17)> Public Reserved() As Short
+    Public NumberLinkCollectionNodes As Short
+    Public NumberInputButtonCaps As Short
+    Public NumberInputValueCaps As Short
+    Public NumberInputDataIndices As Short
+    Public NumberOutputButtonCaps As Short
+    Public NumberOutputValueCaps As Short
+    Public NumberOutputDataIndices As Short
+    Public NumberFeatureButtonCaps As Short
+    Public NumberFeatureValueCaps As Short
+    Public NumberFeatureDataIndices As Short
+End Structure

@@ -199,7 +199,7 @@ Module modDeviceManager
 
                 If gotAttributes Then
                     'see if we have the right VID number, PID number
-                    If (HIDAttributes.VendorID = VID And Array.BinarySearch(PIDs, HIDAttributes.ProductID) >= 0) Then
+                    If (HIDAttributes.VendorID = VID And Array.BinarySearch(PIDs, CInt(HIDAttributes.ProductID)) >= 0) Then
                         'Get the serial number from the device
                         Dim deviceID As New DeviceID
                         ' The length passed is 255 of the 256 bytes, so the serial can be at most

@@ -204,4 +204,80 @@ TypeConverter(GetType(CMarkerConverter))> Public Class CMarker
         End If
     End Function
 
+    Sub New(ByVal newIdx As Integer, ByVal newStyle As MARKER_STYLE, ByVal newColor As Color)
+        idx = newIdx
+        mkrStyle = newStyle
+        mkrColor = newColor
+        mkrSize = MARKER_SIZE.Medium
+        mkrFill = FILL_OUTLINE_OPTIONS.FILL_ONLY
+    End Sub
+    Sub New(ByVal newIdx As Integer, ByVal newStyle As MARKER_STYLE, ByVal newColor As Color, ByVal newSize As MARKER_SIZE)
+        Me.New(newIdx, newStyle, newColor)
+        mkrSize = newSize
+    End Sub
+
+    ''' <summary>
+    ''' Draws the marker in pixels at Position over the area TestForCapture grabs: k is 5 pixels
+    ''' times the size multiplier, UP_TRIANGLE sits above the point, DOWN_TRIANGLE below it, and the
+    ''' others are centred on it. canvassRect is the graph in world units (seconds, dBm).
+    ''' </summary>
+    Friend Overridable Sub Paint(ByVal gr As Graphics, ByVal canvassRect As RectangleF)
+        Dim ori As Drawing2D.Matrix = gr.Transform
+        Dim pt As PointF = ToPixels(gr, mkrPos)
+        Dim x As Single = pt.X, y As Single = pt.Y
+        Dim k As Single = 5.0F * markerSizeMultipliers(mkrSize)
+        Dim pen As New Pen(mkrColor, 2)
+        Dim shape As New Drawing2D.GraphicsPath
+        gr.ResetTransform()
+        Select Case mkrStyle
+            Case MARKER_STYLE.X_Marker
+                gr.DrawLine(pen, x - k, y - k, x + k, y + k)
+                gr.DrawLine(pen, x - k, y + k, x + k, y - k)
+            Case MARKER_STYLE.Plus_sign
+                gr.DrawLine(pen, x - k, y, x + k, y)
+                gr.DrawLine(pen, x, y - k, x, y + k)
+            Case MARKER_STYLE.Vertical_Line
+                gr.DrawLine(pen, x, 0, x, Canvass.ClientRectangle.Height)
+            Case MARKER_STYLE.Box
+                shape.AddRectangle(New RectangleF(x - k, y - k, 2 * k, 2 * k))
+            Case MARKER_STYLE.Circle
+                shape.AddEllipse(x - k, y - k, 2 * k, 2 * k)
+            Case MARKER_STYLE.UP_TRIANGLE
+                shape.AddPolygon(New PointF() {New PointF(x - k, y), New PointF(x - k, y - 2 * k), New PointF(x, y - 4 * k), New PointF(x + k, y - 2 * k), New PointF(x + k, y)})
+            Case MARKER_STYLE.DOWN_TRIANGLE
+                shape.AddPolygon(New PointF() {New PointF(x - k, y), New PointF(x - k, y + 2 * k), New PointF(x, y + 4 * k), New PointF(x + k, y + 2 * k), New PointF(x + k, y)})
+        End Select
+        FillAndOutlineShape(gr, shape, mkrColor, mkrFill, mkrOutlineIsBlack)
+        shape.Dispose()
+        pen.Dispose()
+        gr.Transform = ori
+    End Sub
+
+    ''' <summary>
+    ''' Maps a point in world units (seconds, dBm) to pixels with the graph's transform.
+    ''' </summary>
+    Friend Shared Function ToPixels(ByVal gr As Graphics, ByVal worldPt As PointF) As PointF
+        Dim pts() As PointF = {worldPt}
+        gr.Transform.TransformPoints(pts)
+        Return pts(0)
+    End Function
+
+    ''' <summary>
+    ''' Fills the shape in its colour and/or outlines it in black or white, as FILL_OUTLINE_OPTIONS
+    ''' and OutlineIsBlack say. An empty shape draws nothing.
+    ''' </summary>
+    Friend Shared Sub FillAndOutlineShape(ByVal gr As Graphics, ByVal shape As Drawing2D.GraphicsPath, ByVal clr As Color, ByVal fill As FILL_OUTLINE_OPTIONS, ByVal outlineIsBlack As Boolean)
+        If shape.PointCount = 0 Then Return
+        If fill <> FILL_OUTLINE_OPTIONS.OUTLINE_ONLY Then
+            Dim br As New SolidBrush(clr)
+            gr.FillPath(br, shape)
+            br.Dispose()
+        End If
+        If fill <> FILL_OUTLINE_OPTIONS.FILL_ONLY Then
+            Dim pn As New Pen(If(outlineIsBlack, Color.Black, Color.White), 1)
+            gr.DrawPath(pn, shape)
+            pn.Dispose()
+        End If
+    End Sub
+
 End Class

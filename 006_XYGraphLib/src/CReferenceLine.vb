@@ -126,6 +126,28 @@ Imports System.Globalization
         End If
     End Function
 
+    ''' <summary>
+    ''' Draws the line at ReferenceLevel across canvassRect, with a bar at each end over the area
+    ''' TestForCapture grabs: 2g wide and 4g tall, g being 5 pixels times the grip multiplier.
+    ''' </summary>
+    Friend Sub Paint(ByVal gr As Graphics, ByVal canvassRect As RectangleF)
+        Dim ori As Drawing2D.Matrix = gr.Transform
+        Dim lft As PointF = CMarker.ToPixels(gr, New PointF(canvassRect.Left, refLevel))
+        Dim rgt As PointF = CMarker.ToPixels(gr, New PointF(canvassRect.Right, refLevel))
+        Dim g As Single = 5.0F * gripSizeMultipliers(_gripSize)
+        Dim y As Single = lft.Y
+        Dim pen As New Pen(_lineColor, 1)
+        Dim grips As New Drawing2D.GraphicsPath
+        gr.ResetTransform()
+        gr.DrawLine(pen, lft.X, y, rgt.X, y)
+        grips.AddRectangle(New RectangleF(lft.X, y - 2 * g, 2 * g, 4 * g))
+        grips.AddRectangle(New RectangleF(rgt.X - 2 * g, y - 2 * g, 2 * g, 4 * g))
+        CMarker.FillAndOutlineShape(gr, grips, _lineColor, mkrFill, mkrOutlineIsBlack)
+        grips.Dispose()
+        pen.Dispose()
+        gr.Transform = ori
+    End Sub
+
     Sub New(ByVal newIdx As Integer, ByVal newColor As Color)
         ' The level stays 0 until Enabled is set.
         refLevel = 0

@@ -121,6 +121,28 @@ Imports System.Globalization
         End If
     End Function
 
+    ''' <summary>
+    ''' Draws the line at TriggerLevel across canvassRect, with a handle at each end over the
+    ''' area TestForCapture grabs: 4g wide and 2g tall, g being 5 pixels times the grip multiplier.
+    ''' </summary>
+    Friend Sub Paint(ByVal gr As Graphics, ByVal canvassRect As RectangleF)
+        Dim ori As Drawing2D.Matrix = gr.Transform
+        Dim lft As PointF = CMarker.ToPixels(gr, New PointF(canvassRect.Left, trigLineLevel))
+        Dim rgt As PointF = CMarker.ToPixels(gr, New PointF(canvassRect.Right, trigLineLevel))
+        Dim g As Single = 5.0F * gripSizeMultipliers(_gripSize)
+        Dim y As Single = lft.Y
+        Dim pen As New Pen(_lineColor, 1)
+        Dim grips As New Drawing2D.GraphicsPath
+        gr.ResetTransform()
+        gr.DrawLine(pen, lft.X, y, rgt.X, y)
+        grips.AddPolygon(New PointF() {New PointF(lft.X, y - g), New PointF(lft.X + 3 * g, y - g), New PointF(lft.X + 4 * g, y), New PointF(lft.X + 3 * g, y + g), New PointF(lft.X, y + g)})
+        grips.AddPolygon(New PointF() {New PointF(rgt.X, y - g), New PointF(rgt.X - 3 * g, y - g), New PointF(rgt.X - 4 * g, y), New PointF(rgt.X - 3 * g, y + g), New PointF(rgt.X, y + g)})
+        CMarker.FillAndOutlineShape(gr, grips, _lineColor, mkrFill, mkrOutlineIsBlack)
+        grips.Dispose()
+        pen.Dispose()
+        gr.Transform = ori
+    End Sub
+
     Sub New(ByVal newIdx As Integer, ByVal newColor As Color)
 
         ' The level stays 0 until Enabled is set.

@@ -315,12 +315,12 @@ Public Class COneHalfDeltaMarker
                 acquisitionRect = New RectangleF(Position.X - horzDistanceRatio * markerSizeMultipliers(MarkerSize), _
                                                  Position.Y + 4.0 * vertDistanceRatio * markerSizeMultipliers(MarkerSize), _
                                                  horzDistanceRatio * markerSizeMultipliers(MarkerSize) * 2.0!, _
-                                                 -(Position.Y - 4.0 * vertDistanceRatio * markerSizeMultipliers(MarkerSize) - (-4.0 * vertDistanceRatio * markerSizeMultipliers(MarkerSize))))
+                                                 -(4.0 * vertDistanceRatio * markerSizeMultipliers(MarkerSize)))
             Else
                 acquisitionRect = New RectangleF(Position.X - horzDistanceRatio * markerSizeMultipliers(MarkerSize), _
                                                  Position.Y, _
                                                  horzDistanceRatio * markerSizeMultipliers(MarkerSize) * 2.0!, _
-                                                 -(Position.Y - (-4.0 * vertDistanceRatio * markerSizeMultipliers(MarkerSize))))
+                                                 -(4.0 * vertDistanceRatio * markerSizeMultipliers(MarkerSize)))
             End If
         End If
 
@@ -333,6 +333,27 @@ Public Class COneHalfDeltaMarker
 
         Return isOnMarker
     End Function
+    ''' <summary>
+    ''' Draws the half over the area TestForCapture grabs: A above the point and B below it, 4k
+    ''' tall and 2k wide, k being 5 pixels times the size multiplier; a Delta points at the point.
+    ''' </summary>
+    Friend Overrides Sub Paint(ByVal gr As Graphics, ByVal canvassRect As RectangleF)
+        Dim ori As Drawing2D.Matrix = gr.Transform
+        Dim pt As PointF = ToPixels(gr, Position)
+        Dim x As Single = pt.X, y As Single = pt.Y
+        Dim k As Single = 5.0F * markerSizeMultipliers(MarkerSize)
+        Dim h As Single = IIf(mkrHalf = DELTA_MARKER_HALF.Marker_A, -4 * k, 4 * k)
+        Dim shape As New Drawing2D.GraphicsPath
+        gr.ResetTransform()
+        If mkrStyle = DELTA_MARKER_STYLE.Delta Then
+            shape.AddPolygon(New PointF() {New PointF(x, y), New PointF(x - k, y + h), New PointF(x + k, y + h)})
+        Else
+            shape.AddPolygon(New PointF() {New PointF(x, y), New PointF(x - k, y + h / 2), New PointF(x, y + h), New PointF(x + k, y + h / 2)})
+        End If
+        FillAndOutlineShape(gr, shape, MarkerColor, FillAndOutlineMarker, OutlineIsBlack)
+        shape.Dispose()
+        gr.Transform = ori
+    End Sub
     Sub New(ByVal newIdx As Integer, ByVal newWhichHalf As DELTA_MARKER_HALF, ByVal newStyle As DELTA_MARKER_STYLE, ByVal newColor As Color)
         MyBase.New(newIdx, MARKER_STYLE.Vertical_Line, newColor)
         ' CDeltaMarker sets Index to 0 or 1 right after construction, which replaces this value.

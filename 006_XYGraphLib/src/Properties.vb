@@ -519,6 +519,10 @@ Public Enum MARKER_STYLE
     Down_arrow
     Up_arrow
     Vertical_Line
+    ' The names CMarker's capture test and its DefaultValue use for the same shapes.
+    UP_TRIANGLE = Up_arrow
+    DOWN_TRIANGLE = Down_arrow
+    X = X_Marker
 End Enum
 Public Enum MARKER_SIZE
     Very_small
@@ -534,6 +538,16 @@ Public Enum GRIP_SIZE
     Large
     Very_large
 End Enum
+''' <summary>
+''' Index of each simple marker, also its slot in XYGraph._simpleMarkers.
+''' </summary>
+Public Enum MARKER_ID
+    MKR1
+    MKR2
+    MKR3
+    MKR4
+    MKR5
+End Enum
 #End Region
 
 #Region "General definitions"
@@ -546,6 +560,7 @@ End Enum
 Public Enum TRIGGER_REF_UPDATE_ITEMS
     TRIGGER
     REF_LEVEL
+    TRIG_LEVEL = TRIGGER
 End Enum
 
 Public Enum RESULT_TYPE
@@ -568,6 +583,14 @@ Public Enum DRAW_ORDER_BOTTOM_TOP
 
     Trace_Grid_Makers
 
+    ' The names XYGraph_Paint selects on, and TOP (markers drawn last) for frmTrace.
+    GRID_SIMPLE_LINE_DELTA_LINE_TRACE = Grid_Markers_Trace
+    GRID_TRACE_SIMPLE_LINE_DELTA = Grid_Trace_Markers
+    SIMPLE_LINE_DELTA_LINE_GATE_GRID_TRACE = Markers_Grid_Trace
+    SIMPLE_LINE_DELTA_LINE_GATE_TRACE_GRID = Markers_Trace_Grid
+    TRACE_SIMPLE_LINE_DELTA_LINE_GATE_GRID = Trace_Makers_Grid
+    TRACE_GRID_SIMPLE_LINE_DELTA_LINE_GATE = Trace_Grid_Makers
+    TOP = Grid_Trace_Markers
 End Enum
 Public Enum MARKER_UPDATE_ITEMS
     MARKER_1
@@ -575,6 +598,11 @@ Public Enum MARKER_UPDATE_ITEMS
     MARKER_3
     MARKER_4
     MARKER_5
+    MKR_1_POS = MARKER_1
+    MKR_2_POS = MARKER_2
+    MKR_3_POS = MARKER_3
+    MKR_4_POS = MARKER_4
+    MKR_5_POS = MARKER_5
 End Enum
 Public Enum DELTA_MARKER_STYLE
     Delta
@@ -583,6 +611,7 @@ End Enum
 Public Enum DELTA_MARKER_HALF
     Marker_A
     Marker_B
+    FIRST_HALF = Marker_A
 End Enum
 Public Enum FILL_OUTLINE_OPTIONS
     FILL_ONLY

@@ -1026,7 +1026,7 @@ Public Class XYGraph
         If Not IsNothing(_trace) Then
 
             If _blnDrawTrace Then
-                If _trace.Length > 1 Then gr.DrawLines(pen1, _trace)
+                If _trace.Length > 1 Then DrawLinesInPixels(gr, pen1, _trace)
             End If
 
             ' The measurement runs from painting, once per new trace or gate move, so NewData is
@@ -1198,7 +1198,7 @@ Public Class XYGraph
 
         gr.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         gr.TranslateTransform(-Me._grLeft, -Me._grTop, Drawing2D.MatrixOrder.Prepend)
-        gr.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, mousePos)
+        PixelsToWorld(gr, mousePos)
 
 
     End Sub
@@ -1298,7 +1298,7 @@ Public Class XYGraph
 
         g.ScaleTransform((Me.ClientRectangle.Width - 1) / _grWidth, -(Me.ClientRectangle.Height - 1) / _grHeight)
         g.TranslateTransform(-Me._grLeft, -Me._grTop, MatrixOrder.Prepend)
-        g.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, _mousePos)
+        PixelsToWorld(g, _mousePos)
 
         ClosestPoint(_mousePos(0))
 

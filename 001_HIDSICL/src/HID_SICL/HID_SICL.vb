@@ -662,6 +662,8 @@ Public Class HID_SICL
         Dim devFound As Boolean = FindHIDDevices()
 
         callBackFrm.HID_SICL_PARENT = Me
+        ' The callback window needs a handle, or WM_DEVICECHANGE never reaches its WndProc.
+        If Not callBackFrm.IsDisposed Then RegisterForDeviceNotifications("", callBackFrm.Handle, HIDGUID, deviceNotificationHandle)
 
         InitHasBeenCalled = True
 

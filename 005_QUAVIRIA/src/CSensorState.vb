@@ -929,7 +929,7 @@ Public Class CSensorState
     ComponentModel.DefaultValue(SENSOR_RANGE.UPPER_RANGE), _
     ComponentModel.DesignOnly(False), _
     ModesAttr(41)> _
-    Private Property Range() As SENSOR_RANGE
+    Friend Property Range() As SENSOR_RANGE
         Get
             Return _range
         End Get
@@ -1809,7 +1809,7 @@ Public Class CSensorState
                     Dim returnValue As ReturnStruct = _
                         _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
 
-                    rsp = returnValue.rtnString
+                    rsp = returnValue.rtnData
                     rsp = rsp.Trim(Chr(0))
                     If rsp.ToUpper.Contains("1") Then _
                        _recorderOutState = True _
@@ -2141,6 +2141,142 @@ Public Class CSensorState
         End Set
     End Property
 
+
+    ''FDO, UOP interval and trace (the read-only state reads these through _baseSensorState)
+    Friend _FDOEnabled As Boolean = False
+    Friend _FDOTable As String = Nothing
+    Friend _UOP_Latency As Single = 0.0F
+    Friend _traceWidth_sec As Double = 0.01
+    Friend _traceResolution As TRACE_RESOLUTION = TRACE_RESOLUTION.LOW_RES_230
+
+    <Category("Memory"), _
+    DisplayName("FDO Tables"), _
+    Description("Provides for the editing and saving of frequency dependent offset tables"), _
+    Browsable(True), _
+    ComponentModel.Bindable(False), _
+    ComponentModel.ReadOnly(False), _
+    ComponentModel.DesignOnly(False), _
+    ComponentModel.Editor(GetType(QUAVIRIA.PropertiesEditor_FDO), GetType(UITypeEditor)), _
+    ModesAttr(41)> _
+    Public Overridable Property FDOEditor() As String
+        'SICL = CMEM:FDO:
+        Get
+            Return "Edit..."
+        End Get
+        Set(ByVal Value As String)
+        End Set
+    End Property
+
+    <Category("Sense"), _
+    DisplayName("FDO Table Selected"), _
+    Description("Selects the FDO (frequency dependent offset) table that is to be used " & vbCrLf & vbCrLf & "SENS:CORR:CSET2 ""TABLE_NAME"""), _
+    Browsable(True), _
+    ComponentModel.Bindable(False), _
+    ComponentModel.ReadOnly(True), _
+    ComponentModel.DesignOnly(False), _
+    ModesAttr(41)> _
+    Public Overridable Property SelectedFDOTable() As String
+        Get
+            Return _FDOTable
+        End Get
+        Set(ByVal Value As String)
+            If _refreshingPropertyPage Then Return
+            Me.PrepareToChangeStateInfo()
+            _FDOTable = Value
+            cmd = "SENS:CORR:CSET2 """ + _FDOTable + """"
+            _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
+            Me.RefreshStateAfterPropertyChange()
+            Me.RestartAfterChangeStateInfo()
+        End Set
+    End Property
+
+    <Category("Basic Unattended Operation"), _
+    DisplayName("UOP Latency (sec)"), _
+    Description("UOP measurement latency or the time between UOP measurements (0.000 to 86400.000sec)" + vbCrLf + vbCrLf + _
+                "SICL = UOP:INT value"), _
+    Browsable(True), _
+    ComponentModel.Bindable(False), _
+    ComponentModel.ReadOnly(False), _
+    ComponentModel.DefaultValue(0.0F), _
+    ComponentModel.DesignOnly(False), _
+    ModesAttr(41)> _
+    Public Overridable Property UOPLatency_sec() As Single
+        Get
+            Return _UOP_Latency
+        End Get
+        Set(ByVal Value As Single)
+            If (Value >= 0.0 And Value <= 86400.0F) Then
+                If Opt_MIL Then
+                    MessageBox.Show("Option ""MIL"" does not support UOP functions", "UOP", _
+                                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Property
+                End If
+                If _refreshingPropertyPage Then Return
+                Me.PrepareToChangeStateInfo()
+                _UOP_Latency = Value
+                cmd = "UOP:INT " + SingleToSensorString(_UOP_Latency)
+                _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
+                Me.RefreshStateAfterPropertyChange()
+                Me.RestartAfterChangeStateInfo()
+            End If
+        End Set
+    End Property
+
+    <Category("Trace"), _
+    DisplayName("Trace time (seconds)"), _
+    Description("Trace sweep time (0.0005 sec to +10.0 sec)" + vbCrLf + vbCrLf + _
+                "SICL = SENS:TRAC:TIME n"), _
+    Browsable(False), _
+    ComponentModel.Bindable(False), _
+    ComponentModel.ReadOnly(False), _
+    ComponentModel.DesignOnly(False)> _
+    Public Overridable Property TraceTime_sec() As Double
+        Get
+            Return _traceWidth_sec
+        End Get
+        Set(ByVal Value As Double)
+            If Value >= 0.0005 And Value <= 10.0 Then
+                If _refreshingPropertyPage Then Return
+                Me.PrepareToChangeStateInfo()
+                _traceWidth_sec = Value
+                cmd = "SENS:TRAC:TIME " + DoubleToSensorString(_traceWidth_sec)
+                _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
+                Me.RefreshStateAfterPropertyChange()
+                Me.RestartAfterChangeStateInfo()
+            End If
+        End Set
+    End Property
+
+    <Category("Trace"), _
+    DisplayName("Trace resolution"), _
+    Browsable(False), _
+    ComponentModel.Bindable(False), _
+    ComponentModel.ReadOnly(True), _
+    ComponentModel.DesignOnly(False)> _
+    Public Overridable Property TraceResolution() As TRACE_RESOLUTION
+        Get
+            Return _traceResolution
+        End Get
+        Set(ByVal Value As TRACE_RESOLUTION)
+            _traceResolution = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Warns once when the sensor's firmware is older than the oldest one this program supports
+    ''' (Globals.FW_OLDEST_*, compared as VersionValue: major*100 + minor + build/100). An unknown
+    ''' version (0) is not judged.
+    ''' </summary>
+    Friend Sub CheckVersion()
+        Static warned As Boolean = False
+        Dim oldest As Double = FW_OLDEST_MAJOR_VERSION * 100 + FW_OLDEST_MINOR_VERSION + FW_OLDEST_BUILD_VERSION / 100
+        If Not warned AndAlso VersionValue > 0 AndAlso VersionValue < oldest Then
+            warned = True
+            MessageBox.Show("The sensor's firmware (" & _fwVer & ") is older than the oldest supported version (" & _
+                            FW_OLDEST_MAJOR_VERSION & "." & FW_OLDEST_MINOR_VERSION & "." & FW_OLDEST_BUILD_VERSION & ").", _
+                            "Firmware Version", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End If
+    End Sub
 
     Private Const FIRST_REGISTER As Integer = 0
     Private Const LAST_REGISTER As Integer = 9

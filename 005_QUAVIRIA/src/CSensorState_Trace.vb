@@ -111,7 +111,7 @@ Public Class CSensorState_Trace
         DesignOnly(False), _
         [ReadOnly](True), _
         Browsable(False), _
-        DefaultValue(DISPLSAY_RESOLUTION.AUTO), _
+        DefaultValue(DISPLSAY_RESOLUTION.Digits_2), _
         ModesAttr(MODE.SENSORCONNECTED + MODE.DIAGMODE), _
         Bindable(False)> _
    Overrides Property DispRes() As DISPLSAY_RESOLUTION
@@ -301,10 +301,10 @@ Overrides Property Gain2CorrectionState() As Boolean
     DesignOnly(False), _
     [ReadOnly](False), _
     Browsable(True), _
-    DefaultValue(SENSOR_RANGE.HIGH), _
+    DefaultValue(SENSOR_RANGE.UPPER_RANGE), _
     ModesAttr(MODE.SENSORCONNECTED + MODE.DIAGMODE), _
     Bindable(False)> _
-Overrides Property Range() As SENSOR_RANGE
+Shadows Property Range() As SENSOR_RANGE
         Get
             Return _baseSensorState.Range
         End Get
@@ -653,7 +653,7 @@ Overrides Property INT_CONT_TRIG() As Boolean
         [ReadOnly](False), _
        ModesAttr(MODE.SENSORCONNECTED + MODE.DIAGMODE), _
         Bindable(False), _
-        DefaultValue(TRIGGER_SOURCE.HOLD)> _
+        DefaultValue(TRIGGER_SOURCE.IMMEDIATE)> _
 Overrides Property TriggerSource() As TRIGGER_SOURCE
 
         Get
@@ -673,7 +673,7 @@ Overrides Property TriggerSource() As TRIGGER_SOURCE
         DesignOnly(False), _
         [ReadOnly](False), _
         Browsable(True), _
-        DefaultValue(TRIGGER_SOURCE.HOLD), _
+        DefaultValue(TRIGGER_SOURCE.IMMEDIATE), _
         Category("Trigger"), _
         Bindable(False)> _
     Property AutoTrigger() As Boolean

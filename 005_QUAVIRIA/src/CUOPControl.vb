@@ -14,8 +14,8 @@ Public Class CUOPControl
             Application.DoEvents()
             Select Case value
                 Case frmLogger.MEAS_UNITS.dBm : parentForm.DBmToolStripMenuItem.PerformClick()
-                Case frmLogger.MEAS_UNITS.Watts_eng : parentForm.WToolStripMenuItem_Eng.PerformClick()
-                Case frmLogger.MEAS_UNITS.Watts_sci : parentForm.WToolStripMenuItem_Sci.PerformClick()
+                Case frmLogger.MEAS_UNITS.W_ENG : parentForm.WToolStripMenuItem_Eng.PerformClick()
+                Case frmLogger.MEAS_UNITS.W_SCI : parentForm.WToolStripMenuItem_Sci.PerformClick()
             End Select
             Application.DoEvents()
         End Set
@@ -27,7 +27,7 @@ Public Class CUOPControl
         End Get
         Set(ByVal value As frmLogger.DISPLAY_FONT)
             Select Case value
-                Case frmLogger.DISPLAY_FONT.FIXED_WIDTH : parentForm.FixedPitchToolStripMenuItem.PerformClick()
+                Case frmLogger.DISPLAY_FONT.FIXED_PITCH : parentForm.FixedPitchToolStripMenuItem.PerformClick()
                 Case frmLogger.DISPLAY_FONT.VARIABLE_PITCH : parentForm.VariablePitchToolStripMenuItem.PerformClick()
             End Select
         End Set

@@ -39,6 +39,8 @@ Public Class C_iWrite_iRead
 
     Public Const MAX_BUFFER_SIZE As Integer = 65535
 
+    Public Const iNO_ERR As Integer = 0 '--- status of a HID_SICL call without error
+
     Public Event ReadReturn(ByVal rtnVal As ReturnStruct)
 
     Dim _devPath As String = Nothing

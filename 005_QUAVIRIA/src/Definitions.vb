@@ -5,6 +5,10 @@ Public Interface IMeasurementSink
     ''' Returns a Visual Basic Collection, which is indexed from 1, not 0.
     ''' </summary>
     Function Sources() As Collection
+    ''' <summary>
+    ''' One reading from a source the sink was given with AddSource.
+    ''' </summary>
+    Sub NewData(ByVal source As IMeasurementSource, ByVal value As Double)
 End Interface
 
 Public Interface IMeasurementSource
@@ -25,7 +29,10 @@ End Interface
 
 Public Interface IMeasurementWindow
 
-    Event NewData(source As frmMeasurement, type As TypesOfMeasurements, incSN As String, refSN As String, value As Double)
+    ''' <summary>
+    ''' idx counts the window's readings, so a listener subscribed twice can drop the repeat.
+    ''' </summary>
+    Event NewData(source As frmMeasurement, type As TypesOfMeasurements, incSN As String, refSN As String, value As Double, idx As Integer)
     Event Disconnect(source As frmMeasurement)
 
     ReadOnly Property Identity As frmMeasurement
@@ -42,6 +49,7 @@ Public Interface IStripChart
     ReadOnly Property UsesUpdateRateMenus As Boolean
     ReadOnly Property UsesSelectButton As Boolean
     ReadOnly Property UsesFloatButton As Boolean
+    Sub Paused()
 
 End Interface
 
@@ -58,6 +66,17 @@ End Enum
 ''' These codes do not match PowerUnits: W is 1 here but PWR_W is 6, and 1 there is PWR_DBW, so
 ''' convert by name, not by number.
 ''' </summary>
+''' <summary>
+''' Masks for ModesAttr as the trace window's state (CSensorState_Trace) names them; its own flags,
+''' above the Mode_Attributes pairs, added to them (+ 1 adds NML_rw).
+''' </summary>
+<Flags()> _
+Public Enum MODE As UInteger
+    SENSORCONNECTED = 65536UI
+    DIAGMODE = 131072UI
+    TRACEMODE = 262144UI
+End Enum
+
 Public Enum MEAS_UNITS As Integer
     dBm = 0
     W = 1
@@ -128,6 +147,21 @@ Public Enum RETURN_TYPES As Integer
     TIMEDOUT = 3
     ABORT = 4
     UNABLE_TO_DCL = 5
+    BINARY_RETURN = 6
+End Enum
+
+''' <summary>
+''' Masks for ModesAttr, made of Mode_Attributes pairs: All is readable in NML, UOP and recorder
+''' out (read-only everywhere); NotUnattended is writable in NML and read-only in UOP and recorder
+''' out. NORMAL, TRUE_ZERO and CAL_FACTOR are the simulated sensor's modes.
+''' </summary>
+<Flags()> _
+Public Enum SENSOR_MODE As UInteger
+    All = Mode_Attributes.NML_r Or Mode_Attributes.UOP_r Or Mode_Attributes.RECORDER_OUT_r
+    NotUnattended = Mode_Attributes.NML_rw Or Mode_Attributes.UOP_r Or Mode_Attributes.RECORDER_OUT_r
+    NORMAL = Mode_Attributes.NML_rw
+    TRUE_ZERO = 16384UI
+    CAL_FACTOR = 32768UI
 End Enum
 
 Public Enum SENSOR_MODES As Integer
@@ -141,6 +175,7 @@ Public Enum SENSOR_MODES As Integer
     PAUSED = 7
     DISCONNECTED = 8
     RECONNECTING = 9
+    TRACE = 10
 End Enum
 
 ''' <summary>
@@ -187,6 +222,13 @@ End Enum
 Public Enum THREADING_MODEL As Integer
     THREADED = 0
     UNTHREADED_PSEUDO = 1
+End Enum
+
+''' <summary>
+''' Trace resolution (low res up to 230 points); only the value the code names.
+''' </summary>
+Public Enum TRACE_RESOLUTION As Integer
+    LOW_RES_230 = 0
 End Enum
 
 Public Enum TRACE_STYLE As Integer

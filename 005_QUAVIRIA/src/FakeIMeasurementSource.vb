@@ -1,4 +1,3 @@
-Imports QUAVIRIA.IMeasurementSource
 ''' <summary>
 ''' Measurement source with no device behind it. Its events are never raised here, Identity and Path
 ''' are Nothing, Idx is 0, and only SN carries data, taken from _sn.

@@ -9,64 +9,64 @@ Public Class ModesAttr
     Private _modes As UInt32 = 0
     Public Function IsEnabled(ByVal sensor_mode As SENSOR_MODES) As Boolean
         ' A mask equal to SENSOR_MODES.NONE makes the property hidden and disabled in every mode.
-        If _modes = SENSOR_MODES.NONE Then
+        If _modes = Mode_Attributes.MODE_IS_UNKNOWN Then
             Return False
         Else
             Select Case (sensor_mode)
-                Case SENSOR_MODES.MODE_VSWR_RFL_LOG
+                Case SENSOR_MODES.NML
                     ' Every bit of the mode's _STD flag must be present in the mask; a partial
                     ' overlap does not count.
-                    Return (_modes And SENSOR_MODES.MODE_VSWR_RFL_LOG_STD) = SENSOR_MODES.MODE_VSWR_RFL_LOG_STD
+                    Return (_modes And Mode_Attributes.NML_rw) = Mode_Attributes.NML_rw
 
-                Case SENSOR_MODES.MODE_VSWR_RFL_LINEAR
-                    Return (_modes And SENSOR_MODES.MODE_VSWR_RFL_LINEAR_STD) = SENSOR_MODES.MODE_VSWR_RFL_LINEAR_STD
+                Case SENSOR_MODES.UOP
+                    Return (_modes And Mode_Attributes.UOP_rw) = Mode_Attributes.UOP_rw
 
-                Case SENSOR_MODES.MODE_PWR_LOG
-                    Return (_modes And SENSOR_MODES.MODE_PWR_LOG_STD) = SENSOR_MODES.MODE_PWR_LOG_STD
+                Case SENSOR_MODES.RECORDER_OUT
+                    Return (_modes And Mode_Attributes.RECORDER_OUT_rw) = Mode_Attributes.RECORDER_OUT_rw
 
-                Case SENSOR_MODES.MODE_PWR_LINEAR
-                    Return (_modes And SENSOR_MODES.MODE_PWR_LINEAR_STD) = SENSOR_MODES.MODE_PWR_LINEAR_STD
+                Case SENSOR_MODES.POWER_SWEEP
+                    Return (_modes And Mode_Attributes.POWER_SWEEP_rw) = Mode_Attributes.POWER_SWEEP_rw
 
-                Case SENSOR_MODES.MODE_FREQUENCY
-                    Return (_modes And SENSOR_MODES.MODE_FREQUENCY_STD) = SENSOR_MODES.MODE_FREQUENCY_STD
+                Case SENSOR_MODES.FREQUENCY_SWEEP
+                    Return (_modes And Mode_Attributes.FREQUENCY_SWEEP_rw) = Mode_Attributes.FREQUENCY_SWEEP_rw
 
-                Case SENSOR_MODES.MODE_TDR
-                    Return (_modes And SENSOR_MODES.MODE_TDR_STD) = SENSOR_MODES.MODE_TDR_STD
+                Case SENSOR_MODES.BURST_MEASUREMENT
+                    Return (_modes And Mode_Attributes.BURST_MEASUREMENT_rw) = Mode_Attributes.BURST_MEASUREMENT_rw
             End Select
             ' A mode not listed above is never enabled.
             Return False
         End If
     End Function
     Public Function IsVisible(ByVal sensor_mode As SENSOR_MODES) As Boolean
-        If _modes = SENSOR_MODES.NONE Then
+        If _modes = Mode_Attributes.MODE_IS_UNKNOWN Then
             Return False
         Else
             Select Case (sensor_mode)
-                Case SENSOR_MODES.MODE_VSWR_RFL_LOG
+                Case SENSOR_MODES.NML
                     ' The property is visible when the mode's _STD flag or its _MODE_HIDDEN flag
                     ' is fully present. IsEnabled checks _STD alone.
-                    Return ((_modes And SENSOR_MODES.MODE_VSWR_RFL_LOG_STD) = SENSOR_MODES.MODE_VSWR_RFL_LOG_STD) Or _
-                       ((_modes And SENSOR_MODES.MODE_VSWR_RFL_LOG_MODE_HIDDEN) = SENSOR_MODES.MODE_VSWR_RFL_LOG_MODE_HIDDEN)
+                    Return ((_modes And Mode_Attributes.NML_rw) = Mode_Attributes.NML_rw) Or _
+                       ((_modes And Mode_Attributes.NML_r) = Mode_Attributes.NML_r)
 
-                Case SENSOR_MODES.MODE_VSWR_RFL_LINEAR
-                    Return ((_modes And SENSOR_MODES.MODE_VSWR_RFL_LINEAR_STD) = SENSOR_MODES.MODE_VSWR_RFL_LINEAR_STD) Or _
-                       ((_modes And SENSOR_MODES.MODE_VSWR_RFL_LINEAR_MODE_HIDDEN) = SENSOR_MODES.MODE_VSWR_RFL_LINEAR_MODE_HIDDEN)
+                Case SENSOR_MODES.UOP
+                    Return ((_modes And Mode_Attributes.UOP_rw) = Mode_Attributes.UOP_rw) Or _
+                       ((_modes And Mode_Attributes.UOP_r) = Mode_Attributes.UOP_r)
 
-                Case SENSOR_MODES.MODE_PWR_LOG
-                    Return ((_modes And SENSOR_MODES.MODE_PWR_LOG_STD) = SENSOR_MODES.MODE_PWR_LOG_STD) Or _
-                       ((_modes And SENSOR_MODES.MODE_PWR_LOG_MODE_HIDDEN) = SENSOR_MODES.MODE_PWR_LOG_MODE_HIDDEN)
+                Case SENSOR_MODES.RECORDER_OUT
+                    Return ((_modes And Mode_Attributes.RECORDER_OUT_rw) = Mode_Attributes.RECORDER_OUT_rw) Or _
+                       ((_modes And Mode_Attributes.RECORDER_OUT_r) = Mode_Attributes.RECORDER_OUT_r)
 
-                Case SENSOR_MODES.MODE_PWR_LINEAR
-                    Return ((_modes And SENSOR_MODES.MODE_PWR_LINEAR_STD) = SENSOR_MODES.MODE_PWR_LINEAR_STD) Or _
-                       ((_modes And SENSOR_MODES.MODE_PWR_LINEAR_MODE_HIDDEN) = SENSOR_MODES.MODE_PWR_LINEAR_MODE_HIDDEN)
+                Case SENSOR_MODES.POWER_SWEEP
+                    Return ((_modes And Mode_Attributes.POWER_SWEEP_rw) = Mode_Attributes.POWER_SWEEP_rw) Or _
+                       ((_modes And Mode_Attributes.POWER_SWEEP_r) = Mode_Attributes.POWER_SWEEP_r)
 
-                Case SENSOR_MODES.MODE_FREQUENCY
-                    Return ((_modes And SENSOR_MODES.MODE_FREQUENCY_STD) = SENSOR_MODES.MODE_FREQUENCY_STD) Or _
-                       ((_modes And SENSOR_MODES.MODE_FREQUENCY_MODE_HIDDEN) = SENSOR_MODES.MODE_FREQUENCY_MODE_HIDDEN)
+                Case SENSOR_MODES.FREQUENCY_SWEEP
+                    Return ((_modes And Mode_Attributes.FREQUENCY_SWEEP_rw) = Mode_Attributes.FREQUENCY_SWEEP_rw) Or _
+                       ((_modes And Mode_Attributes.FREQUENCY_SWEEP_r) = Mode_Attributes.FREQUENCY_SWEEP_r)
 
-                Case SENSOR_MODES.MODE_TDR
-                    Return ((_modes And SENSOR_MODES.MODE_TDR_STD) = SENSOR_MODES.MODE_TDR_STD) Or _
-                       ((_modes And SENSOR_MODES.MODE_TDR_MODE_HIDDEN) = SENSOR_MODES.MODE_TDR_MODE_HIDDEN)
+                Case SENSOR_MODES.BURST_MEASUREMENT
+                    Return ((_modes And Mode_Attributes.BURST_MEASUREMENT_rw) = Mode_Attributes.BURST_MEASUREMENT_rw) Or _
+                       ((_modes And Mode_Attributes.BURST_MEASUREMENT_r) = Mode_Attributes.BURST_MEASUREMENT_r)
             End Select
             Return False
         End If

@@ -80,7 +80,7 @@ Public Class CLoggerControl
             ' Values other than the three listed units change nothing, but the pause button is
             ' still clicked twice.
             Select Case value
-                Case frmLogger.MEAS_UNITS.D_BM
+                Case frmLogger.MEAS_UNITS.dBm
                     parentForm.DBmToolStripMenuItem.PerformClick()
                 Case frmLogger.MEAS_UNITS.W_Eng
                     parentForm.WToolStripMenuItem_Eng.PerformClick()

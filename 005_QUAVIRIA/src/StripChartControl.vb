@@ -180,11 +180,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     SelTraceColor = parentControl._traceColor1
-                Case 1
+                Case TRACES.TRACE_2
                     SelTraceColor = parentControl._traceColor2
-                Case 2
+                Case TRACES.TRACE_3
                     SelTraceColor = parentControl._traceColor3
-                Case 3
+                Case TRACES.TRACE_4
                     SelTraceColor = parentControl._traceColor4
             End Select
         End Get
@@ -192,11 +192,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     parentControl._traceColor1 = Value
-                Case 1
+                Case TRACES.TRACE_2
                     parentControl._traceColor2 = Value
-                Case 2
+                Case TRACES.TRACE_3
                     parentControl._traceColor3 = Value
-                Case 3
+                Case TRACES.TRACE_4
                     parentControl._traceColor4 = Value
             End Select
             parentControl.SaveSettings()
@@ -215,11 +215,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     SelTraceVisible = parentControl._traceVisible1
-                Case 1
+                Case TRACES.TRACE_2
                     SelTraceVisible = parentControl._traceVisible2
-                Case 2
+                Case TRACES.TRACE_3
                     SelTraceVisible = parentControl._traceVisible3
-                Case 3
+                Case TRACES.TRACE_4
                     SelTraceVisible = parentControl._traceVisible4
             End Select
         End Get
@@ -229,11 +229,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     parentControl.mnuShowTrace1.PerformClick()
-                Case 1
+                Case TRACES.TRACE_2
                     parentControl.mnuShowTrace2.PerformClick()
-                Case 2
+                Case TRACES.TRACE_3
                     parentControl.mnuShowTrace3.PerformClick()
-                Case 3
+                Case TRACES.TRACE_4
                     parentControl.mnuShowTrace4.PerformClick()
             End Select
             parentControl.SaveSettings()
@@ -246,11 +246,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     SelTraceMarkerColor = parentControl._markerColor1
-                Case 1
+                Case TRACES.TRACE_2
                     SelTraceMarkerColor = parentControl._markerColor2
-                Case 2
+                Case TRACES.TRACE_3
                     SelTraceMarkerColor = parentControl._markerColor3
-                Case 3
+                Case TRACES.TRACE_4
                     SelTraceMarkerColor = parentControl._markerColor4
             End Select
         End Get
@@ -258,11 +258,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     parentControl._markerColor1 = Value
-                Case 1
+                Case TRACES.TRACE_2
                     parentControl._markerColor2 = Value
-                Case 2
+                Case TRACES.TRACE_3
                     parentControl._markerColor3 = Value
-                Case 3
+                Case TRACES.TRACE_4
                     parentControl._markerColor4 = Value
             End Select
             parentControl.SaveSettings()
@@ -278,11 +278,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     SelTraceMarkerVisible = parentControl._markerVisible1
-                Case 1
+                Case TRACES.TRACE_2
                     SelTraceMarkerVisible = parentControl._markerVisible2
-                Case 2
+                Case TRACES.TRACE_3
                     SelTraceMarkerVisible = parentControl._markerVisible3
-                Case 3
+                Case TRACES.TRACE_4
                     SelTraceMarkerVisible = parentControl._markerVisible4
             End Select
         End Get
@@ -292,11 +292,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     parentControl.mnuShowMarkers1.PerformClick()
-                Case 1
+                Case TRACES.TRACE_2
                     parentControl.mnuShowMarkers2.PerformClick()
-                Case 2
+                Case TRACES.TRACE_3
                     parentControl.mnuShowMarkers3.PerformClick()
-                Case 3
+                Case TRACES.TRACE_4
                     parentControl.mnuShowMarkers4.PerformClick()
             End Select
         End Set
@@ -308,11 +308,11 @@ Public Class StripChartControl
             Select Case _selectedTrace
                 Case 0
                     SelTraceMarkerStyle = parentControl._markerStyle1
-                Case 1
+                Case TRACES.TRACE_2
                     SelTraceMarkerStyle = parentControl._markerStyle2
-                Case 2
+                Case TRACES.TRACE_3
                     SelTraceMarkerStyle = parentControl._markerStyle3
-                Case 3
+                Case TRACES.TRACE_4
                     SelTraceMarkerStyle = parentControl._markerStyle4
             End Select
         End Get
@@ -327,39 +327,39 @@ Public Class StripChartControl
                     Select Case Value
                         Case UStripChart.MARKER_STYLE.X_MKR
                             parentControl.mnuMarkersStyleX1.PerformClick()
-                        Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                        Case UStripChart.MARKER_STYLE.FILLED_RECT
                             parentControl.mnuMarkersStyleFilled1.PerformClick()
-                        Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                        Case UStripChart.MARKER_STYLE.OPEN_RECT
                             parentControl.mnuMarkersStyleOpen1.PerformClick()
                     End Select
                     parentControl.SetMarkerStyle(1, Value)
-                Case 1
+                Case TRACES.TRACE_2
                     Select Case Value
                         Case UStripChart.MARKER_STYLE.X_MKR
                             parentControl.mnuMarkersStyleX2.PerformClick()
-                        Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                        Case UStripChart.MARKER_STYLE.FILLED_RECT
                             parentControl.mnuMarkersStyleFilled2.PerformClick()
-                        Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                        Case UStripChart.MARKER_STYLE.OPEN_RECT
                             parentControl.mnuMarkersStyleOpen2.PerformClick()
                     End Select
                     parentControl.SetMarkerStyle(2, Value)
-                Case 2
+                Case TRACES.TRACE_3
                     Select Case Value
                         Case UStripChart.MARKER_STYLE.X_MKR
                             parentControl.mnuMarkersStyleX3.PerformClick()
-                        Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                        Case UStripChart.MARKER_STYLE.FILLED_RECT
                             parentControl.mnuMarkersStyleFilled3.PerformClick()
-                        Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                        Case UStripChart.MARKER_STYLE.OPEN_RECT
                             parentControl.mnuMarkersStyleOpen3.PerformClick()
                     End Select
                     parentControl.SetMarkerStyle(3, Value)
-                Case 3
+                Case TRACES.TRACE_4
                     Select Case Value
                         Case UStripChart.MARKER_STYLE.X_MKR
                             parentControl.mnuMarkersStyleX4.PerformClick()
-                        Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                        Case UStripChart.MARKER_STYLE.FILLED_RECT
                             parentControl.mnuMarkersStyleFilled4.PerformClick()
-                        Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                        Case UStripChart.MARKER_STYLE.OPEN_RECT
                             parentControl.mnuMarkersStyleOpen4.PerformClick()
                     End Select
                     parentControl.SetMarkerStyle(4, Value)
@@ -415,9 +415,9 @@ Public Class StripChartControl
             Select Case Value
                 Case UStripChart.MARKER_STYLE.X_MKR
                     parentControl.mnuMarkersStyleX1.PerformClick()
-                Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                Case UStripChart.MARKER_STYLE.FILLED_RECT
                     parentControl.mnuMarkersStyleFilled1.PerformClick()
-                Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                Case UStripChart.MARKER_STYLE.OPEN_RECT
                     parentControl.mnuMarkersStyleOpen1.PerformClick()
             End Select
             parentControl.SetMarkerStyle(1, Value)
@@ -459,9 +459,9 @@ Public Class StripChartControl
             Select Case Value
                 Case UStripChart.MARKER_STYLE.X_MKR
                     parentControl.mnuMarkersStyleX2.PerformClick()
-                Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                Case UStripChart.MARKER_STYLE.FILLED_RECT
                     parentControl.mnuMarkersStyleFilled2.PerformClick()
-                Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                Case UStripChart.MARKER_STYLE.OPEN_RECT
                     parentControl.mnuMarkersStyleOpen2.PerformClick()
             End Select
             parentControl.SetMarkerStyle(2, Value)
@@ -503,9 +503,9 @@ Public Class StripChartControl
             Select Case Value
                 Case UStripChart.MARKER_STYLE.X_MKR
                     parentControl.mnuMarkersStyleX3.PerformClick()
-                Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                Case UStripChart.MARKER_STYLE.FILLED_RECT
                     parentControl.mnuMarkersStyleFilled3.PerformClick()
-                Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                Case UStripChart.MARKER_STYLE.OPEN_RECT
                     parentControl.mnuMarkersStyleOpen3.PerformClick()
             End Select
             parentControl.SetMarkerStyle(3, Value)
@@ -546,9 +546,9 @@ Public Class StripChartControl
             Select Case Value
                 Case UStripChart.MARKER_STYLE.X_MKR
                     parentControl.mnuMarkersStyleX4.PerformClick()
-                Case UStripChart.MARKER_STYLE.FILLED_CIRCLE
+                Case UStripChart.MARKER_STYLE.FILLED_RECT
                     parentControl.mnuMarkersStyleFilled4.PerformClick()
-                Case UStripChart.MARKER_STYLE.OPEN_CIRCLE
+                Case UStripChart.MARKER_STYLE.OPEN_RECT
                     parentControl.mnuMarkersStyleOpen4.PerformClick()
             End Select
             parentControl.SetMarkerStyle(4, Value)

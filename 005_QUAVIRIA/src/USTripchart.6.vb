@@ -8,7 +8,7 @@ Partial Public Class UStripChart
     Private WithEvents udLeftN As CNumeric
 
 #Region " MarkerStyle Handlers"
-    Private Sub mnuMarkerStyleOpen(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersStyleOpen1.Click, mnuMarkersStyleOpen2.Click, mnuMarkersStyleOpen3.Click
+    Private Sub mnuMarkerStyleOpen(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersStyleOpen1.Click, mnuMarkersStyleOpen2.Click, mnuMarkersStyleOpen3.Click, mnuMarkersStyleOpen4.Click
 
         ' The sender is matched to its menu item by hash code, so one handler serves the marker
         ' menus of all four traces.
@@ -43,7 +43,7 @@ Partial Public Class UStripChart
                     _traces(2)._markerStyle = MARKER_STYLE.OPEN_RECT
                 End If
 
-            Case mnuMarkersStyleX4.GetHashCode
+            Case mnuMarkersStyleOpen4.GetHashCode
                 mnuMarkersStyleX4.Checked = False
                 mnuMarkersStyleOpen4.Checked = True
                 mnuMarkersStyleFilled4.Checked = False
@@ -59,7 +59,7 @@ Partial Public Class UStripChart
         CType(Me.Parent, frmStripChart).RefreshPropertyPage()
 
     End Sub
-    Private Sub mnuMarkerStyleFilled(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersStyleFilled1.Click, mnuMarkersStyleFilled2.Click, mnuMarkersStyleFilled3.Click
+    Private Sub mnuMarkerStyleFilled(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersStyleFilled1.Click, mnuMarkersStyleFilled2.Click, mnuMarkersStyleFilled3.Click, mnuMarkersStyleFilled4.Click
 
         Select Case sender.GetHashCode
             Case mnuMarkersStyleFilled1.GetHashCode
@@ -106,7 +106,7 @@ Partial Public Class UStripChart
 #End Region
 
 #Region " TraceStyle Handlers"
-    Private Sub mnuTraceStyleSolid(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuTraceStyleSolid(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSolidTrace1.Click, mnuSolidTrace2.Click, mnuSolidTrace3.Click, mnuSolidTrace4.Click
 
         Select Case sender.GetHashCode
             Case mnuSolidTrace1.GetHashCode
@@ -151,7 +151,7 @@ Partial Public Class UStripChart
         CType(Me.Parent, frmStripChart).RefreshPropertyPage()
 
     End Sub
-    Private Sub mnuTraceStyleDot(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuTraceStyleDot(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDotTrace1.Click, mnuDotTrace2.Click, mnuDotTrace3.Click, mnuDotTrace4.Click
 
         Select Case sender.GetHashCode
             Case mnuDotTrace1.GetHashCode
@@ -194,7 +194,7 @@ Partial Public Class UStripChart
         CType(Me.Parent, frmStripChart).RefreshPropertyPage()
 
     End Sub
-    Private Sub mnuTraceStyleDash(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuTraceStyleDash(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDashTrace1.Click, mnuDashTrace2.Click, mnuDashTrace3.Click, mnuDashTrace4.Click
 
         Select Case sender.GetHashCode
             Case mnuDashTrace1.GetHashCode
@@ -239,7 +239,7 @@ Partial Public Class UStripChart
     End Sub
 #End Region
 
-    Private Sub SetTraceColor(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SetTraceColor(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuColorTrace1.Click, mnuColorTrace2.Click, mnuColorTrace3.Click, mnuColorTrace4.Click
         ' Cancelling the dialog changes no colour and skips SaveSettings, but the property page is
         ' still refreshed below.
         If dlgColor.ShowDialog = Windows.Forms.DialogResult.OK Then

@@ -9,6 +9,11 @@ Partial Public Class UStripChart
     Inherits System.Windows.Forms.UserControl
     Implements IStripChart
 #Region "Variables"
+    ' The four members below come from UStripChart.2.vb, whose other members this file repeats.
+    Private _originalMDIParent As System.Windows.Forms.Form
+    Public Event SelectedTraceChanged As SelectedTraceChangedEventHandler
+    Public WithEvents ControlInterface As StripChartControl
+    Private WithEvents _GUIUpdateTimer As System.Timers.Timer
 #Region "Timer"
 #End Region
 
@@ -237,8 +242,6 @@ Partial Public Class UStripChart
             _measurementUnits = value
         End Set
     End Property
-
-    Public Property MeasurementValue() As Double Implements IStripChart.MeasurementValue
 
     Public Property Title() As String Implements IStripChart.Title
         Get

@@ -343,12 +343,12 @@ Partial Public Class UStripChart
                                 If trace._markerVisible Then
                                     grayPen.DashStyle = DashStyle.Solid
                                     Select Case trace._markerStyle
-                                        Case MARKER_STYLE.X
+                                        Case MARKER_STYLE.X_MKR
                                             g.DrawLine(markerPen, (datapoints(si).X - (xsizeHalf)), (datapoints(si).Y - (ysizeHalf)), datapoints(si).X + (xsizeHalf), datapoints(si).Y + (ysizeHalf))
                                             g.DrawLine(markerPen, (datapoints(si).X - (xsizeHalf)), (datapoints(si).Y + (ysizeHalf)), datapoints(si).X + (xsizeHalf), datapoints(si).Y - (ysizeHalf))
-                                        Case MARKER_STYLE.SQUARE
+                                        Case MARKER_STYLE.OPEN_RECT
                                             g.DrawRectangle(markerPen, (datapoints(si).X - (xsizeHalf)), (datapoints(si).Y - (ysizeHalf)), xsize, ysize)
-                                        Case MARKER_STYLE.FILLED_SQUARE
+                                        Case MARKER_STYLE.FILLED_RECT
                                             g.FillRectangle(markerBrush, (datapoints(si).X - (xsizeHalf)), (datapoints(si).Y - (ysizeHalf)), xsize, ysize)
                                     End Select
                                 End If

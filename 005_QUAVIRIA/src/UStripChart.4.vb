@@ -13,7 +13,7 @@ Partial Public Class UStripChart
     ''' The handlers are attached before udWidthN is set below, so that assignment already fires
     ''' GraphDefinitionChanged.
     ''' </summary>
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' set up event delegates for numerics
 
@@ -464,6 +464,17 @@ Partial Public Class UStripChart
             udLeftN.Value = _left  ' will trigger updates
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' ValueChanged of udLeftN, udTopN, udWidthN and udHeightN: the graph shows the window they
+    ''' define (left time, top level, time span, level span). Skipped while code writes them from
+    ''' _graphDimensions (_changingGraphDimensions).
+    ''' </summary>
+    Private Sub GraphDefinitionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If _changingGraphDimensions Then Exit Sub
+        _graphDimensions = New RectangleF(udLeftN.Value, udTopN.Value, udWidthN.Value, udHeightN.Value)
+        pbGraph.Invalidate()
     End Sub
 
 #End Region

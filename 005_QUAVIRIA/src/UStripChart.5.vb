@@ -65,7 +65,7 @@ Partial Public Class UStripChart
             pbGraph.Refresh()
         End SyncLock
     End Sub
-    Private Sub btnClearData_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnClearData_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClearData.Click
         If MessageBox.Show("Are you sure you want to clear all of the trace data?", _
                            "Clear All Trace Data", MessageBoxButtons.YesNo, _
                            MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.Yes Then
@@ -77,7 +77,7 @@ Partial Public Class UStripChart
         Dim m As Boolean = False
         If m Then m = False : Exit Sub
         Select Case cboScrolling.SelectedIndex
-            Case SCROLLING_CMDS.PAUSE
+            Case SCROLLING_CMDS.CMD_AUTO_SCROLLING
                 ' The flag is True only while chkFixStartN is unchecked and the mode is cleared,
                 ' so handlers fired by that uncheck see it set. It is lowered again before
                 ' ExitZoomAndPanMode runs.
@@ -94,7 +94,7 @@ Partial Public Class UStripChart
                 For Each e2 As ToolStripMenuItem In cmnuSpan.Items
                     If e2.Checked Then udWidthN.Value = CSng(CDec(e2.Tag))
                 Next
-            Case SCROLLING_CMDS.ZOOM_AND_PAN
+            Case SCROLLING_CMDS.CMD_PAUSED
                 EnterZoomAndPanMode()
         End Select
     End Sub
@@ -117,14 +117,14 @@ Partial Public Class UStripChart
     Friend Sub ScrollPause(ByVal scrollOrPause As SCROLLING_CMDS)
         ' Unlike the combo handler, pausing here does not restore udWidthN from the span menu.
         Select Case scrollOrPause
-            Case SCROLLING_CMDS.PAUSE
+            Case SCROLLING_CMDS.CMD_AUTO_SCROLLING
                 _enteringExitingPanAndZoomMode = True
                 chkFixStartN.Checked = False
                 _panAndZoomMode = False
                 _enteringExitingPanAndZoomMode = False
                 ExitZoomAndPanMode()
                 Application.DoEvents()
-            Case SCROLLING_CMDS.ZOOM_AND_PAN
+            Case SCROLLING_CMDS.CMD_PAUSED
                 EnterZoomAndPanMode()
         End Select
     End Sub
@@ -208,7 +208,7 @@ Partial Public Class UStripChart
         cmnuVertRes.Show(PointToScreen(New Point(lblVerRes.Left, lblVerRes.Top + lblVerRes.Height - 1)))
     End Sub
 
-    Private Sub mnu1dBdiv_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu1dBdiv.Click, mnu2dBdiv.Click, mnu5dBdiv.Click, mnu10dBdiv.Click, mnu_2dBdiv.Click
+    Private Sub mnu1dBdiv_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu1dBdiv.Click, mnu2dBdiv.Click, mnu5dBdiv.Click, mnu10dBdiv.Click, mnu_2dBdiv.Click, mnu_5dBdiv.Click, mnu_1dBdiv.Click
         Dim mt As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         For Each m As ToolStripMenuItem In cmnuVertRes.Items
             m.Checked = False
@@ -300,7 +300,7 @@ Partial Public Class UStripChart
     ''' Exactly one smoothing item ends up checked. The choice is saved at once, even when the
     ''' sender matches no item.
     ''' </summary>
-    Private Sub Smoothing(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Smoothing(ByVal sender As Object, ByVal e As System.EventArgs) Handles FastToolStripMenuItem.Click, AntiAliasToolStripMenuItem.Click, HighQualityToolStripMenuItem.Click
         Select Case sender.GetHashCode
             Case FastToolStripMenuItem.GetHashCode
                 FastToolStripMenuItem.Checked = True
@@ -345,7 +345,7 @@ Partial Public Class UStripChart
     ''' The colour is kept in its per-slot field even when that trace does not exist yet; only a
     ''' trace already at the matching index is updated.
     ''' </summary>
-    Private Sub SetMarkerColor(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersColor2.Click, mnuMarkersColor3.Click
+    Private Sub SetMarkerColor(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersColor1.Click, mnuMarkersColor2.Click, mnuMarkersColor3.Click, mnuMarkersColor4.Click
         If dlgColor.ShowDialog = Windows.Forms.DialogResult.OK Then
             Select Case sender.GetHashCode
                 Case mnuMarkersColor1.GetHashCode
@@ -376,7 +376,7 @@ Partial Public Class UStripChart
         CType(Parent, frmStripChart).RefreshPropertyPage()
     End Sub
 
-    Private Sub mnuShowHideMarkers(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuShowMarkers2.Click, mnuShowMarkers3.Click
+    Private Sub mnuShowHideMarkers(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuShowMarkers1.Click, mnuShowMarkers2.Click, mnuShowMarkers3.Click, mnuShowMarkers4.Click
         Select Case sender.GetHashCode
             Case mnuShowMarkers1.GetHashCode
                 ' Each click flips the item's check, and that state is copied to the slot field
@@ -400,7 +400,7 @@ Partial Public Class UStripChart
         CType(Parent, frmStripChart).RefreshPropertyPage()
     End Sub
 
-    Private Sub mnuShowHideTraces(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuShowHideTraces(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuShowTrace1.Click, mnuShowTrace2.Click, mnuShowTrace3.Click, mnuShowTrace4.Click
         ' Slot 1–4 maps to trace index 0–3; a trace beyond the current count keeps only the stored
         ' slot value.
         Select Case sender.GetHashCode
@@ -424,7 +424,7 @@ Partial Public Class UStripChart
         CType(Parent, frmStripChart).RefreshPropertyPage()
     End Sub
 
-    Private Sub mnuMarkerStyleX(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersStyleX2.Click, mnuMarkersStyleX3.Click
+    Private Sub mnuMarkerStyleX(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarkersStyleX1.Click, mnuMarkersStyleX2.Click, mnuMarkersStyleX3.Click, mnuMarkersStyleX4.Click
         ' Choosing X clears the open and filled checks for the same slot, so one style per slot
         ' stays checked.
         Select Case sender.GetHashCode

@@ -24,7 +24,7 @@ Partial Public Class UStripChart
     Private Delegate Sub gpDel(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
     Public Delegate Sub SetText(ByVal s As String)
     Public Delegate Sub SetMarkerStyleDelegate(ByVal idx As Long, ByVal mkrStyle As UStripChart.MARKER_STYLE)
-    Friend Delegate Sub ZoomChangeEventHandler(ByVal seconds As Integer)
+    Public Delegate Sub ZoomChangeEventHandler(ByVal seconds As Integer)
 
     Friend Enum SCROLLING_CMDS
         CMD_AUTO_SCROLLING = 0
@@ -96,7 +96,7 @@ Partial Public Class UStripChart
                                 ' Leaving here also skips the final Refresh.
                                 Exit Sub
                             End If
-                        ElseIf (header.Contains("RENNEDOR-12 Strip Chart 1.1")) Then
+                        ElseIf (header.Contains(GRAPH_HEADER_1_1)) Then
                             ' For the second format, the next line must contain the full current
                             ' culture name, for example "en-US".
                             layoutC = fileR.ReadLine()
@@ -390,6 +390,27 @@ Public Class CTrace
 
         End Set
     End Property
+
+    ''' <summary>
+    ''' Adds a live reading: X is the time in seconds on the chart's shared stopwatch (_sw), Y the
+    ''' value.
+    ''' </summary>
+    Public Sub AddPoint(ByVal value As Double)
+        Dim t As Single = CSng(_sw.Elapsed.TotalSeconds)
+        AddPointFromFile(t, CSng(value))
+    End Sub
+
+    ''' <summary>
+    ''' Adds a point as read from a strip chart file (time in seconds, value).
+    ''' </summary>
+    Public Sub AddPointFromFile(ByVal x As Single, ByVal y As Single)
+        If IsNothing(_trace) Then
+            ReDim _trace(0)
+        Else
+            ReDim Preserve _trace(_trace.Length)
+        End If
+        _trace(_trace.GetUpperBound(0)) = New PointF(x, y)
+    End Sub
 
 End Class
 #End Region

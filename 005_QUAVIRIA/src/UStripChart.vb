@@ -238,7 +238,7 @@ Partial Public Class UStripChart
     ''' </summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Public Property MeasurementValue() As Double
+    Public Property MeasurementValue() As Double Implements IStripChart.MeasurementValue
     ''' <summary>
     ''' The auto-implemented MeasurementValue above starts at 0 until a value is set.
     ''' </summary>

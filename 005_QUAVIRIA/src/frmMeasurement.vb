@@ -42,6 +42,7 @@ Public Class frmMeasurement
     Private Event NewData1 As IMeasurementWindow.NewDataEventHandler Implements IMeasurementWindow.NewData
 
     Private _initLocation As Point
+    Private _newDataIdx As Integer = 0
 
 #End Region ' IMeasurementWindow
 
@@ -204,7 +205,7 @@ Public Class frmMeasurement
     ''' Receives a dBm reading from either assigned sensor and computes the selected derived value
     ''' from the latest pair.
     ''' </summary>
-    Friend Sub NewData(ByVal source As IMeasurementSource, ByVal value As Double)
+    Friend Sub NewData(ByVal source As IMeasurementSource, ByVal value As Double) Implements IMeasurementSink.NewData
         Dim blnNoValue As Boolean
         Dim deltaLoss As Double
         Dim incidentWatts As Double
@@ -241,7 +242,7 @@ Public Class frmMeasurement
                 ' only calculat something if
                 If Not (Double.IsInfinity(Me._reflected_dBm) Or Double.IsInfinity(Me._incident_dBm)) Then
                     Select Case Me._measurementType
-                        Case TypesOfMeasurements.ReflCoeff
+                        Case TypesOfMeasurements.REFL_COEFF
                             ' With reflected at or above incident the ratio reaches 1 or more,
                             ' which would divide by zero in VSWR or take the log of a non-positive
                             ' power in mismatch loss, so a placeholder is shown instead.
@@ -268,11 +269,11 @@ Public Class frmMeasurement
                                 str_Value = "---.---" & UnitStrings(Me._measurementType)
                                 blnNoValue = True
                             End If
-                        Case TypesOfMeasurements.ReturnLoss
+                        Case TypesOfMeasurements.RTN_LOSS
                             ' Return loss, gain and loss are plain dB differences with no guard,
                             ' so they can come out zero or negative.
                             Me._mvalue = Me._incident_dBm - Me._reflected_dBm           ' Both are negative numbers!
-                        Case TypesOfMeasurements.MismatchLoss
+                        Case TypesOfMeasurements.MISMATCH_LOSS
                             If Me._incident_dBm > Me._reflected_dBm Then
                                 incidentWatts = 0.001 * (10 ^ (Me._incident_dBm / 10))
                                 reflectedWatts = 0.001 * (10 ^ (Me._reflected_dBm / 10))
@@ -301,7 +302,8 @@ Public Class frmMeasurement
                     ' When no value could be computed, _mvalue is not updated, so listeners
                     ' receive the last computed value.
                     Try
-                        RaiseEvent NewData1(Me, Me._measurementType, Me._incidentSensor.SN, Me.ReflectedSensor.SN, Me._mvalue)
+                        _newDataIdx += 1
+                        RaiseEvent NewData1(Me, Me._measurementType, Me._incidentSensor.SN, Me.ReflectedSensor.SN, Me._mvalue, _newDataIdx)
                     Catch ex As Exception
                         Debug.WriteLine(ex.Message)
                     End Try

@@ -96,7 +96,7 @@ Public Class frmMeter
 
 #End Region
 
-    Friend Sub NewData(ByVal source As IMeasurementSource, ByVal value As Double)
+    Friend Sub NewData(ByVal source As IMeasurementSource, ByVal value As Double) Implements IMeasurementSink.NewData
         If MS.Contains(source.SN) = True Then
             If Double.IsInfinity(value) Then
                 targetValue = -120 ' dBm
@@ -144,7 +144,7 @@ Public Class frmMeter
 
 #Region "Public methods and functions"
 
-    Public Sub RemoveSource(ByVal source As IMeasurementSource) Implements XYGraphLib.IMeasurementSink.RemoveSource
+    Public Sub RemoveSource(ByVal source As IMeasurementSource) Implements IMeasurementSink.RemoveSource
         If MS.Count > 0 Then
             If MS.Contains(source.SN) = True Then
                 If Not IsNothing(source) Then
@@ -157,7 +157,7 @@ Public Class frmMeter
     End Sub
 
 
-    Public Sub AddSource(ByVal source As IMeasurementSource) Implements XYGraphLib.IMeasurementSink.AddSource
+    Public Sub AddSource(ByVal source As IMeasurementSource) Implements IMeasurementSink.AddSource
         If IsNothing(MS) Then
             MS = New Collection
         End If
@@ -172,7 +172,7 @@ Public Class frmMeter
         End If
     End Sub
 
-    Public Function Sources() As Collection Implements XYGraphLib.IMeasurementSink.Sources
+    Public Function Sources() As Collection Implements IMeasurementSink.Sources
         Return MS
     End Function
 

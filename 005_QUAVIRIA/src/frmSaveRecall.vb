@@ -52,7 +52,7 @@ Public Class frmSaveRecall
             If Not IsNothing(_snsr) Then
                 Dim rtnString As ReturnStruct
                 rtnString = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "MEM:CAT:STAT?")
-                Dim allCorpora As String = rtnString.rtnString.Trim(CChar(vbNullChar)).Trim
+                Dim allCorpora As String = rtnString.rtnData.Trim(CChar(vbNullChar)).Trim
                 ' Quotes become spaces so the per-field Trim below strips them from the names.
                 allCorpora = allCorpora.Replace(Chr(34), " ")
 

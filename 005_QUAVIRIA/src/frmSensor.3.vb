@@ -446,28 +446,28 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", "---") & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 0)
                         End Select
                     Case DISPLSAY_RESOLUTION.Digits_1
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", "---.-") & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 1)
                         End Select
                     Case DISPLSAY_RESOLUTION.Digits_2
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", "---.--") & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 2)
                         End Select
                     Case DISPLSAY_RESOLUTION.Digits_3
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", "---.---") & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 3)
                         End Select
                 End Select
@@ -477,28 +477,28 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", rtnVal.ToString("F0")) & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 0)
                         End Select
                     Case DISPLSAY_RESOLUTION.Digits_1
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", rtnVal.ToString("F1")) & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 1)
                         End Select
                     Case DISPLSAY_RESOLUTION.Digits_2
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", rtnVal.ToString("F2")) & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 2)
                         End Select
                     Case DISPLSAY_RESOLUTION.Digits_3
                         Select Case _snsrState.Units
                             Case MEAS_UNITS.dBm
                                 tstStr = String.Format(nfi, "{0,8}", rtnVal.ToString("F3")) & " dBm"
-                            Case MEAS_UNITS.Linear
+                            Case MEAS_UNITS.W
                                 tstStr = ConvertWatts2PrefixedWatts_String(rtnVal, 3)
                         End Select
                 End Select

@@ -678,6 +678,79 @@ Partial Public Class frmSensor
         mnuMode.Text = mnuMode.Tag.ToString & mnu.Text
     End Sub
 
+    ' Joined from frmSensor.4.2.vb (the other copy of this part, out of the build).
+    Private Sub presetTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles presetTimer.Elapsed
+
+        ' System.Timers.Timer raises Elapsed on a worker thread, so the handler re-enters itself
+        ' on the UI thread. If that Invoke fails, for example because the form is gone, the preset
+        ' is skipped.
+        If Me.InvokeRequired Then
+            Dim d As New delStdEvent(AddressOf presetTimer_Elapsed)
+            Try
+                Me.Invoke(d, New Object() {sender, e})
+            Catch ex As Exception
+                Exit Sub
+            End Try
+        Else
+            ' The timer is stopped and released before ExecutePreset runs, so this timer does not
+            ' trigger the preset again.
+            presetTimer.Enabled = False
+            presetTimer.Dispose()
+            presetTimer = Nothing
+            ExecutePreset()
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' This returns True when no logging is active, or when the user agrees and logging is stopped.
+    ''' It returns False when the user declines. If both are checked, overwrite logging is the one
+    ''' stopped.
+    ''' </summary>
+    Private Function RequestLoggingHalt() As Boolean
+        Dim userResponse As Boolean
+
+        If mnuLogOverwriteEnabled.Checked = True Or mnuLogAppendEnabled.Checked = True Then
+            If mnuLogOverwriteEnabled.Checked = True Then
+                userResponse = MessageBox.Show("Halt logging to files?", "Preset Normal", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes
+                If userResponse = True Then
+                    StopOverwriteLogging()
+                    Return True
+                End If
+            Else ' Append Logging must be enabled
+                userResponse = MessageBox.Show("Halt logging to files?", "Preset Normal", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes
+                If userResponse = True Then
+                    StopAppendLogging()
+                    Return True
+                End If
+            End If
+        Else
+            Return True
+        End If
+        Return False
+    End Function
+
+    Private Sub SetUOPActiveOnStartup()
+
+        lblUOPInProgress.Visible = True
+
+        CheckModeMenuAndSetModeMenuText(mnuModeUOP)
+        snsrMode = SENSOR_MODES.UOP
+        SetMode(snsrMode)
+
+        measState.SWMeasState = STATE_ENUM.UOP_ACTIVE
+
+        SetupButtons()
+        SetupMenus()
+
+        _snsrState._UOPInProgress = True
+
+        ' This is set again because SetMode can reset snsrMode to NML on sensors without the 001
+        ' and UOP options.
+        snsrMode = SENSOR_MODES.UOP
+
+    End Sub
+
     Private WithEvents presetTimer As System.Timers.Timer
 
 #End Region

@@ -171,7 +171,7 @@ Partial Public Class frmSensor
         Me.pbTimeOut.StopTMO()
         ' Continuous measurement is stopped and the Measure button disabled, so no reading runs
         ' while defaults are written.
-        Me.continuousMeasurements = frmSensor.CONTINUOUS_MEASUREMENTS.STOPPED
+        Me.continuousMeasurements = CONTINUOUS_MEASUREMENTS.STOPPED
         Me.mnuTSContinuous.Checked = True
         Me.mnuTSSingle.Checked = False
         Me._blnSingleMeasurement = False

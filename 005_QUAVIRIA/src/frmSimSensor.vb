@@ -54,13 +54,13 @@ Public Class frmSimSensor
         If dblVal = Double.NegativeInfinity Then
             units = " W"
             Select Case res
-                Case DISPLSAY_RESOLUTION.XXXX
+                Case DISPLSAY_RESOLUTION.Digits_0
                     ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", "---") + units
-                Case DISPLSAY_RESOLUTION.XXXXXX
+                Case DISPLSAY_RESOLUTION.Digits_1
                     ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", "---.-") + units
-                Case DISPLSAY_RESOLUTION.XXXXXXXX
+                Case DISPLSAY_RESOLUTION.Digits_2
                     ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", "---.--") + units
-                Case DISPLSAY_RESOLUTION.XXXXXXXXXX
+                Case DISPLSAY_RESOLUTION.Digits_3
                     ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", "---.---") + units
             End Select
             Exit Function
@@ -96,13 +96,13 @@ Public Class frmSimSensor
         End Select
 
         Select Case res
-            Case DISPLSAY_RESOLUTION.XXXX
+            Case DISPLSAY_RESOLUTION.Digits_0
                 ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", dblVal.ToString("F0")) + units
-            Case DISPLSAY_RESOLUTION.XXXXXX
+            Case DISPLSAY_RESOLUTION.Digits_1
                 ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", dblVal.ToString("F1")) + units
-            Case DISPLSAY_RESOLUTION.XXXXXXXX
+            Case DISPLSAY_RESOLUTION.Digits_2
                 ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", dblVal.ToString("F2")) + units
-            Case DISPLSAY_RESOLUTION.XXXXXXXXXX
+            Case DISPLSAY_RESOLUTION.Digits_3
                 ConvertWatts2PrefixedWatts_String = String.Format("{0,8}", dblVal.ToString("F3")) + units
         End Select
     End Function
@@ -194,65 +194,65 @@ Public Class frmSimSensor
 
                 If rtnVal = Double.NegativeInfinity Then
                     Select Case _snsrState.DispRes
-                        Case DISPLSAY_RESOLUTION.XXXX
+                        Case DISPLSAY_RESOLUTION.Digits_0
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", "---") + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_0)
                             End Select
-                        Case DISPLSAY_RESOLUTION.XXXXXX
+                        Case DISPLSAY_RESOLUTION.Digits_1
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", "---.-") + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_1)
                             End Select
-                        Case DISPLSAY_RESOLUTION.XXXXXXXX
+                        Case DISPLSAY_RESOLUTION.Digits_2
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", "---.--") + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXXXXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_2)
                             End Select
-                        Case DISPLSAY_RESOLUTION.XXXXXXXXXX
+                        Case DISPLSAY_RESOLUTION.Digits_3
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", "---.---") + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXXXXXXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_3)
                             End Select
                     End Select
                 Else
                     Select Case _snsrState.DispRes
-                        Case DISPLSAY_RESOLUTION.XXXX
+                        Case DISPLSAY_RESOLUTION.Digits_0
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", localValue.ToString("F0")) + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_0)
                             End Select
 
-                        Case DISPLSAY_RESOLUTION.XXXXXX
+                        Case DISPLSAY_RESOLUTION.Digits_1
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", localValue.ToString("F1")) + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_1)
                             End Select
-                        Case DISPLSAY_RESOLUTION.XXXXXXXX
+                        Case DISPLSAY_RESOLUTION.Digits_2
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", localValue.ToString("F2")) + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXXXXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_2)
                             End Select
-                        Case DISPLSAY_RESOLUTION.XXXXXXXXXX
+                        Case DISPLSAY_RESOLUTION.Digits_3
                             Select Case _snsrState.Units
                                 Case MEAS_UNITS.DBM
                                     str = String.Format("{0,8}", localValue.ToString("F3")) + " dBm"
                                 Case MEAS_UNITS.W
-                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.XXXXXXXXXX)
+                                    str = ConvertWatts2PrefixedWatts_String(localValue, DISPLSAY_RESOLUTION.Digits_3)
                             End Select
                     End Select
                 End If
@@ -555,7 +555,7 @@ Public Class frmSimSensor
                     Case MEAS_UNITS.DBM
                         lblMinMaxHold.Text = String.Format("{0,8}", minMaxHoldValue.ToString("F3")) + " dBm"
                     Case MEAS_UNITS.W
-                        lblMinMaxHold.Text = ConvertWatts2PrefixedWatts_String(minMaxHoldValue, DISPLSAY_RESOLUTION.XXXXXXXXXX)
+                        lblMinMaxHold.Text = ConvertWatts2PrefixedWatts_String(minMaxHoldValue, DISPLSAY_RESOLUTION.Digits_3)
                 End Select
             End If
             Me.Refresh()
@@ -627,7 +627,7 @@ Public Class frmSimSensor
 
 #Region "InterfaceMembers"
 
-    Public Event Disconnect() Implements IMeasurementSource.Disconnect
+    Public Event Disconnect As IMeasurementSource.DisconnectEventHandler Implements IMeasurementSource.Disconnect
 
     Public ReadOnly Property Identity() As System.Windows.Forms.TreeNode Implements IMeasurementSource.Identity
         Get
@@ -1061,6 +1061,16 @@ Public Class frmSimSensor
     End Sub
 
     ''' <summary>
+    ''' The area the reading is drawn in: the client area less the strips docked at the top and
+    ''' bottom (as in frmMeasurement).
+    ''' </summary>
+    Private Sub CalculateNewDrawingRectangle()
+        Dim tmp As Size = Me.ClientSize
+
+        Me.drawingRect = New RectangleF(0, Me.t_DockingOffset, tmp.Width, tmp.Height - Me.t_DockingOffset - Me.b_DockingOffset - 2)
+    End Sub
+
+    ''' <summary>
     ''' Stops generation while dialogs or file changes are in progress.
     ''' </summary>
     Friend Sub PauseMeasurements()
@@ -1079,6 +1089,40 @@ Public Class frmSimSensor
     Private Sub cmdErrorMsgs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdErrorMsgs.Click
         MessageBox.Show("Error message queue is empty, no error messages", "Show Error Messages: " + Me.devSN, _
          MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+    ' Joined from frmSimSensor.2.vb (the other version, out of the build): the size menu.
+    Private Sub ToolStripButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOptimizeSize.Click, _
+            cmdLockSize.Click, cmdUnlockSize.Click, cmdOptimizeAndLock.Click
+        cmdLockSize.Checked = False
+        cmdUnlockSize.Checked = False
+        If sender Is cmdOptimizeSize Then
+            Me.FormBorderStyle = FormBorderStyle.Sizable
+            OptimizeSize = True
+            Me.MinimizeBox = True
+            Me.MaximizeBox = True
+            cmdUnlockSize.Checked = True
+            Me.Refresh()
+        ElseIf sender Is cmdLockSize Then
+            Me.FormBorderStyle = FormBorderStyle.Fixed3D
+            Me.MinimizeBox = False
+            Me.MaximizeBox = False
+            cmdLockSize.Checked = True
+        ElseIf sender Is cmdUnlockSize Then
+            Me.FormBorderStyle = FormBorderStyle.Sizable
+            Me.MinimizeBox = True
+            Me.MaximizeBox = True
+            Me.Refresh()
+            cmdUnlockSize.Checked = True
+        ElseIf sender Is cmdOptimizeAndLock Then
+            Me.FormBorderStyle = FormBorderStyle.Sizable
+            Me.MinimizeBox = False
+            Me.MaximizeBox = False
+            OptimizeSize = True
+            Me.Refresh()
+            Me.FormBorderStyle = FormBorderStyle.Fixed3D
+            cmdLockSize.Checked = True
+        End If
     End Sub
 
     Private Sub DefaultToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DefaultToolStripMenuItem.Click

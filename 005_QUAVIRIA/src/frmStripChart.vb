@@ -122,7 +122,7 @@ Public Class frmStripChart
         End If
     End Sub
 
-    Public Sub RemoveSource(ByVal source As IMeasurementSource)
+    Public Sub RemoveSource(ByVal source As IMeasurementSource) Implements IMeasurementSink.RemoveSource
         If Me.MS.Count > 0 Then
             If Me.MS.Contains(source.SN) Then
                 RemoveHandler source.NewData, AddressOf Me.NewData

@@ -42,14 +42,14 @@ Module modMarkerShapes
                 ' Fill is painted before the outline so the 2-pixel black edge is drawn on top
                 ' and stays visible. Any other option value skips both steps and leaves the
                 ' icon blank.
-                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill) Or _
+                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY) Or _
                     (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline)) Then
                     ' A 44-pixel square from 3 spans 3..47, which is the full usable width of
                     ' the 48-pixel bitmap.
                     gr.FillRectangle(brush, New Rectangle(New Point(3, 3), New Size(44, 44)))
                 End If
                 If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline) Or _
-                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Outline)) Then
+                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY)) Then
                     Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
                     gr.DrawRectangle(pen, New Rectangle(New Point(3, 3), New Size(44, 44)))
                     pen.Dispose()
@@ -57,12 +57,12 @@ Module modMarkerShapes
                 brush.Dispose()
             Case XYGraphLib.MARKER_STYLE.Circle
                 Dim brush As New System.Drawing.SolidBrush(mkr.MarkerColor)
-                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill) Or _
+                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY) Or _
                     (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline)) Then
                     gr.FillEllipse(brush, New Rectangle(New Point(3, 3), New Size(44, 44)))
                 End If
                 If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline) Or _
-                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Outline)) Then
+                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY)) Then
                     Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
                     gr.DrawEllipse(pen, New Rectangle(New Point(3, 3), New Size(44, 44)))
                     pen.Dispose()
@@ -79,12 +79,12 @@ Module modMarkerShapes
                 gpDown.AddLine(24, 44, 3, 24)
                 gpDown.AddLine(3, 24, 3, 3)
 
-                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill) Or _
+                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY) Or _
                     (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline)) Then
                     gr.FillPath(brush, gpDown)
                 End If
                 If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline) Or _
-                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Outline)) Then
+                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY)) Then
                     Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
                     gr.DrawPath(pen, gpDown)
                     pen.Dispose()
@@ -101,12 +101,12 @@ Module modMarkerShapes
                 gpUp.AddLine(44, 24, 44, 44)
                 gpUp.AddLine(44, 44, 3, 44)
 
-                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill) Or _
+                If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY) Or _
                     (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline)) Then
                     gr.FillPath(brush, gpUp)
                 End If
                 If ((mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline) Or _
-                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Outline)) Then
+                    (mkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY)) Then
                     Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
                     gr.DrawPath(pen, gpUp)
                     pen.Dispose()
@@ -148,12 +148,12 @@ Module modMarkerShapes
                 gpTriangle.AddLine(44, 8, 24, 44)
                 gpTriangle.AddLine(24, 44, 3, 8)
 
-                If ((dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill) Or _
+                If ((dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY) Or _
                     (dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline)) Then
                     gr.FillPath(brush, gpTriangle)
                 End If
                 If ((dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline) Or _
-                    (dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Outline)) Then
+                    (dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY)) Then
                     Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
                     gr.DrawPath(pen, gpTriangle)
                     pen.Dispose()
@@ -170,12 +170,12 @@ Module modMarkerShapes
                 gpDiamond.AddLine(44, 24, 24, 44)
                 gpDiamond.AddLine(24, 44, 3, 24)
 
-                If ((dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill) Or _
+                If ((dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.FILL_ONLY) Or _
                     (dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline)) Then
                     gr.FillPath(brush, gpDiamond)
                 End If
                 If ((dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Fill_and_outline) Or _
-                    (dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.Outline)) Then
+                    (dMkr.FillAndOutlineMarker = FILL_OUTLINE_OPTIONS.OUTLINE_ONLY)) Then
                     Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
                     gr.DrawPath(pen, gpDiamond)
                     pen.Dispose()
@@ -209,12 +209,12 @@ Module modMarkerShapes
         ' An option value not matched here draws nothing, but the brush, pen and path are
         ' still disposed below.
         Select Case gateSide.FillAndOutlineMarker
-            Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill
+            Case XYGraphLib.FILL_OUTLINE_OPTIONS.FILL_ONLY
                 gr.FillPath(brush, gpGate)
             Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_and_outline
                 gr.FillPath(brush, gpGate)
                 gr.DrawPath(pen, gpGate)
-            Case XYGraphLib.FILL_OUTLINE_OPTIONS.Outline
+            Case XYGraphLib.FILL_OUTLINE_OPTIONS.OUTLINE_ONLY
                 gr.DrawPath(pen, gpGate)
         End Select
         brush.Dispose()
@@ -233,12 +233,12 @@ Module modMarkerShapes
         End With
 
         Select Case trg.FillAndOutlineMarker
-            Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill
+            Case XYGraphLib.FILL_OUTLINE_OPTIONS.FILL_ONLY
                 gr.FillPath(brush, gpTrigger)
             Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_and_outline
                 gr.FillPath(brush, gpTrigger)
                 gr.DrawPath(pen, gpTrigger)
-            Case XYGraphLib.FILL_OUTLINE_OPTIONS.Outline
+            Case XYGraphLib.FILL_OUTLINE_OPTIONS.OUTLINE_ONLY
                 gr.DrawPath(pen, gpTrigger)
         End Select
         pen.Dispose()
@@ -253,12 +253,12 @@ Module modMarkerShapes
         Dim brush As New System.Drawing.SolidBrush(rl.LineColor)
         Dim pen As New System.Drawing.Pen(Brushes.Black, 2)
         Select Case rl.FillAndOutlineMarker
-            Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill
+            Case XYGraphLib.FILL_OUTLINE_OPTIONS.FILL_ONLY
                 gr.FillRectangle(brush, New Rectangle(0, 5, 20, 38))
             Case XYGraphLib.FILL_OUTLINE_OPTIONS.Fill_and_outline
                 gr.FillRectangle(brush, New Rectangle(0, 5, 20, 38))
                 gr.DrawRectangle(pen, New Rectangle(0, 5, 20, 38))
-            Case XYGraphLib.FILL_OUTLINE_OPTIONS.Outline
+            Case XYGraphLib.FILL_OUTLINE_OPTIONS.OUTLINE_ONLY
                 gr.DrawRectangle(pen, New Rectangle(0, 5, 20, 38))
         End Select
         pen.Dispose()

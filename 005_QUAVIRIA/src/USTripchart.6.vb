@@ -351,7 +351,8 @@ Partial Public Class UStripChart
         ' Split given a String passes only its first character, so lines are split on CR and every
         ' following line keeps a leading LF. The Trim calls, and reading only fields 1 and 2, keep
         ' that LF out of the values used.
-        Dim s() As String = strData.Split(vbCrLf)
+        ' Lines end in CR LF on Windows and in LF under Mono; both are split here.
+        Dim s() As String = strData.Replace(vbCrLf, vbLf).Split(vbLf)
         ' The sentinels are placed so that the first point replaces both the minimum and the
         ' maximum.
         Dim minx As Single = 1.0E+8

@@ -315,7 +315,8 @@ Partial Public Class UStripChart
             g.TranslateTransform(-_graphDimensions.Left, -_graphDimensions.Top, MatrixOrder.Prepend)
             ' Converting from Device to World inverts the transform above, turning the stored
             ' mouse pixel back into chart units.
-            g.TransformPoints(CoordinateSpace.World, CoordinateSpace.Device, workPoints)
+            ' Through the inverted Matrix: Mono's GDI+ has no Graphics.TransformPoints.
+            Dim toWorld As Matrix = g.Transform : toWorld.Invert() : toWorld.TransformPoints(workPoints)
             lblMousePos.Text = "Mouse: X = " & workPoints(0).X.ToString("F2") & "  Y = " & workPoints(0).Y.ToString("F2")
         Else
             lblMousePos.Text = Nothing

@@ -116,6 +116,14 @@ Partial Public Class UStripChart
     End Sub
 
     ''' <summary>
+    ''' The update timer made in New stops with the control.
+    ''' </summary>
+    Private Sub UStripChart_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        _GUIUpdateTimer.Enabled = False
+        _GUIUpdateTimer.Dispose()
+    End Sub
+
+    ''' <summary>
     ''' From UStripChart.3.2.vb: the scale depends on the client size, so the graph repaints.
     ''' </summary>
     Private Sub pbGraph_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbGraph.Resize

@@ -5,6 +5,7 @@
  * The Windows entry points HID_SICL calls, written from its callers:
  *   SetupAPI enumeration of the simulated sensors (config.c), HidD_ / HidP_ queries,
  *   CreateFile, FormatMessage and the last-error codes, Register/UnregisterDeviceNotification,
+ *   HideCaret and LockWindowUpdate (005's forms),
  *   and a watcher that posts WM_DEVICECHANGE (DBT_DEVNODES_CHANGED) to the program's top-level
  *   windows when the settings change which sensors are present.
  * CreateFile with read/write access opens a handle through Mono (System.IO.MonoIO.Open, so
@@ -367,6 +368,11 @@ BOOL UnregisterDeviceNotification(void *handle)
     errno = handle ? ERROR_SUCCESS : ERROR_INVALID_HANDLE;
     return handle != NULL;
 }
+
+/* Window-update calls of 005's forms: Mono's WinForms draws its own caret and windows, so there
+ * is nothing to hide or lock; both report success as user32 does. */
+BOOL HideCaret(void *hwnd) { (void)hwnd; return 1; }
+BOOL LockWindowUpdate(void *hwnd) { (void)hwnd; return 1; }
 
 /* ---- WM_DEVICECHANGE to the top-level windows ------------------------------------------------ */
 static void find_swf(MonoAssembly *a, void *user)

@@ -144,7 +144,8 @@ Public Class CMacros
                 Next
                 ' Passing all-null arguments asks the profile API to flush its cached writes to
                 ' disk.
-                RetVal = WritePrivateProfileString(Nothing, Nothing, Nothing, PrependPath(MACRO_FILE_NAME))
+                ' Mono cannot marshal Nothing as VBByRefStr (NullReferenceException); the stand-in writes at once.
+                'RetVal = WritePrivateProfileString(Nothing, Nothing, Nothing, PrependPath(MACRO_FILE_NAME))
 
                 errorCaught = False
 

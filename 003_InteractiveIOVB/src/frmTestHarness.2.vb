@@ -44,7 +44,7 @@ Partial Public Class frmTestHarness
     ''' Both flags are declared on one line but are separate fields, each starting False. Setting
     ''' one never changes the other.
     ''' </summary>
-    Public bln_cboDeviceListDroppedOnce As Boolean = False, bln_cboCommandsDroppedOnce As Boolean = False
+    Public bln_cboDeviceListDroppedOnce As Boolean = False
     ''' <summary>
     ''' This starts False and is Public, so any code holding the form can set or clear it.
     ''' </summary>
@@ -226,7 +226,7 @@ Partial Public Class frmTestHarness
     ''' </summary>
     Public timerLatency() As Integer = {10000, 5000, 2000, 1000, 500, 200, 100, 50, 20}
     ' used as a global variable
-    Public logData As Boolean = False, logDataFile As StreamWriter = Nothing, logDataIndex As Long = 1
+    Public logData As Boolean = False
 
 #Region "INITIAL FORM AND IO LOAD CODE"
     ''' <summary>

@@ -17,6 +17,44 @@ Partial Public Class frmTestHarness
 
 #Region "Controls"
 
+    Private Sub frmTestHarness_Load(sender As System.Object, e As System.EventArgs) Handles Me.Load
+        ifcSICL = New HID_SICL.HID_SICL.HID_SICL
+        ifcSICL.iinit()
+        bkTMOWkr = New BackgroundTimeOutWorker(TMO_ms, pbTimeOut, tmoLbl, bkWrkr)
+        ireadTh = New HID_SICL_threaded_iread(AddressOf ReadDoneCallback, bkTMOWkr)
+        cboCommands.MasterList = cmds
+        ' The checked timeout item sets TMO_ms, lblTMO and the read timeout.
+        For Each item As ToolStripMenuItem In ToolStripLabel2.DropDownItems
+            If item.Checked Then item.PerformClick()
+        Next
+        cmdRefreshList.PerformClick()
+    End Sub
+
+    Private Sub cmdSensorInfo_Click(sender As System.Object, e As System.EventArgs) Handles cmdSensorInfo.Click
+        ' The same swap, send and restore steps as cmdSYST_ERR_QM_Click.
+        If devIdx = 0 Then Exit Sub
+        Dim lastCmd As String = cboCmdAndParameters.Text
+        cboCmdAndParameters.Text = "*IDN?"
+        cmdSendCmd.PerformClick()
+        cboCmdAndParameters.Text = lastCmd
+    End Sub
+
+    Private Sub chkBinaryRead_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkBinaryRead.CheckedChanged
+        ireadTh.binaryRead = chkBinaryRead.Checked
+    End Sub
+
+    Private Sub tmrBlink_Tick(sender As System.Object, e As System.EventArgs) Handles tmrBlink.Tick
+        For Each b As Button In blinkingButton
+            If Not IsNothing(b) Then
+                If b.BackColor = SystemColors.Highlight Then
+                    b.BackColor = SystemColors.Control
+                Else
+                    b.BackColor = SystemColors.Highlight
+                End If
+            End If
+        Next
+    End Sub
+
 #End Region
 
 
@@ -136,9 +174,31 @@ Partial Public Class frmTestHarness
         End Try
     End Sub
 
-    Private Sub cmdGetBuffer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdGetBuffer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGetBuffer.Click
         Me.Read()
     End Sub
+
+    ''' <summary>
+    ''' Starts a threaded read of the selected device; ReadDoneCallback shows the reply.
+    ''' </summary>
+    Private Sub Read()
+        If devIdx = 0 Then Exit Sub
+        ireadTh.devIdx = devIdx
+        ireadTh.devPath = devPath
+        ireadTh.StartRead()
+    End Sub
+
+    ''' <summary>
+    ''' Advances cmdCntr: 41 gives "0000042 ← ".
+    ''' </summary>
+    Private Function NxtCntrStrIn() As String
+        cmdCntr += 1
+        Return CurCntrStrIn()
+    End Function
+
+    Private Function CurCntrStrIn() As String
+        Return cmdCntr.ToString(CNTR_FMT_STR) & IN_ARROW
+    End Function
 #End Region
 
 
@@ -149,7 +209,7 @@ Partial Public Class frmTestHarness
     ''' udRepeatCnt times, and only for macro text, recognised by the "#" that cboMacros wraps
     ''' around a macro name.
     ''' </summary>
-    Private Sub cboCmdAndParameters_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub cboCmdAndParameters_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles cboCmdAndParameters.KeyDown
         If chkAutoSend.Checked = True Then
             If e.KeyCode = Keys.Enter Then
                 doneTyping = True
@@ -204,7 +264,59 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdSYST_ERR_QM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Sends cmd, or the command box's text when cmd is Nothing, to the selected device. "#name#"
+    ''' sends each command of that macro. A query is read back when Auto Query is checked.
+    ''' </summary>
+    Private Sub SendCommand(ByVal cmd As String)
+        If Not doneTyping Or devIdx = 0 Or iwriteInProgress Or ireadInProgress Then Exit Sub
+        doneTyping = False
+        If IsNothing(cmd) Then
+            cmd = cboCmdAndParameters.Text.Trim
+            If cmd.Length > 0 And Not cboCmdAndParameters.Items.Contains(cmd) Then cboCmdAndParameters.Items.Add(cmd)
+        End If
+        If cmd.Length = 0 Then Exit Sub
+
+        If cmd.StartsWith("#") Then
+            Dim m_struct As CMacros.MacroStruct = macroManager.GetMacro(cmd.Trim("#"c))
+            If Not IsNothing(m_struct.cmds) Then
+                For Each macroCmd As String In m_struct.cmds
+                    doneTyping = True
+                    SendCommand(macroCmd)
+                Next
+            End If
+            Exit Sub
+        End If
+
+        Dim bytesSent As Integer
+        iwriteInProgress = True
+        ifcSICL.iwrite_path(devPath, cmd, cmd.Length, 1, bytesSent)
+        iwriteInProgress = False
+        cmdCntr += 1
+        Dim line As String = cmdCntr.ToString(CNTR_FMT_STR) & OUT_ARROW & cmd & ControlChars.CrLf
+        If spoolText Then
+            sbSpool.Append(line)
+        Else
+            txtFormattedBuffer.AppendText(line)
+        End If
+        If logData And Not IsNothing(logStream) Then
+            logStream.Write(line)
+            logStream.Flush()
+        End If
+
+        If chkAutoQuery.Checked And cmd.Contains("?") Then
+            ' The reply is waited for, so a macro's next command follows it.
+            ireadInProgress = True
+            Read()
+            Do While ireadTh.readTh.IsAlive Or bkTMOWkr.IsBusy
+                Application.DoEvents()
+                Threading.Thread.Sleep(5)
+            Loop
+            ireadInProgress = False
+        End If
+    End Sub
+
+    Private Sub cmdSYST_ERR_QM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSYST_ERR_QM.Click
 
         ' devIdx stays 0 until a device is picked, since the device list numbers entries from 1.
         ' The command text is swapped in and sent through the Send button so the normal send path
@@ -223,7 +335,7 @@ Partial Public Class frmTestHarness
 
     ' called when selected index changed. Note that 
     ' when the list is cleared the index changes
-    Private Sub cboDeviceList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboDeviceList_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboDeviceList.SelectedIndexChanged
         If cboDeviceList.Items.Count > 0 Then
             If cboDeviceList.SelectedIndex >= 0 Then
                 ' This relies on the "index, name, address, path" layout built in
@@ -237,7 +349,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdRefreshList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdRefreshList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRefreshList.Click
         Dim addr As Short
         Dim i As Long
         Dim nam As String = Nothing
@@ -275,7 +387,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cboCommands_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cboCommands_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboCommands.Click
         ' The trailing space lets parameters be typed straight after the command, with the caret
         ' placed at the end.
         cboCmdAndParameters.Text = cboCommands.Text + " "
@@ -290,12 +402,12 @@ Partial Public Class frmTestHarness
     ''' <summary>
     ''' This reuses the refresh handler so a plug or unplug rebuilds the device list the same way.
     ''' </summary>
-    Private Sub ifcSICL_DeviceAddedOrRemoved()
+    Private Sub ifcSICL_DeviceAddedOrRemoved() Handles ifcSICL.DeviceAddedOrRemoved
         cmdRefreshList.PerformClick()
     End Sub
 #End Region
 
-    Private Sub cmdIncreaseFontSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdIncreaseFontSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdIncreaseFontSize.Click
         ' The font size stays between 8 and MAX_FONT_SIZE, and both boxes share one Font object.
         If currFontSize < MAX_FONT_SIZE Then
             currFontSize += 1
@@ -307,7 +419,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdDecreaseFontSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdDecreaseFontSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDecreaseFontSize.Click
 
         If currFontSize > 8 Then
             currFontSize -= 1
@@ -319,7 +431,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
         Dim f As New frmAbout
         f.DriverDescription = ifcSICL.ibdescription
         f.DriverVersion = ifcSICL.ibver
@@ -332,7 +444,7 @@ Partial Public Class frmTestHarness
     ''' its Tag must convert to an Integer timeout in ms. A Tag of 0 or less shows the item text
     ''' instead of a number. ireadTh must exist before any item is clicked.
     ''' </summary>
-    Private Sub mnuTMO_1s_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub mnuTMO_1s_Click(sender As System.Object, e As System.EventArgs) Handles mnuTMO_1s.Click, mnuTMO_2s.Click, mnuTMO_5s.Click, mnuTMO_10s.Click, mnuTMO_20s.Click, mnuTMO_50s.Click, mnuTMO_100s.Click, mnuTMO_Disabled.Click
 
         Dim item As System.Windows.Forms.ToolStripMenuItem = DirectCast(sender, System.Windows.Forms.ToolStripMenuItem)
         mnuTMO_1s.Checked = item Is mnuTMO_1s
@@ -352,7 +464,7 @@ Partial Public Class frmTestHarness
         ireadTh.tmo_ms = TMO_ms
     End Sub
 
-    Private Sub cmdRST_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdRST_Click(sender As System.Object, e As System.EventArgs) Handles cmdRST.Click
         ' This uses the same swap, send and restore steps as cmdSYST_ERR_QM_Click.
         If devIdx = 0 Then Exit Sub
         Dim lastCmd As String = cboCmdAndParameters.Text
@@ -361,7 +473,7 @@ Partial Public Class frmTestHarness
         cboCmdAndParameters.Text = lastCmd
     End Sub
 
-    Private Sub cmdDCL_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdDCL_Click(sender As System.Object, e As System.EventArgs) Handles cmdDCL.Click
 
         ' This uses the same swap, send and restore steps as cmdSYST_ERR_QM_Click.
         If devIdx = 0 Then Exit Sub
@@ -371,15 +483,15 @@ Partial Public Class frmTestHarness
         cboCmdAndParameters.Text = lastCmd
     End Sub
 
-    Private Sub cmdClearList_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdClearList_Click(sender As System.Object, e As System.EventArgs) Handles cmdClearList.Click
         cboCmdAndParameters.Items.Clear()
     End Sub
 
-    Private Sub cboCmdAndParameters_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub cboCmdAndParameters_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cboCmdAndParameters.SelectedIndexChanged
         cboCmdAndParameters.Focus()
     End Sub
 
-    Private Sub cmdCopyFormattedBuffer_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdCopyFormattedBuffer_Click(sender As System.Object, e As System.EventArgs) Handles cmdCopy.Click
 
         If txtFormattedBuffer.SelectionLength = 0 Then
             Clipboard.Clear()
@@ -391,11 +503,11 @@ Partial Public Class frmTestHarness
 
     End Sub
 
-    Private Sub cmdClear_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdClear_Click(sender As System.Object, e As System.EventArgs) Handles cmdClear.Click
         txtFormattedBuffer.Clear()
     End Sub
 
-    Private Sub chkContinuous_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkContinuous_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkContinuous.CheckedChanged
         If cboContinuousRate.Enabled Then
             ' Setting the index raises cboContinuousRate_SelectedIndexChanged, which loads the
             ' interval from timerLatency(4). That happens before the timer is enabled below.
@@ -405,7 +517,7 @@ Partial Public Class frmTestHarness
         tmrContinuous.Enabled = chkContinuous.Checked
     End Sub
 
-    Private Sub tmrContinuous_Tick(sender As System.Object, e As System.EventArgs)
+    Private Sub tmrContinuous_Tick(sender As System.Object, e As System.EventArgs) Handles tmrContinuous.Tick
 
         doneTyping = True
         ' The timer stops itself if the check box was cleared between ticks.
@@ -416,7 +528,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cboContinuousRate_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub cboContinuousRate_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cboContinuousRate.SelectedIndexChanged
 
         If tmrContinuous.Enabled Then
             tmrContinuous.Enabled = False
@@ -430,7 +542,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cboCmdAndParameters_TextChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub cboCmdAndParameters_TextChanged(sender As System.Object, e As System.EventArgs) Handles cboCmdAndParameters.TextChanged
         ' doneTyping is cleared only when the box becomes blank, and every send path sets it
         ' again.
         If cboCmdAndParameters.Text.Trim.Length = 0 Then
@@ -438,23 +550,23 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdSendCmd_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdSendCmd_Click(sender As System.Object, e As System.EventArgs) Handles cmdSendCmd.Click
         doneTyping = True
         SendCommand(Nothing)
     End Sub
 
-    Private Sub chkAutoSend_CheckStateChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkAutoSend_CheckStateChanged(sender As System.Object, e As System.EventArgs) Handles chkAutoSend.CheckStateChanged
         ' With AutoSend on, Enter in the command box sends, so the Send and Clear buttons are
         ' taken out of the tab order.
         Me.cmdSendCmd.TabStop = Not chkAutoSend.Checked
         Me.cmdClearList.TabStop = Not chkAutoSend.Checked
     End Sub
 
-    Private Sub chkAutoQuery_CheckStateChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub chkAutoQuery_CheckStateChanged(sender As System.Object, e As System.EventArgs) Handles chkAutoQuery.CheckStateChanged
         Me.cmdGetBuffer.TabStop = Not chkAutoQuery.Checked
     End Sub
 
-    Private Sub ToolStrip1_GotFocus(sender As System.Object, e As System.EventArgs)
+    Private Sub ToolStrip1_GotFocus(sender As System.Object, e As System.EventArgs) Handles ToolStrip1.GotFocus
         cboDeviceList.Select()
     End Sub
 
@@ -471,7 +583,7 @@ Partial Public Class frmTestHarness
         UpdateMacroList()
     End Sub
 
-    Private Sub CreateMacro(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CreateMacro(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddMacro.Click
         Dim name As String
 
         If txtFormattedBuffer.SelectedText.Trim.Length > 0 Then
@@ -523,7 +635,8 @@ Partial Public Class frmTestHarness
 
     End Sub
 
-    Private Sub cboMacros_SelectedIndexChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub cboMacros_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cboMacros.SelectedIndexChanged
+        cmdUpdateMacro.Enabled = Not IsNothing(cboMacros.SelectedItem)
 
         If Not IsNothing(cboMacros.SelectedItem) Then
             ' "#name#" is the form the Ctrl+T repeat recognises.
@@ -532,7 +645,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdDeleteMacro_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdDeleteMacro_Click(sender As System.Object, e As System.EventArgs) Handles cmdDeleteMacro.Click
         If Not IsNothing(cboMacros.SelectedItem) Then
             macroManager.DeleteThisMacro(cboMacros.SelectedItem.ToString)
             Me.UpdateMacroList()
@@ -544,7 +657,24 @@ Partial Public Class frmTestHarness
     End Sub
 
 
-    Private Sub cboMacros_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    ''' <summary>
+    ''' Replaces the selected macro's commands with the sent commands in the selected text, read
+    ''' as CreateMacro reads them.
+    ''' </summary>
+    Private Sub cmdUpdateMacro_Click(sender As System.Object, e As System.EventArgs) Handles cmdUpdateMacro.Click
+        If IsNothing(cboMacros.SelectedItem) Then Exit Sub
+        Dim m_struct As CMacros.MacroStruct
+        m_struct.name = cboMacros.SelectedItem.ToString
+        For Each line As String In txtFormattedBuffer.SelectedText.Split(CChar(vbCr))
+            Dim arr_seg() As String = line.Split({OUT_ARROW}, System.StringSplitOptions.RemoveEmptyEntries)
+            If line.Trim.Contains(OUT_ARROW) And arr_seg.GetUpperBound(0) > 0 Then m_struct.AddCommand(arr_seg(1).Trim)
+        Next
+        If IsNothing(m_struct.cmds) Then Exit Sub
+        macroManager.UpdateMacro(m_struct)
+        UpdateMacroList()
+    End Sub
+
+    Private Sub cboMacros_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles cboMacros.KeyDown
         If e.KeyCode = Keys.Enter Then
             If Not IsNothing(cboMacros.SelectedItem) Then
                 cboCmdAndParameters.Text = "#" & cboMacros.Text & "#"
@@ -553,7 +683,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdLogFile_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdLogFile_Click(sender As System.Object, e As System.EventArgs) Handles cmdLogFile.Click
 
         ' This is Static, so the start instructions are shown only the first time a file is chosen
         ' on this form.
@@ -601,7 +731,7 @@ Partial Public Class frmTestHarness
         End If
     End Sub
 
-    Private Sub cmdStartLog_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdStartLog_Click(sender As System.Object, e As System.EventArgs) Handles cmdStartLog.Click
 
         If Me.logData = True Then
             MessageBox.Show("You're already logging. To cease logging, click the ""End"" button", "Start Logging", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -624,7 +754,7 @@ Partial Public Class frmTestHarness
 
     End Sub
 
-    Private Sub cmdEndLog_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub cmdEndLog_Click(sender As System.Object, e As System.EventArgs) Handles cmdEndLog.Click
         If Not IsNothing(logStream) Then
             logStream.Flush()
             logStream.Close()

@@ -301,7 +301,7 @@ Public Class frmPersonaAssistant
         'Manufacturer
         ifcSICL.iwrite(devIdx, cmds(COMMANDS.GET_DEFAULT_MANUFACTURER_INFO), cmds(COMMANDS.GET_DEFAULT_MANUFACTURER_INFO).Length, 0, bytesSent)
         ifcSICL.iread_path(devPath, response, length, 0, read)   'Read the information back from the sensor
-        txtDefMfg.Text = response.Trim
+        txtDefMfg.Text = response.Trim(Chr(&H0)).Trim
 
 
         'Model
@@ -309,7 +309,7 @@ Public Class frmPersonaAssistant
         ifcSICL.iread_path(devPath, response, length, 0, read)   'Read the information back from the sensor
         ' The reply is split on commas into model, serial and firmware. A reply with fewer than
         ' three fields throws here.
-        str = response.Trim.Split(",")
+        str = response.Trim(Chr(&H0)).Trim.Split(",")
         txtDefModel.Text = str(0)
         txtDefSN.Text = str(1)
         txtDefFW.Text = str(2)
@@ -326,7 +326,7 @@ Public Class frmPersonaAssistant
         ifcSICL.iwrite(devIdx, cmds(COMMANDS.GET_ALL_PERSONA_INFO), cmds(COMMANDS.GET_ALL_PERSONA_INFO).Length, 0, bytesSent)
         ifcSICL.iread_path(devPath, response, length, 0, read)   'Read the information back from the sensor
         ' The *IDN? reply is read as manufacturer, model, serial and firmware, in that order.
-        str = response.Trim.Split(",")
+        str = response.Trim(Chr(&H0)).Trim.Split(",")
         txtPersMfg.Text = str(0)
         txtPersModel.Text = str(1)
         txtPersSN.Text = str(2)

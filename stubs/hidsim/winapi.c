@@ -393,11 +393,16 @@ static MonoMethod *method(MonoClass *k, const char *name, int nparams)
 
 /* Posts the message to every top-level window Mono's Windows Forms knows (its Hwnd table), as
    Windows broadcasts it to all top-level windows, hidden ones too. */
+/* Exported by Mono's runtime but declared in no installed header. A plain mono_thread_attach /
+ * mono_thread_detach here left the collector waiting on this thread for good. */
+void *mono_threads_attach_coop(MonoDomain *domain, void **dummy);
+void mono_threads_detach_coop(void *cookie, void **dummy);
+
 static void post_device_change(void)
 {
     MonoDomain *domain = mono_get_root_domain();
     if (!domain) return;
-    MonoThread *th = mono_thread_attach(domain);
+    void *dummy, *cookie = mono_threads_attach_coop(domain, &dummy);
     MonoImage *img = NULL;
     mono_assembly_foreach((MonoFunc)find_swf, &img);
     MonoClass *hwnd = img ? mono_class_from_name(img, "System.Windows.Forms", "Hwnd") : NULL;
@@ -435,7 +440,7 @@ static void post_device_change(void)
             mono_runtime_invoke(post, NULL, pargs, &e2);
         }
     }
-    mono_thread_detach(th);
+    mono_threads_detach_coop(cookie, &dummy);
 }
 
 /* Every half second: when the settings change which sensors are present, or a sensor rebooted,

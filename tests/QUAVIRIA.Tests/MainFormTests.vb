@@ -1,0 +1,163 @@
+Imports System.IO
+Imports QUAVIRIA
+Imports Xunit
+
+' frmMain as the program makes it (the My.Forms default instance, shown), against the stand-in
+' sensors, whose settings file (HIDSIM_FILE) each test writes. The selection dialog is modal, so a
+' timer answers it while the code under test waits in ShowDialog.
+Public Class MainFormTests
+    Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "QUAVIRIA.MainForm.hidsim")
+
+    Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Shared Sub Sensors(serials As String)
+        File.WriteAllText(Settings, "HIDSIM_COUNT=" & If(serials = "", 0, serials.Split(","c).Length) & vbLf & "HIDSIM_SERIALS=" & serials & vbLf)
+        Pump(800) ' the stand-in looks for changes every half second
+    End Sub
+
+    ' Runs act; the first sensor selection dialog that shows is handed to answer, which must close it.
+    Shared Sub Answering(answer As Action(Of dlgSensorSelection), act As Action)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(f) f.Visible)
+                                   If d Is Nothing Then Return
+                                   t.Stop()
+                                   answer(d)
+                               End Sub
+            t.Start()
+            act()
+        End Using
+    End Sub
+
+    ' Starts frmMain with these sensors present; at start it offers them and answer picks.
+    Shared Function Start(serials As String, answer As Action(Of dlgSensorSelection)) As frmMain
+        Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
+        Sensors(serials)
+        Dim m As frmMain = Global.QUAVIRIA.My.MyProject.Forms.frmMain
+        Answering(answer, Sub() m.Show())
+        Application.DoEvents()
+        Return m
+    End Function
+
+    Shared Sub Pick(d As dlgSensorSelection, ParamArray sns() As String)
+        For Each item As ListViewItem In d.lv.Items
+            If sns.Contains(item.SubItems(1).Text) Then
+                If d.lv.CheckBoxes Then item.Checked = True Else item.Selected = True
+            End If
+        Next
+        d.OK_Button.PerformClick()
+    End Sub
+
+    Shared Function Cancel(d As dlgSensorSelection) As Integer
+        Cancel = d.lv.Items.Count
+        d.Cancel_Button.PerformClick()
+    End Function
+
+    Shared Function OpenSim(m As frmMain) As frmSimSensor
+        m.tsbSimSensor.PerformClick()
+        Return m.MdiChildren.OfType(Of frmSimSensor).Last
+    End Function
+
+    Shared Function Serials(tv As TreeView) As String
+        Return String.Join(",", tv.Nodes.Cast(Of TreeNode).Select(Function(n) n.Nodes(NODES.SNSR_SERIAL_NUMBER_NODE).Text))
+    End Function
+
+    <Fact>
+    Sub StartOffersTheSensorsFoundAndOpensAWindowForEachChosen()
+        Dim offered As String = Nothing
+        Using m = Start("QM0001,QM0002", Sub(d)
+                                              offered = String.Join(",", d.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(0).Text & " " & i.SubItems(1).Text))
+                                              d.cmdSelectAll.PerformClick()
+                                              d.OK_Button.PerformClick()
+                                          End Sub)
+            Assert.Equal("1 QM0001,2 QM0002", offered)
+            Dim node = m.tvDevices.Nodes(1)
+            Assert.Equal({"2", "QM0002"}, {node.Nodes(NODES.SNSR_IDX_NODE).Text, node.Nodes(NODES.SNSR_SERIAL_NUMBER_NODE).Text})
+            Assert.Contains("qm0002", node.Nodes(NODES.SNSR_PATH_NODE).Text)
+            Assert.Equal({"QM0001", "QM0002"}, m.MdiChildren.OfType(Of frmSensor).Select(Function(f) f.SN))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ASimulatedSensorOpensWithNoDeviceInTheTreeAndMeasuresItsPower()
+        Using m = Start("", Nothing)
+            Dim sim = OpenSim(m)
+            Assert.Equal("999", sim.SN.Substring(0, 3))
+            Assert.Equal(sim.SN, Serials(m.tvDevices))
+            Dim readings As New List(Of Double)
+            AddHandler DirectCast(sim, IMeasurementSource).NewData, Sub(s, v) readings.Add(v)
+            DirectCast(m.PropertyPageObject, CSimSensorState).SimulatedPower = -30
+            Pump(3000, Function() readings.Count >= 3)
+            Assert.InRange(readings.Last, -30.6, -29.4) ' 1 dB peak to peak
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ThePropertyGridFollowsTheActiveWindow()
+        Using m = Start("", Nothing)
+            Dim sim1 = OpenSim(m), sim2 = OpenSim(m)
+            For Each sim In {sim1, sim2, sim1}
+                sim.Activate()
+                Application.DoEvents()
+                Assert.Same(sim._snsrState, m.pg.SelectedObject)
+                Assert.Equal("SimSensor SN: " & sim.SN, m.lblPropertyPageObjectName.Text)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ClosingTheLastSensorWindowRefreshesTheDeviceListAndOffersItAgain()
+        Using m = Start("QM0101,QM0102", Sub(d) Pick(d, "QM0102"))
+            Dim offered As Integer
+            m.tvDevices.Nodes.Clear()
+            Answering(Sub(d) offered = Cancel(d), Sub() m.MdiChildren.OfType(Of frmSensor).Single.Close())
+            Assert.Equal(2, offered)
+            Assert.Equal("QM0101,QM0102", Serials(m.tvDevices))
+        End Using
+    End Sub
+
+    <Fact>
+    Sub ASensorUnpluggedLeavesTheTreeAndSimulatedSensorsStay()
+        Using m = Start("QM0201,QM0202", AddressOf Cancel)
+            Dim sim = OpenSim(m)
+            Assert.Equal("QM0201,QM0202," & sim.SN, Serials(m.tvDevices))
+            Sensors("QM0201")
+            Assert.Equal("QM0201," & sim.SN, Serials(m.tvDevices))
+        End Using
+    End Sub
+
+    ' Derived measurements and loggers pick among the open sensor windows; Cancel leaves none.
+    <Fact>
+    Sub MeasurementAndLoggerSensorsArePickedAmongTheOpenWindows()
+        Using m = Start("", Nothing)
+            Dim sim1 = OpenSim(m), sim2 = OpenSim(m)
+            Dim meas As New frmMeasurement
+            Dim rows As Integer, multi As Boolean = True
+            Answering(Sub(d)
+                          rows = d.lv.Items.Count : multi = d.lv.MultiSelect
+                          Pick(d, sim2.SN)
+                      End Sub, Sub() m.SelectMeasurementIncidentSensor(meas))
+            Assert.Equal(2, rows)
+            Assert.False(multi)
+            Assert.Same(sim2, meas.IncidentSensor)
+            Answering(AddressOf Cancel, Sub() m.SelectMeasurementReflectedSensor(meas))
+            Assert.Null(meas.ReflectedSensor)
+
+            Dim logger As New frmLogger With {.MdiParent = m}
+            logger.Show()
+            Dim preselected As String = Nothing
+            Answering(Sub(d)
+                          preselected = d.lv.SelectedItems(0).SubItems(1).Text
+                          Pick(d, sim2.SN)
+                      End Sub, Sub() m.ReDoSensors(logger, sim1.SN & vbTab))
+            Assert.Equal(sim1.SN, preselected)
+            Assert.Equal({sim1.SN, sim2.SN}, logger.Sources.Cast(Of IMeasurementSource).Select(Function(s) s.SN))
+        End Using
+    End Sub
+End Class

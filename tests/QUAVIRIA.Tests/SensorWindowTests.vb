@@ -1,0 +1,347 @@
+Imports System.IO
+Imports System.Reflection
+Imports QUAVIRIA
+Imports Xunit
+
+' Each test opens a sensor window as frmMain does (MdiParent, SensorIdentity = the device node
+' built from HID_SICL's list, Show) on the stand-in sensor SW0001, whose power the settings file
+' (HIDSIM_FILE) sets, and drives it through its menus and buttons.
+Public Class SensorWindowTests
+    Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "SensorWindow.Tests.hidsim")
+
+    Shared Function Open(Optional power As String = "-20") As frmSensor
+        File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=SW0001" & vbLf & "HIDSIM_POWER=" & power & vbLf & "HIDSIM_NOISE=0" & vbLf)
+        Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
+        Pump(800) ' the stand-in looks for changes every half second
+        Dim m As frmMain = Global.QUAVIRIA.My.MyProject.Forms.frmMain
+        ' At start frmMain offers the sensors in a modal dialog: a timer checks SW0001 and clicks OK.
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(x) x.Visible)
+                                   If d Is Nothing Then Return
+                                   t.Stop()
+                                   For Each item As ListViewItem In d.lv.Items
+                                       item.Checked = item.SubItems(1).Text = "SW0001"
+                                   Next
+                                   d.OK_Button.PerformClick()
+                               End Sub
+            t.Start()
+            m.Show()
+        End Using
+        Pump(3000, Function() m.MdiChildren.OfType(Of frmSensor).Any)
+        Dim f = m.MdiChildren.OfType(Of frmSensor).First
+        Readings(f, 1, Sub() Return, 3000) ' measuring
+        Return f
+    End Function
+
+    ' Closes the window; the last one closed makes frmMain offer the sensors again, which is cancelled.
+    Shared Sub Close(f As frmSensor)
+        Dim m = f.MdiParent
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(x) x.Visible)
+                                   If d IsNot Nothing Then t.Stop() : d.Cancel_Button.PerformClick()
+                               End Sub
+            t.Start()
+            f.Close()
+        End Using
+        m.Dispose()
+    End Sub
+
+    Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Shared Function Buttons(c As Control) As IEnumerable(Of Button)
+        Return c.Controls.OfType(Of Button).Concat(c.Controls.Cast(Of Control).SelectMany(Function(x) Buttons(x)))
+    End Function
+
+    Shared Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Shared Sub Key(f As frmSensor, k As Keys)
+        GetType(frmSensor).GetMethod("frmSensor_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(k)})
+    End Sub
+
+    ' Readings the window hands its sinks (dBm).
+    Shared Function Readings(f As frmSensor, n As Integer, act As Action, Optional ms As Integer = 5000) As List(Of Double)
+        Dim got As New List(Of Double)
+        Dim h As IMeasurementSource.NewDataEventHandler = Sub(s, v) got.Add(v)
+        AddHandler f.NewData, h
+        act()
+        Pump(ms, Function() got.Count >= n)
+        RemoveHandler f.NewData, h
+        Return got
+    End Function
+
+    <Fact>
+    Sub MeasuresContinuouslyAndSingly()
+        Dim f = Open("-12.5")
+        Try
+            Dim cont = Readings(f, 3, Sub() Return)
+            Assert.True(cont.Count >= 3)
+            Assert.All(cont, Sub(v) Assert.Equal(-12.5, v, 3))
+
+            f.mnuTSSingle.PerformClick()
+            Pump(300)
+            Assert.True(f.cmdMeasure.Enabled)
+            Assert.Empty(Readings(f, 1, Sub() Return, 600))
+            Assert.Single(Readings(f, 2, Sub() Click(f.cmdMeasure), 800))
+            Assert.Single(Readings(f, 2, Sub() Key(f, Keys.Enter), 800))
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    Shared Function Logged(f As frmSensor) As String
+        Dim log = Application.OpenForms.OfType(Of frmCommandLog).Single
+        Return String.Join(vbLf, log.lv.Items.Cast(Of ListViewItem).Select(Function(it) it.SubItems(3).Text))
+    End Function
+
+    ' Answers the first modal form of type T that shows with act.
+    Shared Sub Answering(Of T As Form)(answer As Action(Of T), act As Action, Optional typeName As String = "")
+        Using tm As New Timer With {.Interval = 100}
+            AddHandler tm.Tick, Sub()
+                                    Dim d = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible And (x.GetType.FullName.Contains(typeName) Or x.Text = typeName))
+                                    If d Is Nothing Then Return
+                                    tm.Stop()
+                                    answer(d)
+                                End Sub
+            tm.Start()
+            act()
+        End Using
+    End Sub
+
+    <Fact>
+    Sub UpdateModeTriggerLatencyRefreshAndTheCommandLog()
+        Dim f = Open()
+        Try
+            Key(f, Keys.L Or Keys.Control Or Keys.Alt)
+            Pump(300)
+            f.mnuTSUpdateCompleteMeasurement.PerformClick()
+            Readings(f, 2, Sub() Return)
+            Dim since = Logged(f).Substring(Logged(f).LastIndexOf("INIT:CONT 0"))
+            Assert.Contains("READ?", since)
+            Assert.DoesNotContain("FETC?", since)
+            f.mnuTSUpdateIntermediateResults.PerformClick()
+            Readings(f, 2, Sub() Return)
+            Assert.Contains("FETC?", Logged(f))
+
+            f.mnuTriggerSourceExternal.PerformClick()
+            Pump(300)
+            Assert.Contains("TRIG:SOUR EXT", Logged(f))
+            Assert.Equal(TRIGGER_SOURCE.EXTERNAL, f._snsrState.TriggerSource) ' read back from the sensor
+            f.mnuTriggerSourceImmediate.PerformClick()
+
+            f.mnuTS_500ms.PerformClick()
+            Readings(f, 2, Sub() Pump(1200))
+            Assert.Equal(500.0, f.measLatencyTimer.Interval)
+
+            Click(f.cmdRefreshAvgs)
+            Readings(f, 1, Sub() Return)
+            Assert.Contains("FREQ 1000000000", Logged(f).Substring(Logged(f).LastIndexOf("FETC?") - 200))
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub UnitsResolutionMinMaxHoldAndRelative()
+        Dim f = Open("-20")
+        Try
+            f._snsrState.Units = MEAS_UNITS.W
+            f._snsrState.DispRes = DISPLSAY_RESOLUTION.Digits_1
+            Assert.All(Readings(f, 2, Sub() Return), Sub(v) Assert.Equal(-20.0, v, 3)) ' sinks get dBm
+            f.MinMaxOnToolStripMenuItem.PerformClick()
+            Readings(f, 2, Sub() Return)
+            Assert.Equal("Max 10.0 uW", f.lblMinMaxHold.Text)
+            File.WriteAllText(Settings, File.ReadAllText(Settings).Replace("HIDSIM_POWER=-20", "HIDSIM_POWER=-26"))
+            Readings(f, 2, Sub() Pump(800))
+            Assert.Equal("Max 10.0 uW", f.lblMinMaxHold.Text)
+            f.MinHoldToolStripMenuItem.PerformClick()
+            Readings(f, 1, Sub() Return)
+            Assert.Equal("Min 2.5 uW", f.lblMinMaxHold.Text)
+
+            f._snsrState.Units = MEAS_UNITS.dBm
+            Readings(f, 1, Sub() Return)
+            f.RelativeEnabledToolStripMenuItem.PerformClick()
+            File.WriteAllText(Settings, File.ReadAllText(Settings).Replace("HIDSIM_POWER=-26", "HIDSIM_POWER=-23"))
+            Readings(f, 2, Sub() Pump(800))
+            Assert.Equal("3.0 dB", f.lblMinMaxHold.Text.Trim)
+            Click(f.cmdResetMinMax)
+            Readings(f, 1, Sub() Return)
+            Assert.Equal("0.0 dB", f.lblMinMaxHold.Text.Trim)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub AbortAndErrorMessages()
+        Dim f = Open()
+        Try
+            Click(f.cmdAbort)
+            Pump(300)
+            Assert.True(f.mnuTSSingle.Checked)
+            Assert.True(f.cmdMeasure.Enabled)
+            Assert.Empty(Readings(f, 1, Sub() Return, 600))
+
+            f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "NOT:A:COMMAND")
+            f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "FREQ")
+            Dim shown() As String = Nothing
+            Answering(Of dlgErrorMsgs)(Sub(d)
+                                           shown = d.Messages
+                                           d.Close()
+                                       End Sub, Sub() Click(f.cmdErrorMsgs))
+            Assert.Equal({"-113,""Undefined header""", "-109,""Missing parameter"""}, shown)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub LogFileOverwriteAppendAndComment()
+        Dim f = Open("-15")
+        Try
+            ' Set Log File...: the file dialog and then the how-to-begin message are answered.
+            f.dlgSendDataToFile.InitialDirectory = Path.GetTempPath()
+            Using tm As New Timer With {.Interval = 200}
+                AddHandler tm.Tick, Sub()
+                                        For Each d In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible And x.GetType.Assembly Is GetType(Form).Assembly).ToList
+                                            Dim b = Buttons(d).FirstOrDefault(Function(x) x.Text.Replace("&", "") = "Save" Or x.Text = "OK")
+                                            If b IsNot Nothing Then b.PerformClick() : Exit For
+                                        Next
+                                    End Sub
+                tm.Start()
+                f.mnuSendDataToFile.PerformClick()
+            End Using
+            Dim file As String = CStr(GetType(frmSensor).GetField("logDataFile", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+            Assert.StartsWith(Path.Combine(Path.GetTempPath(), "LBDataLog_"), file)
+            Assert.True(f.mnuLogOverwriteEnabled.Enabled And f.mnuLogAppendEnabled.Enabled)
+            f.mnuLogOverwriteEnabled.PerformClick()
+            Readings(f, 2, Sub() Return)
+            f.mnuLogOverwriteEnabled.PerformClick()
+            f.mnuLogAppendEnabled.PerformClick()
+            Answering(Of Form)(Sub(d)
+                                   d.Controls.OfType(Of TextBox).Single.Text = "after append"
+                                   d.AcceptButton.PerformClick()
+                               End Sub, Sub() f.mnuLogInsertCommand.PerformClick(), "Log Comment")
+            Readings(f, 1, Sub() Return)
+            f.mnuLogAppendEnabled.PerformClick()
+            Dim lines = IO.File.ReadAllLines(file)
+            Assert.Equal("PMA-12 Log" & vbTab & "1.1", lines(0))
+            Dim rows = lines.Where(Function(l) l.Split(vbTab).Length = 5).ToList
+            Assert.Equal(Enumerable.Range(1, rows.Count).Select(Function(i) i.ToString("0000000")), rows.Select(Function(r) r.Split(vbTab)(0)))
+            Assert.All(rows, Sub(r) Assert.Equal("SW0001", r.Split(vbTab)(1)))
+            Assert.All(rows, Sub(r) Assert.Equal(-15.0, CDbl(r.Split(vbTab)(4)), 3))
+            Assert.Contains("after append", lines)
+            IO.File.Delete(file)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub PresetAndUserPresetOnStartup()
+        Dim f = Open()
+        f.ClearUserPresetToolStripMenuItem.PerformClick() ' none kept from before
+        f._snsrState.Averages = 50
+        f.mnuTS_500ms.PerformClick()
+        f.SetAsUserPresetToolStripMenuItem.PerformClick()
+        Assert.True(f.UserPresetOnStartupToolStripMenuItem.Enabled)
+        f.UserPresetOnStartupToolStripMenuItem.PerformClick()
+        Assert.True(QUAVIRIA.My.MySettings.Default.USER_DEFINED_STATE_STARTUP)
+        Close(f)
+
+        f = Open() ' the preset is applied on the third measurement
+        Try
+            Pump(3000, Function() f._snsrState.Averages = 50)
+            Assert.Equal(50, f._snsrState.Averages)
+            Assert.True(f.mnuTS_500ms.Checked)
+
+            f.mnuModePresetNormal.PerformClick()
+            Assert.Equal(10, f._snsrState.Averages)
+            Assert.Equal(1000000000.0, f._snsrState.Frequency)
+            Assert.Equal(MEAS_UNITS.dBm, f._snsrState.Units)
+            Assert.True(f.mnuTS_100ms.Checked And f.mnuTSContinuous.Checked And f.mnuTSUpdateIntermediateResults.Checked)
+
+            f.mnuModeUserDefinedPreset.PerformClick()
+            Assert.Equal(50, f._snsrState.Averages)
+            Assert.True(f.mnuTS_500ms.Checked)
+            Assert.NotEmpty(Readings(f, 1, Sub() Return))
+
+            f.ClearUserPresetToolStripMenuItem.PerformClick()
+            Assert.Equal("", QUAVIRIA.My.MySettings.Default.USER_DEFINED_STATE)
+            Assert.False(QUAVIRIA.My.MySettings.Default.USER_DEFINED_STATE_STARTUP)
+            Assert.False(f.mnuModeUserDefinedPreset.Enabled)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Sub RecorderOutTraceSizeAndClose()
+        Dim f = Open()
+        Try
+            f.mnuModeRecorderOut.PerformClick()
+            Pump(300)
+            Assert.True(f.mnuStartRO.Available)
+            f.mnuStartRO.PerformClick()
+            Assert.True(f._snsrState.RecorderOutState)
+            Assert.True(f.mnuHaltRO.Available)
+            f.mnuHaltRO.PerformClick()
+            Assert.False(f._snsrState.RecorderOutState)
+            f.mnuModeNormal.PerformClick()
+            Pump(1500)
+            Assert.NotEmpty(Readings(f, 1, Sub() Return))
+
+            f.cmdOptimizeAndLock.PerformClick()
+            Assert.Equal(FormBorderStyle.Fixed3D, f.FormBorderStyle)
+            Assert.True(f.cmdLockSize.Checked)
+            f.cmdUnlockSize.PerformClick()
+            Assert.Equal(FormBorderStyle.Sizable, f.FormBorderStyle)
+
+            f.mnuModeTrace.PerformClick()
+            Dim tr = f.MdiParent.MdiChildren.OfType(Of frmTrace).Single
+            Assert.True(f.mnuModeTrace.Checked)
+
+            Dim m = f.MdiParent
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(x) x.Visible)
+                                       If d IsNot Nothing Then t.Stop() : d.Cancel_Button.PerformClick()
+                                   End Sub
+                t.Start()
+                f.ExitToolStripMenuItem.PerformClick()
+            End Using
+            Assert.True(f.IsDisposed)
+            m.Dispose()
+        Finally
+            If Not f.IsDisposed Then Close(f)
+        End Try
+    End Sub
+
+    ' The rules the display and the sinks rest on.
+    <Fact>
+    Sub ReplyParsingUnitsAndDashes()
+        Dim r As New ReturnStruct With {.rtnType = RETURN_TYPES.STRING_RETURN, .rtnData = "-12.3456" & Chr(0)}
+        Assert.Equal(-12.3456, frmSensor.ReadingFromReply(r))
+        r.rtnData = "-INF"
+        Assert.Equal(Double.NegativeInfinity, frmSensor.ReadingFromReply(r))
+        Dim blk = New Byte() {35, 49, 52}.Concat(BitConverter.GetBytes(-7.5F)).ToArray
+        Assert.Equal(-7.5, frmSensor.ReadingFromReply(New ReturnStruct With {.rtnType = RETURN_TYPES.BINARY_RETURN, .binaryData = blk}))
+        Assert.Equal(3.0103, frmSensor.ReadingInDBm(0.002, MEAS_UNITS.W), 4)
+        Assert.Equal(-20.0, frmSensor.ReadingInDBm(-20.0, MEAS_UNITS.dBm))
+        Dim w = GetType(frmSensor).GetMethod("ConvertWatts2PrefixedWatts_String", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Using f As New frmSensor
+            Assert.Equal(" ---.--- W", w.Invoke(f, {Double.NegativeInfinity, 3}))
+            Assert.Equal("   2.500 mW", w.Invoke(f, {0.0025, 3}))
+        End Using
+    End Sub
+
+End Class

@@ -855,6 +855,7 @@ Public Class CSensorState
     ComponentModel.Bindable(False), _
     ComponentModel.ReadOnly(False), _
     ComponentModel.DesignOnly(False), _
+    ComponentModel.Editor(GetType(QUAVIRIA.GainCorrection2PropertyEditor), GetType(UITypeEditor)), _
     ModesAttr(41)> _
     Public Overridable Property Gain2Correction() As Double
         Get

@@ -71,7 +71,8 @@ Public Class CSensorState_RO : Inherits CSensorState
     Public Overrides Property UOPInProgress() As Boolean
         Get
             ' Without the UOP option this always reports False and does not read the base state.
-            If _opt_UOP Then Return _baseSensorState.UOPInProgress Else Return False
+            ' The options are read into the base state (ReadSensorState), so its flag is the one asked.
+            If _baseSensorState._opt_UOP Then Return _baseSensorState.UOPInProgress Else Return False
         End Get
         Set(value As Boolean)
             ' Stored on this object, which the getter does not read. Without the option it is

@@ -43,6 +43,15 @@ Public Class C_iWrite_iRead
 
     Public Event ReadReturn(ByVal rtnVal As ReturnStruct)
 
+    ''' <summary>
+    ''' Stands in for Thread.VolatileRead in this class: for an enum or a structure VB calls
+    ''' VolatileRead(ByRef Object), which Mono's JIT cannot compile (it aborts the program).
+    ''' </summary>
+    Private Shared Function VolatileRead(Of T)(ByRef v As T) As T
+        Threading.Thread.MemoryBarrier()
+        Return v
+    End Function
+
     Dim _devPath As String = Nothing
     Dim WithEvents _callBackForm As frmSensor
 

@@ -144,7 +144,7 @@ Public Class CustomProgressBar
                 SyncLock _slRunning
                     ' Checked under the lock so a tick arriving after StopTMO neither updates the
                     ' bar nor re-arms the timer.
-                    If Threading.Thread.VolatileRead(_running) = True Then
+                    If Threading.Volatile.Read(_running) = True Then
                         Threading.Thread.VolatileWrite(Me.Value, x)
                         RaiseEvent Update(Me, New CustomProgressBarEventArgs((100 * (Me.Value / MyBase.Maximum)), False))
                         ' The child bar receives a percentage (0 to 100), not the 0 to 1000 raw

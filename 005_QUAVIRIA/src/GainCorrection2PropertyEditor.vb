@@ -14,7 +14,7 @@ Public Class GainCorrection2PropertyEditor
     End Function
 
     ''' <summary>
-    ''' The dialog result is not checked, so Cancel still returns whatever selector.Value holds.
+    ''' OK returns the dialog's value; Cancel returns the value unchanged.
     ''' </summary>
     Public Overloads Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
         Dim service As IWindowsFormsEditorService = DirectCast(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
@@ -24,7 +24,7 @@ Public Class GainCorrection2PropertyEditor
             selector.Value = CDbl(value)
         End If
         If Not IsNothing(service) Then
-            service.ShowDialog(selector)
+            If service.ShowDialog(selector) <> DialogResult.OK Then Return value
         End If
         Return selector.Value
     End Function

@@ -49,6 +49,14 @@ Public Class SensorClockPropertyEditor
         If Not IsNothing(edSvc) Then
             edSvc.ShowDialog(dlg)
         End If
+        ' OK sets the sensor clock to the PC's: DateTimeString is "MM,dd,yyyy|HH,mm,ss", the sensor
+        ' takes SYST:DATE yyyy,MM,dd and SYST:TIME HH,mm,ss.
+        If dlg.DialogResult = Windows.Forms.DialogResult.OK Then
+            Dim dateTime() As String = dlg.DateTimeString.Split("|"c)
+            Dim mdy() As String = dateTime(0).Split(","c)
+            ssen._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SYST:DATE " & mdy(2) & "," & mdy(0) & "," & mdy(1))
+            ssen._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SYST:TIME " & dateTime(1))
+        End If
         ssen.ResumeMeasurements()
         ' The result is read from the dialog because the service's return value is not kept.
         If dlg.DialogResult = Windows.Forms.DialogResult.OK Then

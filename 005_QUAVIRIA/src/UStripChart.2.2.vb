@@ -113,8 +113,8 @@ Partial Public Class UStripChart
                     T._markerStyle = _markerStyle1
                     T._markerVisible = _markerVisible1
                     T._traceColor = _traceColor1
-                    T._markerStyle = _traceLineStyle1
-                    T._markerVisible = _traceVisible1
+                    T._traceStyle = _traceLineStyle1
+                    T._traceVisible = _traceVisible1
                 Else
                     ' Grows the array by one. Count - 1 is then the new index, and it picks the
                     ' slot 1 to 4 settings. A fifth or later trace matches no case and keeps the
@@ -128,25 +128,25 @@ Partial Public Class UStripChart
                             T._markerStyle = _markerStyle1
                             T._markerVisible = _markerVisible1
                             T._traceColor = _traceColor1
-                            T._markerVisible = _traceVisible1
+                            T._traceVisible = _traceVisible1
                         Case 1
                             T._markerColor = _markerColor2
                             T._markerStyle = _markerStyle2
                             T._markerVisible = _markerVisible2
                             T._traceColor = _traceColor2
-                            T._markerVisible = _traceVisible2
+                            T._traceVisible = _traceVisible2
                         Case 2
                             T._markerColor = _markerColor3
                             T._markerStyle = _markerStyle3
                             T._markerVisible = _markerVisible3
                             T._traceColor = _traceColor3
-                            T._markerVisible = _traceVisible3
+                            T._traceVisible = _traceVisible3
                         Case 3
                             T._markerColor = _markerColor4
                             T._markerStyle = _markerStyle4
                             T._markerVisible = _markerVisible4
                             T._traceColor = _traceColor4
-                            T._markerVisible = _traceVisible4
+                            T._traceVisible = _traceVisible4
                     End Select
                 End If
                 T._source = source

@@ -664,7 +664,7 @@ Partial Public Class UStripChart
 #End Region
 
 
-    Private Sub UStripChart_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs)
+    Private Sub UStripChart_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
         ' label both axis using e.Graphicsobject
 

@@ -20,6 +20,7 @@ Partial Class frmMain
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.tsMain = New System.Windows.Forms.ToolStrip()
+        Me.tsbSimSensor = New System.Windows.Forms.ToolStripButton()
         Me.pnlSide = New System.Windows.Forms.Panel()
         Me.pg = New System.Windows.Forms.PropertyGrid()
         Me.lblPropertyPageObjectName = New System.Windows.Forms.Label()
@@ -27,13 +28,22 @@ Partial Class frmMain
         Me.tvDevices = New System.Windows.Forms.TreeView()
         Me.pnlSide.SuspendLayout()
         Me.SuspendLayout()
+        Me.tsMain.SuspendLayout()
         '
         'tsMain
         '
+        Me.tsMain.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbSimSensor})
         Me.tsMain.Location = New System.Drawing.Point(0, 0)
         Me.tsMain.Name = "tsMain"
         Me.tsMain.Size = New System.Drawing.Size(1024, 25)
         Me.tsMain.TabIndex = 0
+        '
+        'tsbSimSensor
+        '
+        Me.tsbSimSensor.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.tsbSimSensor.Name = "tsbSimSensor"
+        Me.tsbSimSensor.Size = New System.Drawing.Size(106, 22)
+        Me.tsbSimSensor.Text = "Simulated Sensor"
         '
         'pnlSide
         '
@@ -83,20 +93,21 @@ Partial Class frmMain
         '
         'frmMain
         '
-        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
-        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(1024, 668)
         Me.Controls.Add(Me.pnlSide)
         Me.Controls.Add(Me.tsMain)
         Me.IsMdiContainer = True
         Me.Name = "frmMain"
         Me.Text = "QUAVIRIA"
+        Me.tsMain.ResumeLayout(False)
+        Me.tsMain.PerformLayout()
         Me.pnlSide.ResumeLayout(False)
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
     Friend WithEvents tsMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbSimSensor As System.Windows.Forms.ToolStripButton
     Friend WithEvents pnlSide As System.Windows.Forms.Panel
     Friend WithEvents tvDevices As System.Windows.Forms.TreeView
     Friend WithEvents splSide As System.Windows.Forms.Splitter

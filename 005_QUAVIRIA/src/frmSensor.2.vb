@@ -153,7 +153,7 @@ Partial Public Class frmSensor
             Me.Text = _snsrState.ModelNumber.Trim(Chr(0)) & " SN: " & devSN.Trim
         End Set
     End Property
-    Private Sub frmSensor_Activated(sender As Object, e As EventArgs)
+    Private Sub frmSensor_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         _snsrState.CheckVersion()
         frmMain.PropertyPageObject = _snsrState
         frmMain.PropertyPageObjectName(Me.Text)
@@ -201,7 +201,7 @@ Partial Public Class frmSensor
         If val Then Exit Sub
     End Sub
 
-    Private Sub frmSensor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmSensor_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         pbTimeOut.StopTMO()
         System.Threading.Thread.VolatileWrite(HALT_ALL, True)
         If Not IsNothing(logStream) Then
@@ -247,7 +247,7 @@ Partial Public Class frmSensor
 
     End Sub
 
-    Private Sub frmSensor_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs)
+    Private Sub frmSensor_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles Me.Layout
 
         lblUOPInProgress.Width = Me.ClientRectangle.Width
         ' The overlay fills the space between the tool strip and Panel2; for example, a client
@@ -257,7 +257,7 @@ Partial Public Class frmSensor
         Me.Invalidate()
     End Sub
 
-    Private Sub frmSensor_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSensor_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         ifcSICL = New HID_SICL.HID_SICL.HID_SICL()
         ifcSICL.iinit()

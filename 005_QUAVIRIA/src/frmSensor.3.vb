@@ -86,7 +86,7 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
             Me.continuousMeasurements = CONTINUOUS_MEASUREMENTS.STOPPED
         End If
     End Sub
-    Private Sub mnuContinuousSingle_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuContinuousSingle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTSContinuous.Click, mnuTSSingle.Click
         Static okToInit As Boolean = False
 
         pbTimeOut.StopTMO()
@@ -162,7 +162,7 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
         lblUOPInProgress.Text = "UOP in progress..."
         Me.Refresh()
     End Sub
-    Private Sub cmdStartUOP_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmdStartUOP_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveDataToolStripMenuItem1.Click, DoNotSaveDataToolStripMenuItem1.Click
 
         ' Remembered so that halting restores the recorder-output menu instead of the mode menus.
         If snsrMode = SENSOR_MODES.RECORDER_OUT Then
@@ -405,7 +405,7 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
     '********
     '* Paint
     '**********
-    Private Sub frmSensor_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub frmSensor_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' A minimized form has no drawing area to fit the text to.
         If Me.WindowState = FormWindowState.Minimized Then Exit Sub
         Dim testFont As Font = Nothing
@@ -580,7 +580,7 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
     End Sub
 #End Region
 #Region " Resize "
-    Private Sub frmSensor_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSensor_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Optimizing the size is only offered in the Normal window state.
         cmdOptimizeSize.Enabled = (Me.WindowState = FormWindowState.Normal)
 
@@ -615,7 +615,7 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
         Next
     End Sub
 
-    Private Sub frmSensor_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmSensor_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Me.Size = DEFAULT_SIZE
         ' Makes every measLatencyTimer.Start a single shot.
         measLatencyTimer.AutoReset = False

@@ -249,7 +249,8 @@ Partial Public Class frmSensor
 
 #Region "Menu Item Handlers"
 
-    Private Sub ManageBorderAndSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ManageBorderAndSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Handles cmdOptimizeSize.Click, cmdOptimizeAndLock.Click, cmdLockSize.Click, cmdUnlockSize.Click, mnuDefaultSizeLock.Click
         ' Both check marks are cleared first so only the chosen option ends up checked. An unknown
         ' sender leaves both unchecked.
         cmdLockSize.Checked = False
@@ -487,7 +488,7 @@ Partial Public Class frmSensor
         mnuStartUOP.Enabled = False
         mnuMode.Enabled = True
     End Sub
-    Private Sub cmdROToggle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdROToggle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStartRO.Click, mnuHaltRO.Click
         Static Dim Tracking As Integer = 0
         blnMeasurementPauseRequested = True
 
@@ -512,6 +513,7 @@ Partial Public Class frmSensor
         continuousMeasurements = CONTINUOUS_MEASUREMENTS.RUNNING
 
         _snsrState.RecorderOutCallBack = True
+        SetupMenus()
 
         blnMeasurementPauseRequested = False
     End Sub
@@ -531,9 +533,10 @@ Partial Public Class frmSensor
             Dim returnData As ReturnStruct = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             buf = returnData.rtnData
             buf = buf.Trim(Chr(0))
-            ' VB's And binds tighter than Or, so this reads as ("+0" And "NO ERROR") Or "410". The
+            ' VB's And binds tighter than Or, so this reads as ("0" And "NO ERROR") Or "410" ("0" as in
+            ' frmSensor.4.2.vb: the queue's end reads 0,"No error" or +0,"No error"). The
             ' loop ends on a no-error reply or on any reply containing "410".
-            If buf.Contains("+0") And buf.ToUpper.Contains("NO ERROR") Or buf.Contains("410") Then
+            If buf.Contains("0") And buf.ToUpper.Contains("NO ERROR") Or buf.Contains("410") Then
                 Exit While
             End If
             ' ReDim to re.Length grows the array by exactly one slot, and the reply goes into that
@@ -545,7 +548,7 @@ Partial Public Class frmSensor
     End Function
 
 
-    Private Sub cmdErrorMsgs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdErrorMsgs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdErrorMsgs.Click
         Dim origMeasurementState As Boolean = PauseMeasurements()
         Dim dlg As New dlgErrorMsgs
         dlg.DeviceSN = devSN
@@ -732,6 +735,10 @@ Partial Public Class frmSensor
 
     Private Sub SetUOPActiveOnStartup()
 
+        ' Nothing has read the sensor's state (its options among it) on this path, which SetMode
+        ' and SetupMenus test: read it as the normal start does.
+        SetCmdMask(AllCmds)
+        ReadSensorState()
         lblUOPInProgress.Visible = True
 
         CheckModeMenuAndSetModeMenuText(mnuModeUOP)

@@ -58,7 +58,8 @@ Partial Public Class frmSensor
     Private Sub mnuSelectMode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
     mnuModeRecorderOut.Click, _
     mnuModeNormal.Click, _
-    mnuModeUOP.Click
+    mnuModeUOP.Click, _
+    mnuModeUserDefinedPreset.Click
         Dim clickedMeuItem As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         Dim lastRequestMode As SENSOR_MODES = Me.snsrMode
         If (sender Is Me.mnuModeRecorderOut) Then
@@ -160,6 +161,7 @@ Partial Public Class frmSensor
                 frmMain.PropertyPageObject = Me._snsrState
                 Me.SetupButtons()
                 Me.SetupMenus()
+                Me.ApplyUserDefinedPreset()
         End Select
     End Sub
 

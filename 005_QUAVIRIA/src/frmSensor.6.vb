@@ -346,7 +346,7 @@ Partial Public Class frmSensor
 
     End Sub
 
-    Private Sub frmSensor_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmSensor_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.Control And e.Alt Then
             If e.KeyCode = Keys.L Then
                 _snsr.ShowLog(Me.Text)
@@ -367,7 +367,7 @@ Partial Public Class frmSensor
         cmdOptimizeAndLock.PerformClick()
     End Sub
 
-    Friend Sub ModeSwitchDelay()
+    Friend Sub ModeSwitchDelay() Handles _modeSwitchDelay.Elapsed
         measLatencyTimer.Start()
     End Sub
 
@@ -508,7 +508,7 @@ Partial Public Class frmSensor
         End If
     End Sub
 
-    Friend Sub Abort(ByVal sender As Object, ByVal e As System.EventArgs)
+    Friend Sub Abort(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAbort.Click
         If Me.InvokeRequired Then
             Dim d As New delStdEvent(AddressOf Abort)
             Me.Invoke(d, New Object() {sender, e})

@@ -175,7 +175,7 @@ Partial Public Class frmSensor
     ''' At one update every 1000 ms, a 60000 ms UOP cycle gives 60 progress-bar updates.
     ''' </summary>
     Private Const UOP_PROGRESS_BAR_UPDATE_INTERVAL As Integer = 1000
-    Private totalUOPTime_ms As Integer     'total UOP cycle time
+    Private totalUOPTime_ms As Integer = 60000     'total UOP cycle time (the timer menu item and dlgUOPTimer start at 60 sec)
     Private remainingUOPTime_ms As Integer 'remaining time before timer interrupt in UOP cycle
     'below are only used for restore
     Private blnUpdateProgressBar As Boolean            'True if this timed out prompted us to do a timed UOP

@@ -78,10 +78,19 @@ Public Class frmSetGain2
                 Dim snsr As frmSensor = CType(frm, frmSensor)
                 ' Only the sensor whose state is in the property grid is paused.
                 If snsr._snsrState Is My.Forms.frmMain.pg.SelectedObject Then
-                    snsr.PauseMeasurements()
+                    If snsr.PauseMeasurements() Then _pausedSensor = snsr
                 End If
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' The sensor window Load paused, measuring again once the dialog closes.
+    ''' </summary>
+    Private _pausedSensor As frmSensor
+
+    Private Sub frmSetGain2_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If Not IsNothing(_pausedSensor) Then _pausedSensor.ResumeMeasurements()
     End Sub
 
     Private Sub frmSetGain2_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown

@@ -15,8 +15,8 @@ Public Class frmSimSensor
 
     Friend snsrMode As SENSOR_MODES
 
-    Private tickleCharacters() As Char
-    Private stdFont As Font
+    Private tickleCharacters() As Char = "·¸¹º»¼½¾¿ÀÁÂ".ToCharArray            ' the tickler's Wingdings clock faces, 1 to 12 o'clock
+    Private stdFont As Font = New Font("Lucida Console", 10)                ' the 10 point font the reading is measured in
 
     Private _signal_value As Double
     Private prevVal As Double
@@ -334,6 +334,7 @@ Public Class frmSimSensor
         devSN = _ID.SN
         devAddr = 0
 
+        DEFAULT_SIZE = Me.Size
         cmdOptimizeAndLock.PerformClick()
 
         Me.Text = "SimSensor SN: " + devSN

@@ -179,7 +179,7 @@ Public Class frmTrace
         grf.Dispose()
         tmpImg = New Bitmap(48, 48)
         grf = Graphics.FromImage(tmpImg)
-        Dim rightGate As New XYGraphLib.CGateSide(0, xyDisplay.XyGraph1.GateColor)
+        DrawGateShape(grf, tmpImg, xyDisplay.XyGraph1._gate.RightGate)
         dgMarkersEtc.Rows.Add(False, "Gate Right", Icon.FromHandle(tmpImg.GetHicon), "- - -.- - -")
         tmpImg.Dispose()
         grf.Dispose()
@@ -699,6 +699,18 @@ Public Class frmTrace
                     dgMarkersEtc.Rows(e.RowIndex).Cells(0).Value = xyDisplay._propObj.ReferenceLine.Enabled
                     xyDisplay.Refresh()
             End Select
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The swatch cells hold Icons. .NET formats an Icon for an image cell through its
+    ''' IconConverter (giving its bitmap); Mono's image cell has no icon path (it formats with
+    ''' Convert.ChangeType and paints only Images), so the cell is handed the icon's bitmap here.
+    ''' </summary>
+    Private Sub dgMarkersEtc_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgMarkersEtc.CellFormatting
+        If TypeOf e.Value Is Icon Then
+            e.Value = CType(e.Value, Icon).ToBitmap
+            e.FormattingApplied = True
         End If
     End Sub
 

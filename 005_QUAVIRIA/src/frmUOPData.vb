@@ -339,10 +339,12 @@ Public Class frmUOPData
             FixedPitchToolStripMenuItem.Checked = True
             VariablePitchToolStripMenuItem.Checked = False
             lv.Font = New Font("Consolas", 8.5F)
+            _displayFont = DISPLAY_FONT.FIXED_PITCH
         Else
             FixedPitchToolStripMenuItem.Checked = False
             VariablePitchToolStripMenuItem.Checked = True
             lv.Font = New Font("Microsoft Sans Serif", 8.5F)
+            _displayFont = DISPLAY_FONT.VARIABLE_PITCH
         End If
         CType(MdiParent, frmMain).pg.Refresh()
 
@@ -522,9 +524,10 @@ Public Class frmUOPData
             Next
         End If
 
-        ' Passes the logger window the same text that a log file export would write.
+        ' Passes the logger window the same text that a log file export would write. The logger
+        ' splits it at CR, so the lines end in CR LF under Mono as well.
         Dim frm As New frmLogger
-        frm.OpenUsingData(sb.ToString)
+        frm.OpenUsingData(sb.ToString.Replace(Environment.NewLine, vbCrLf))
     End Sub
 
     Private Sub SendToNewStripChartToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SendToNewStripChartToolStripMenuItem.Click

@@ -33,7 +33,7 @@ Namespace DevComponents.DotNetBar
             End Select
             If Not String.IsNullOrEmpty(text) Then
                 Using sf As New StringFormat With {.Alignment = Alignment, .LineAlignment = StringAlignment.Center,
-                                                   .Trimming = StringTrimming.EllipsisCharacter}
+                                                   .Trimming = StringTrimming.EllipsisCharacter, .HotkeyPrefix = Drawing.Text.HotkeyPrefix.Hide}
                     Using b As New SolidBrush(ForeColor.Resolve(foreFallback))
                         Dim r As New RectangleF(bounds.X + 4, bounds.Y, bounds.Width - 8, bounds.Height)
                         g.DrawString(text, font, b, r, sf)

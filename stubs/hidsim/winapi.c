@@ -421,7 +421,7 @@ static void post_device_change(void)
         int zero = 0;
         void *cargs[2] = { arr, &zero };
         if (values && !exc) mono_runtime_invoke(method(mono_object_get_class(values), "CopyTo", 2), values, cargs, &exc);
-        intptr_t done[256]; int ndone = 0;
+        static intptr_t done[4096]; int ndone = 0;   /* top-level windows: forms, dialogs, menus */
         for (int i = 0; i < n && !exc; i++) {
             MonoObject *o = mono_array_get(arr, MonoObject *, i);
             MonoObject *parent = NULL;
@@ -431,7 +431,7 @@ static void post_device_change(void)
             mono_field_get_value(o, fcli, &client);
             int seen = 0;
             for (int j = 0; j < ndone; j++) seen |= done[j] == client;
-            if (parent || seen || !client || ndone == 256) continue;
+            if (parent || seen || !client || ndone == 4096) continue;
             done[ndone++] = client;
             int msgid = WM_DEVICECHANGE;
             intptr_t wparam = DBT_DEVNODES_CHANGED, lparam = 0;

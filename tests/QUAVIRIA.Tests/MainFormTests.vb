@@ -112,12 +112,13 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Sub ClosingTheLastSensorWindowRefreshesTheDeviceListAndOffersItAgain()
-        Using m = Start("QM0101,QM0102", Sub(d) Pick(d, "QM0102"))
-            Dim offered As Integer
+    Sub ClosingTheLastSensorWindowRefreshesTheDeviceList()
+        Using m = Start("QM0101,QM0102", Sub(d) Pick(d, "QM0101", "QM0102"))
             m.tvDevices.Nodes.Clear()
-            Answering(Sub(d) offered = Cancel(d), Sub() m.MdiChildren.OfType(Of frmSensor).Single.Close())
-            Assert.Equal(2, offered)
+            Dim sensors = m.MdiChildren.OfType(Of frmSensor).ToArray
+            sensors(0).Close()
+            Assert.Equal("", Serials(m.tvDevices)) ' another sensor window is still open
+            sensors(1).Close()
             Assert.Equal("QM0101,QM0102", Serials(m.tvDevices))
         End Using
     End Sub

@@ -14,37 +14,23 @@ Public Class SensorWindowTests
         Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
         Pump(800) ' the stand-in looks for changes every half second
         Dim m As frmMain = Global.QUAVIRIA.My.MyProject.Forms.frmMain
-        ' At start frmMain offers the sensors in a modal dialog: a timer checks SW0001 and clicks OK.
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(x) x.Visible)
-                                   If d Is Nothing Then Return
-                                   t.Stop()
-                                   For Each item As ListViewItem In d.lv.Items
-                                       item.Checked = item.SubItems(1).Text = "SW0001"
-                                   Next
-                                   d.OK_Button.PerformClick()
-                               End Sub
-            t.Start()
-            m.Show()
-        End Using
+        ' At start frmMain offers the sensors in a modal dialog: SW0001 is checked.
+        Answering(Of dlgSensorSelection)(Sub(d)
+                                             For Each item As ListViewItem In d.lv.Items
+                                                 item.Checked = item.SubItems(1).Text = "SW0001"
+                                             Next
+                                             d.OK_Button.PerformClick()
+                                         End Sub, Sub() m.Show())
         Pump(3000, Function() m.MdiChildren.OfType(Of frmSensor).Any)
         Dim f = m.MdiChildren.OfType(Of frmSensor).First
         Readings(f, 1, Sub() Return, 3000) ' measuring
         Return f
     End Function
 
-    ' Closes the window; the last one closed makes frmMain offer the sensors again, which is cancelled.
-    Shared Sub Close(f As frmSensor)
+    ' Closes the window (by act); the last one closed makes frmMain offer the sensors again: cancelled.
+    Shared Sub Close(f As frmSensor, Optional act As Action = Nothing)
         Dim m = f.MdiParent
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(x) x.Visible)
-                                   If d IsNot Nothing Then t.Stop() : d.Cancel_Button.PerformClick()
-                               End Sub
-            t.Start()
-            f.Close()
-        End Using
+        Answering(Of dlgSensorSelection)(Sub(d) d.Cancel_Button.PerformClick(), If(act, Sub() f.Close()))
         m.Dispose()
     End Sub
 
@@ -307,20 +293,11 @@ Public Class SensorWindowTests
             Assert.Equal(FormBorderStyle.Sizable, f.FormBorderStyle)
 
             f.mnuModeTrace.PerformClick()
-            Dim tr = f.MdiParent.MdiChildren.OfType(Of frmTrace).Single
+            Assert.Single(f.MdiParent.MdiChildren.OfType(Of frmTrace))
             Assert.True(f.mnuModeTrace.Checked)
 
-            Dim m = f.MdiParent
-            Using t As New Timer With {.Interval = 100}
-                AddHandler t.Tick, Sub()
-                                       Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(x) x.Visible)
-                                       If d IsNot Nothing Then t.Stop() : d.Cancel_Button.PerformClick()
-                                   End Sub
-                t.Start()
-                f.ExitToolStripMenuItem.PerformClick()
-            End Using
+            Close(f, Sub() f.ExitToolStripMenuItem.PerformClick())
             Assert.True(f.IsDisposed)
-            m.Dispose()
         Finally
             If Not f.IsDisposed Then Close(f)
         End Try

@@ -51,6 +51,7 @@ Public Class SettingsEditorTests
     Shared Function Open() As frmSensor
         File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=SE0001" & vbLf & "HIDSIM_POWER=-20" & vbLf & "HIDSIM_NOISE=0" & vbLf)
         Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
+        Dismissing(Sub() QUAVIRIA.My.MyProject.Forms.frmMain = Nothing) ' one another test left open
         Dim main As frmMain = QUAVIRIA.My.MyProject.Forms.frmMain
         Answering(Sub()
                       main.Show()
@@ -67,14 +68,21 @@ Public Class SettingsEditorTests
     End Function
 
     Shared Sub Close(f As frmSensor)
-        Dim main = DirectCast(f.MdiParent, frmMain)
-        ' Closing the last sensor window offers the sensors again.
-        Answering(Sub()
-                      f.Close()
-                      Pump(500)
-                  End Sub, Sub(d) DirectCast(d, dlgSensorSelection).Cancel_Button.PerformClick())
-        main.Close()
-        main.Dispose()
+        Dismissing(Sub() QUAVIRIA.My.MyProject.Forms.frmMain = Nothing)
+    End Sub
+
+    ' Runs act, cancelling the sensor selection frmMain may offer meanwhile.
+    Shared Sub Dismissing(act As Action)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                For Each d In Application.OpenForms.OfType(Of dlgSensorSelection).Where(Function(x) x.Visible).ToList
+                    d.BeginInvoke(Sub() d.Cancel_Button.PerformClick())
+                Next
+            End Sub
+            t.Start()
+            act()
+            Pump(300)
+        End Using
     End Sub
 
     ' Sends a command to the window's sensor; a query's reply.
@@ -366,19 +374,6 @@ Public Class SettingsEditorTests
             Assert.Equal(-20 - 3.0103, Num(Ask(f, "READ?")), 3)
         Finally
             Ask(f, "SENS:CORR:CSET2:STAT 0")
-            Close(f)
-        End Try
-    End Sub
-    <Fact>
-    Sub ProbeLayout()
-        Dim f = Open()
-        Try
-            Dim pg = DirectCast(f.MdiParent, frmMain).pg
-            Console.WriteLine("PROBE pg " & pg.Bounds.ToString & " parent " & pg.Parent.Name & " " & pg.Parent.Bounds.ToString)
-            For Each c In Controls(pg)
-                Console.WriteLine("PROBE " & c.GetType.FullName & " " & c.Bounds.ToString & " vis " & c.Visible)
-            Next
-        Finally
             Close(f)
         End Try
     End Sub

@@ -620,7 +620,7 @@ Public Class HID_SICL
     Public Sub iclose() Implements _HID_SICL.iclose
         ' Device registrations are released before the callback form is closed.
         UnregisterAllDevices()
-        callBackFrm.Close()
+        If callBackFrm.HID_SICL_PARENT Is Me Then callBackFrm.HID_SICL_PARENT = Nothing : callBackFrm.Close()
     End Sub
 
     Public Function idevcount() As Integer Implements _HID_SICL.idevcount
@@ -661,9 +661,13 @@ Public Class HID_SICL
 
         Dim devFound As Boolean = FindHIDDevices()
 
-        callBackFrm.HID_SICL_PARENT = Me
+        ' The callback form is shared by every HID_SICL of the process: the first one initialised
+        ' gets its events, so a later session (a sensor window's) does not take them away; once
+        ' that one is closed, the next one initialised gets a new callback form.
+        If callBackFrm.IsDisposed Then callBackFrm = New frmCallBack()
+        If callBackFrm.HID_SICL_PARENT Is Nothing Then callBackFrm.HID_SICL_PARENT = Me
         ' The callback window needs a handle, or WM_DEVICECHANGE never reaches its WndProc.
-        If Not callBackFrm.IsDisposed Then RegisterForDeviceNotifications("", callBackFrm.Handle, HIDGUID, deviceNotificationHandle)
+        RegisterForDeviceNotifications("", callBackFrm.Handle, HIDGUID, deviceNotificationHandle)
 
         InitHasBeenCalled = True
 

@@ -63,6 +63,18 @@ Namespace My
 
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property USER_DEFINED_STATE() As String
+            Get
+                Return CType(Me("USER_DEFINED_STATE"),String)
+            End Get
+            Set
+                Me("USER_DEFINED_STATE") = value
+            End Set
+        End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("White")>  _
         Public Property STRIP_CHART_BACKGROUND() As Global.System.Drawing.Color
             Get

@@ -1,0 +1,242 @@
+Imports System.IO
+Imports QUAVIRIA
+Imports Xunit
+
+' Unattended operation (UOP) through the sensor window as frmMain opens it, on the stand-in sensor
+' UO0001 (power from the settings file, no noise), which keeps a record every UOP:INT seconds while
+' UOP runs with "save data" and answers UOP:RBAC? with them.
+Public Class UOPTests
+    Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "UOP.Tests.hidsim")
+
+    Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ' Runs act; each modal window it opens (dialog, message box) gets the next answer, in order.
+    Shared Sub Answering(act As Action, ParamArray answers() As Action(Of Form))
+        Dim seen As New HashSet(Of Form), n As Integer = 0
+        Using t As New Timer With {.Interval = 150}
+            AddHandler t.Tick, Sub()
+                                   Dim d = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not seen.Contains(x))
+                                   If d Is Nothing OrElse n = answers.Length Then Return
+                                   seen.Add(d)
+                                   Dim answer = answers(n)
+                                   n += 1
+                                   d.BeginInvoke(Sub() answer(d))
+                               End Sub
+            t.Start()
+            act()
+        End Using
+        Assert.Equal(answers.Length, n)
+    End Sub
+
+    Shared Function Reply(m As Form, r As DialogResult, Optional titles As List(Of String) = Nothing) As Action(Of Form)
+        Return Sub(d)
+                   If titles IsNot Nothing Then titles.Add(d.Text)
+                   d.DialogResult = r
+               End Sub
+    End Function
+
+    ' A file dialog answered with this file: its name box filled in, its Save button clicked.
+    Shared Function SaveAs(file As String) As Action(Of Form)
+        Return Sub(d)
+                   Dim all = Controls(d).ToList
+                   all.OfType(Of ComboBox).First(Function(c) c.Text.EndsWith(".txt")).Text = file
+                   all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+               End Sub
+    End Function
+
+    Shared Function Controls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Controls(x)))
+    End Function
+
+    ' dlgUOPTimer answered with these seconds.
+    Shared Function Seconds(v As Double) As Action(Of Form)
+        Return Sub(d)
+                   DirectCast(d, dlgUOPTimer).UOPTimer = v
+                   DirectCast(d, dlgUOPTimer).OK_Button.PerformClick()
+               End Sub
+    End Function
+
+    ' frmMain started, UO0001 picked; its window put in UOP mode.
+    Shared Function Open(dBm As String) As frmSensor
+        File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=UO0001" & vbLf & "HIDSIM_POWER=" & dBm & vbLf & "HIDSIM_NOISE=0" & vbLf)
+        Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
+        Pump(800)
+        Dim m As frmMain = QUAVIRIA.My.MyProject.Forms.frmMain
+        Answering(Sub()
+                      m.Show()
+                      Pump(3000, Function() m.MdiChildren.OfType(Of frmSensor).Any)
+                  End Sub, Sub(d)
+                               For Each item As ListViewItem In DirectCast(d, dlgSensorSelection).lv.Items
+                                   item.Checked = item.SubItems(1).Text = "UO0001"
+                               Next
+                               DirectCast(d, dlgSensorSelection).OK_Button.PerformClick()
+                           End Sub)
+        Pump(1500)
+        Return m.MdiChildren.OfType(Of frmSensor).First
+    End Function
+
+    ' UOP halted and its memory cleared in the sensor (unless kept); frmMain closed, any sensor selection it offers cancelled.
+    Shared Sub Close(f As frmSensor, Optional keep As Boolean = False)
+        If Not keep Then f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "UOP:ACT OFF;UOP:ACT RESET")
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each d In Application.OpenForms.OfType(Of dlgSensorSelection).Where(Function(x) x.Visible).ToList
+                                       d.BeginInvoke(Sub() d.Cancel_Button.PerformClick())
+                                   Next
+                               End Sub
+            t.Start()
+            f.Close()
+            Pump(500)
+            QUAVIRIA.My.MyProject.Forms.frmMain = Nothing ' disposes m
+            Pump(200)
+        End Using
+    End Sub
+
+    Shared Function Ask(f As frmSensor, q As String) As String
+        Return f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, q).rtnData.Trim(Chr(0))
+    End Function
+
+    ' Interval, start (save), halt, retrieve: the records taken every second at -20 dBm reach frmUOPData.
+    <Fact>
+    Sub RecordsAtTheIntervalAndRetrievesThem()
+        Dim f = Open("-20")
+        Try
+            f.mnuModeUOP.PerformClick()
+            Assert.True(f.mnuUOP.Available And f.mnuStartUOP.Available)
+            Answering(Sub() f.SetUOPMeasurementIntervalToolStripMenuItem.PerformClick(),
+                      Seconds(1))
+            Assert.Equal(1.0, CDbl(Ask(f, "UOP:INT?")))
+            f.SaveDataToolStripMenuItem1.PerformClick()
+            Assert.Equal("BAS", Ask(f, "UOP:ACT?"))
+            Assert.True(f.mnuHaltUOP.Available And Not f.cmdRetrieveUOP.Enabled)
+            Pump(2500)
+            f.mnuHaltUOP.PerformClick()
+            Assert.Equal("OFF", Ask(f, "UOP:ACT?"))
+            Assert.Equal("UOP Halted", f.lblUOPInProgress.Text)
+
+            Dim first As Integer, last As Integer
+            Answering(Sub() f.cmdRetrieveUOP.PerformClick(),
+                      Sub(d)
+                          Dim s = DirectCast(d, frmUOPRetrievalSetup)
+                          first = s.FirstRecord.Index : last = s.LastRecord.Index
+                          s.cmdRetrieveAll.PerformClick()
+                          s.cmdOK.PerformClick()
+                      End Sub)
+            Assert.Equal(1, first)
+            Assert.InRange(last, 3, 4)
+            Dim data = f.MdiParent.MdiChildren.OfType(Of frmUOPData).Single
+            Assert.Equal(last, data.lv.Items.Count)
+            Assert.All(data.lv.Items.Cast(Of ListViewItem), Sub(i) Assert.Equal(-20.0, CDbl(i.Tag), 3))
+            Dim t = data.lv.Items.Cast(Of ListViewItem).Select(Function(i) TimeSpan.Parse(i.SubItems(2).Text)).ToList
+            Assert.Equal(1.0, (t(1) - t(0)).TotalSeconds, 2)
+
+            ' Units: W (scientific) shows 10^(-20/10) mW.
+            data.WToolStripMenuItem_Sci.PerformClick()
+            Assert.Equal((10 ^ -2.0 / 1000).ToString("0.00000e0"), data.lv.Items(0).SubItems(3).Text)
+
+            ' Send to a new logger.
+            data.DBmToolStripMenuItem.PerformClick()
+            data.SendToNewLoggerToolStripMenuItem.PerformClick()
+            Pump(500)
+            Dim lg = f.MdiParent.MdiChildren.OfType(Of frmLogger).Last
+            Assert.Equal(last, lg.lv.Items.Count)
+            lg.Close()
+
+            ' Save and the log export write the rows to the file chosen.
+            Dim saved = Path.Combine(Path.GetTempPath(), "uop_saved.txt"), logged = Path.Combine(Path.GetTempPath(), "uop_log.txt")
+            File.Delete(saved) : File.Delete(logged)
+            Answering(Sub() data.SaveToolStripMenuItem.PerformClick(), SaveAs(saved))
+            Assert.Equal(last, File.ReadAllLines(saved).Length)
+            Answering(Sub() data.ExportToLogFileToolStripMenuItem.PerformClick(), SaveAs(logged))
+            Dim lines = File.ReadAllLines(logged)
+            Assert.Equal(last + 1, lines.Length)
+            Assert.Equal("UO0001", lines(1).Split(vbTab)(1))
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' No-save keeps no records; clear empties the memory; retrieving nothing says so and opens no data window.
+    <Fact>
+    Sub NoSaveKeepsNothingAndClearEmptiesMemory()
+        Dim f = Open("-20")
+        Try
+            f.mnuModeUOP.PerformClick()
+            f.SaveDataToolStripMenuItem1.PerformClick()
+            Pump(1200)
+            f.mnuHaltUOP.PerformClick()
+            Dim n = CInt(Ask(f, "UOP:RBAC?").Split(vbLf)(0))
+            Assert.True(n >= 1)
+            Answering(Sub() f.cmdClearUOP.PerformClick(), Reply(f, DialogResult.Yes))
+            Assert.Equal("0", Ask(f, "UOP:RBAC?"))
+
+            f.DoNotSaveDataToolStripMenuItem1.PerformClick()
+            Assert.Equal("NSAV", Ask(f, "UOP:ACT?"))
+            Pump(1200)
+            f.mnuHaltUOP.PerformClick()
+            Dim titles As New List(Of String)
+            Answering(Sub() f.cmdRetrieveUOP.PerformClick(), Reply(f, DialogResult.OK, titles))
+            Assert.Equal({"Retrieve UOP Data"}, titles)
+            Assert.Empty(f.MdiParent.MdiChildren.OfType(Of frmUOPData))
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' The UOP timer (1.5 s, enabled) halts the run by itself.
+    <Fact>
+    Sub TimerHaltsTheRun()
+        Dim f = Open("-20")
+        Try
+            f.mnuModeUOP.PerformClick()
+            Answering(Sub() f.UOPTimerToolStripMenuItem.PerformClick(),
+                      Seconds(1.5))
+            Assert.Equal("Set UOP Timer (1.500 sec)", f.UOPTimerToolStripMenuItem.Text)
+            f.mnuEnableUOPTimer.PerformClick()
+            f.DoNotSaveDataToolStripMenuItem1.PerformClick()
+            Assert.True(f.mnuHaltUOP.Available)
+            Pump(4000, Function() Not f.mnuHaltUOP.Available)
+            Assert.False(f.mnuHaltUOP.Available)
+            Assert.Equal("OFF", Ask(f, "UOP:ACT?"))
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' A sensor found in UOP when its window opens comes up in UOP mode, running.
+    <Fact>
+    Sub UOPActiveOnStartup()
+        Dim f = Open("-20")
+        f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "UOP:ACT BAS")
+        Close(f, True)
+        f = Open("-20")
+        Try
+            Assert.Equal(SENSOR_MODES.UOP, f.snsrMode)
+            Assert.True(f.mnuHaltUOP.Available And Not f.mnuStartUOP.Available)
+            Assert.Equal("UOP in progress...", f.lblUOPInProgress.Text)
+            Assert.True(f._snsrState.UOPInProgress)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' Record lines as UOP:RBAC? sends them: lines short of five fields are skipped, -INF and +INF read
+    ' as infinities, the index padded to seven digits, the time to HH:MM:SS.fff.
+    <Fact>
+    Sub RecordLinesParse()
+        Using d As New frmUOPData
+            d.AddData("3" & vbLf & "1,03/07/2011,09:05:07.25,-INF,0" & vbLf & "2,03/07/2011,09:05:08.25,+INF,0" & vbLf &
+                      "7,03/07/2011,09:05:09" & vbLf & "12,03/07/2011,09:05:09.5,-12.25,1")
+            Assert.Equal(3, d.lv.Items.Count)
+            Assert.Equal(Double.NegativeInfinity, CDbl(d.lv.Items(0).Tag))
+            Assert.Equal(Double.PositiveInfinity, CDbl(d.lv.Items(1).Tag))
+            Assert.Equal({"0000012", "3/7/2011", "09:05:09.500", "-12.250", "1"}, d.lv.Items(2).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text).ToArray)
+        End Using
+    End Sub
+End Class

@@ -7,6 +7,15 @@ Partial Public Class frmSensor
     ''' </summary>
     Private Const FIRST_CLOCK_FACE As Integer = &HB7
 
+    ''' <summary>
+    ''' Disposes what the designer made in components (the form's timers among them) with the form,
+    ''' so no timer of a closed window ticks on.
+    ''' </summary>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then components.Dispose()
+        MyBase.Dispose(disposing)
+    End Sub
+
     Public Sub New()
         ' This call is required by the Windows Form Designer.
         InitializeComponent()

@@ -21,6 +21,7 @@
 #include <string.h>
 #include <ctype.h>
 #include <pthread.h>
+#include <unistd.h>
 #include "hidsim.h"
 
 static pthread_mutex_t lock = PTHREAD_MUTEX_INITIALIZER;
@@ -64,8 +65,14 @@ void hidsim_config_load(hidsim_config *cfg)
     }
     const char *file = getenv("HIDSIM_FILE");
     FILE *f = (file && *file) ? fopen(file, "r") : NULL;
+    /* A file being rewritten (truncated, then written) reads empty for a moment: wait for it. */
+    for (int tries = 0; f && tries < 50 && fgetc(f) == EOF; tries++) {
+        usleep(2000);
+        rewind(f);
+    }
     if (f) {
         char line[1200];
+        rewind(f);
         while (fgets(line, sizeof line, f)) {
             char *eq = strchr(line, '=');
             if (!eq || line[0] == '#') continue;

@@ -55,7 +55,7 @@ static const unsigned char hid_guid[16] = {     /* {4D1E55B2-F16F-11CF-88CB-0011
 static void start_watcher(void);
 
 /* ---- handles: which sensor a handle from CreateFile belongs to ------------------------------ */
-#define MAX_HANDLES 256
+#define MAX_HANDLES 4096   /* open handles (files the program has not closed yet) */
 static struct { intptr_t h; hidsim_devcfg dev; int used; } handles[MAX_HANDLES];
 
 static void handle_add(intptr_t h, const hidsim_devcfg *d)

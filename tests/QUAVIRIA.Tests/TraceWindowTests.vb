@@ -93,7 +93,7 @@ Public Class TraceWindowTests
             ' Markers snap to the trace; the flat trace gives its power everywhere.
             Assert.Matches("^[0-9.]+ ms, -7\.250 dBm$", Value(t, R.MKR_1))
             Assert.Matches("^[0-9.]+ ms, -7\.250 dBm$", Value(t, R.MKR_3))
-            Assert.Matches("^Δt = [0-9.]+ ms, ΔP = 0\.000 dB$", Value(t, R.DMKR_1))
+            Assert.Matches("^Δt = [0-9.]+ [mu]s, ΔP = 0\.000 dB$", Value(t, R.DMKR_1))
             Assert.Equal("-7.250 dBm", Value(t, R.GATE_POWER))
             Dim g = t.xyDisplay.XyGraph1._gate
             Assert.Equal((g.RightGate.Position.X - g.LeftGate.Position.X) * 1000, CDbl(Value(t, R.GATE_DELTA_T).Split(" "c)(0)), 2)

@@ -234,6 +234,7 @@ Public Class SendToTests
             Assert.Equal({"PMA-12 Log" & vbTab & "1.1", "LANG 1.1:" & Threading.Thread.CurrentThread.CurrentCulture.Name}, File.ReadLines(name).Take(2))
             Assert.Equal(rows.Count + 2, File.ReadAllLines(name).Length)
 
+            s.Close() ' no readings while the file is read: the logger numbers them on from the file
             Reply("Yes", Sub() FileDialog(name, Sub() log.OpenToolStripMenuItem.PerformClick()))
             Assert.Equal(rows, log.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(4).Text).ToList)
             ' Watts (-7.25 dBm is 1.88365e-4 W), and Copy puts the rows on the clipboard.

@@ -4,20 +4,25 @@ Imports QUAVIRIA
 Imports Xunit
 
 ' Each test opens a sensor window as frmMain does (MdiParent, SensorIdentity = the device node
-' built from HID_SICL's list, Show) on the stand-in sensor SW0001, whose power the settings file
+' built from HID_SICL's list, Show) on a stand-in sensor, whose power the settings file
 ' (HIDSIM_FILE) sets, and drives it through its menus and buttons.
 Public Class SensorWindowTests
     Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "SensorWindow.Tests.hidsim")
 
+    ' Each test's window gets a sensor of its own (SW0001, SW0002, ...): a reply a closed window
+    ' left unread stays queued in its sensor, as in a real one.
+    Friend Shared Serial As String, opened As Integer
+
     Shared Function Open(Optional power As String = "-20") As frmSensor
-        File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=SW0001" & vbLf & "HIDSIM_POWER=" & power & vbLf & "HIDSIM_NOISE=0" & vbLf)
+        opened += 1 : Serial = "SW" & opened.ToString("0000")
+        File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=" & Serial & vbLf & "HIDSIM_POWER=" & power & vbLf & "HIDSIM_NOISE=0" & vbLf)
         Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
         Pump(800) ' the stand-in looks for changes every half second
         Dim m As frmMain = Global.QUAVIRIA.My.MyProject.Forms.frmMain
-        ' At start frmMain offers the sensors in a modal dialog: SW0001 is checked.
+        ' At start frmMain offers the sensors in a modal dialog: this test's sensor is checked.
         Answering(Of dlgSensorSelection)(Sub(d)
                                              For Each item As ListViewItem In d.lv.Items
-                                                 item.Checked = item.SubItems(1).Text = "SW0001"
+                                                 item.Checked = item.SubItems(1).Text = Serial
                                              Next
                                              d.OK_Button.PerformClick()
                                          End Sub, Sub() m.Show())
@@ -223,7 +228,7 @@ Public Class SensorWindowTests
             Assert.Equal("PMA-12 Log" & vbTab & "1.1", lines(0))
             Dim rows = lines.Where(Function(l) l.Split(vbTab).Length = 5).ToList
             Assert.Equal(Enumerable.Range(1, rows.Count).Select(Function(i) i.ToString("0000000")), rows.Select(Function(r) r.Split(vbTab)(0)))
-            Assert.All(rows, Sub(r) Assert.Equal("SW0001", r.Split(vbTab)(1)))
+            Assert.All(rows, Sub(r) Assert.Equal(Serial, r.Split(vbTab)(1)))
             Assert.All(rows, Sub(r) Assert.Equal(-15.0, CDbl(r.Split(vbTab)(4)), 3))
             Assert.Contains("after append", lines)
             IO.File.Delete(file)

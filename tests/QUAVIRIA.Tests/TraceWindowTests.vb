@@ -6,8 +6,8 @@ Imports Xunit
 Imports R = QUAVIRIA.frmTrace.DATA_ROWS
 Imports C = QUAVIRIA.frmTrace.DATA_COLUMNS
 
-' The trace window as the program opens it: a sensor window (SensorWindowTests.Open, the stand-in
-' sensor SW0001 at a flat power) put in trace mode from its Mode menu; its grid driven as a click
+' The trace window as the program opens it: a sensor window (SensorWindowTests.Open, a stand-in
+' sensor at a flat power) put in trace mode from its Mode menu; its grid driven as a click
 ' on a cell would (DataGridView.OnCellClick), its dialogs answered by a timer.
 Public Class TraceWindowTests
 
@@ -188,7 +188,7 @@ Public Class TraceWindowTests
             t.Bounds = New Rectangle(0, 0, 800, 500)
             t.cmdCopyDataToClipboard.PerformClick()
             Dim lines = Clipboard.GetText().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-            Assert.Equal({"PMA-12 TRACE 1.1", "SN: SW0001", "X" & vbTab & "Y"}, {lines(0), lines(2), lines(3)})
+            Assert.Equal({"PMA-12 TRACE 1.1", "SN: " & SensorWindowTests.Serial, "X" & vbTab & "Y"}, {lines(0), lines(2), lines(3)})
             Assert.Equal(4 + 230, lines.Length)
             Assert.Equal("0" & vbTab & "-3.500", lines(4))
             Assert.Equal((0.01 * 229 / 230).ToString("F6"), CDbl(lines(233).Split(vbTab)(0)).ToString("F6"))

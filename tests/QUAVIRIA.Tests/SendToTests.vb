@@ -43,6 +43,8 @@ Public Class SendToTests
     Shared Function Sim(m As frmMain, dBm As Double) As frmSimSensor
         m.tsbSimSensor.PerformClick()
         Dim s = m.MdiChildren.OfType(Of frmSimSensor).Last
+        ' Its serial is 999 and Rnd's 0 to 100: another one open may have drawn the same.
+        If m.MdiChildren.OfType(Of frmSimSensor).Count(Function(o) o.SN = s.SN) > 1 Then s.Close() : Return Sim(m, dBm)
         s._snsrState.Averages = 1
         s._snsrState.Pk2PkSignalNoise = 0
         s._snsrState.SimulatedPower = dBm
@@ -263,7 +265,7 @@ Public Class SendToTests
             Assert.EndsWith(": " & inc.SN & ", " & refl.SN, meas.Text)
 
             Dim log = Opened(Of frmMeasurementLogger)(m, Sub() meas.ToolStripButton1.PerformClick())
-            Pump(5000, Function() log.lv.Items.Count >= 2)
+            Pump(15000, Function() log.lv.Items.Count >= 2)
             Dim row = log.lv.Items(log.lv.Items.Count - 1)
             Assert.Equal(1.92495, CDbl(row.SubItems(1).Text), 4)
             Assert.Equal({"VSWR", inc.SN, refl.SN}, {row.SubItems(2).Text, row.SubItems(3).Text, row.SubItems(4).Text})

@@ -8,17 +8,9 @@ Imports Xunit
 Public Class MainFormTests
     Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "QUAVIRIA.MainForm.hidsim")
 
-    Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
-        Dim sw = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     Shared Sub Sensors(serials As String)
         File.WriteAllText(Settings, "HIDSIM_COUNT=" & If(serials = "", 0, serials.Split(","c).Length) & vbLf & "HIDSIM_SERIALS=" & serials & vbLf)
-        Pump(800) ' the stand-in looks for changes every half second
+        SensorWindowTests.Pump(800) ' the stand-in looks for changes every half second
     End Sub
 
     ' Runs act; the first sensor selection dialog that shows is handed to answer, which must close it.
@@ -93,7 +85,7 @@ Public Class MainFormTests
             Dim readings As New List(Of Double)
             AddHandler DirectCast(sim, IMeasurementSource).NewData, Sub(s, v) readings.Add(v)
             DirectCast(m.PropertyPageObject, CSimSensorState).SimulatedPower = -30
-            Pump(3000, Function() readings.Count >= 3)
+            SensorWindowTests.Pump(3000, Function() readings.Count >= 3)
             Assert.InRange(readings.Last, -30.6, -29.4) ' 1 dB peak to peak
         End Using
     End Sub

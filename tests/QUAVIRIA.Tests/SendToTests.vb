@@ -8,14 +8,6 @@ Imports Xunit
 Public Class SendToTests
     Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "QUAVIRIA.SendTo.hidsim")
 
-    Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
-        Dim sw = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
     ' frmMain with these stand-in sensors at this level. Any sensor selection it offers is
     ' cancelled, or handed to Picking while a test sets it.
     Shared Selector As Timer
@@ -34,7 +26,7 @@ Public Class SendToTests
                                   End Sub
         Selector.Start()
         m.Show()
-        Pump(1000)
+        SensorWindowTests.Pump(1000)
         m.RefreshDeviceList(False)
         Return m
     End Function
@@ -72,7 +64,7 @@ Public Class SendToTests
         For Each f In m.MdiChildren
             f.Close()
         Next
-        Pump(200)
+        SensorWindowTests.Pump(200)
         Selector.Dispose()
         m.Dispose() ' the next test gets a new frmMain, as the program starts with
     End Sub
@@ -127,14 +119,14 @@ Public Class SendToTests
             Dim meter = Opened(Of frmMeter)(m, Sub() s.MeterToolStripMenuItem.PerformClick())
             Assert.Equal("Analog Meter [" & meter.Text.Split("["c, "]"c)(1) & "]: " & s.SN, meter.Text)
             meter.OffToolStripMenuItem.PerformClick()
-            Pump(4000, Function() Math.Abs(meter.Gauge1.Value + 10) < 0.01)
+            SensorWindowTests.Pump(4000, Function() Math.Abs(meter.Gauge1.Value + 10) < 0.01)
             Assert.Equal(-10, meter.Gauge1.Value, 2)
             Assert.Equal(frmMeter.SMOOTHING_RATE.OFF, meter.SmoothingRate)
 
             ' A gain correction on the sensor shifts the dial by it (rounded up).
             s._snsrState.Gain2Correction = 2.3
             s._snsrState.Gain2CorrectionState = True
-            Pump(300)
+            SensorWindowTests.Pump(300)
             Assert.Equal(-77, meter.Gauge1.MinValue)
             Assert.Equal(33, meter.Gauge1.MaxValue)
         Finally
@@ -150,7 +142,7 @@ Public Class SendToTests
             Dim chart = Opened(Of frmStripChart)(m, Sub() s.StripChartToolStripMenuItem.PerformClick())
             Dim sc = chart.UStripChart1
             chart.ExpandableSplitter1.Expanded = True
-            Pump(5000, Function() sc._traces IsNot Nothing AndAlso sc._traces(0)._trace.Length >= 3)
+            SensorWindowTests.Pump(5000, Function() sc._traces IsNot Nothing AndAlso sc._traces(0)._trace.Length >= 3)
             Assert.EndsWith(": SC0001", chart.Text)
             Assert.Equal("SC0001", sc._traces(0)._SN)
             Assert.All(sc._traces(0)._trace, Sub(p) Assert.Equal(-12.5, p.Y, 3))
@@ -172,21 +164,21 @@ Public Class SendToTests
             Assert.Equal(-5D, sc.udRefLevel.Value)
             ' Pause stops the chart following the readings; clearing (confirmed) empties it.
             chart.rbPause.PerformClick()
-            Pump(300)
+            SensorWindowTests.Pump(300)
             Dim left = sc.lblLeftSide.Text
-            Pump(1200)
+            SensorWindowTests.Pump(1200)
             Assert.Equal(left, sc.lblLeftSide.Text)
             chart.rbAutoScroll.PerformClick()
-            Pump(3000, Function() sc.lblLeftSide.Text <> left)
+            SensorWindowTests.Pump(3000, Function() sc.lblLeftSide.Text <> left)
             Assert.NotEqual(left, sc.lblLeftSide.Text)
             ' Copy Trace puts the readings on the clipboard in the chart's 1.0 format.
             Clipboard.Clear()
             chart.cmdCopyTraceData2Clipboard.PerformClick()
-            Pump(3000, Function() Clipboard.GetText.Contains("-12.500"))
+            SensorWindowTests.Pump(3000, Function() Clipboard.GetText.Contains("-12.500"))
             Assert.StartsWith("PMA-12 Strip Chart, 1.0" & vbLf & "SN: SC0001", Clipboard.GetText.Replace(vbCr, ""))
             Reply("Yes", Sub() chart.cmdClearTraceData.PerformClick())
             Assert.Null(sc._traces)
-            Pump(5000, Function() sc._traces IsNot Nothing)
+            SensorWindowTests.Pump(5000, Function() sc._traces IsNot Nothing)
             Assert.NotNull(sc._traces)
         Finally
             CloseAll(m)
@@ -224,7 +216,7 @@ Public Class SendToTests
         Try
             Dim s = Sim(m, -7.25)
             Dim log = Opened(Of frmLogger)(m, Sub() s.LoggerToolStripMenuItem.PerformClick())
-            Pump(5000, Function() log.lv.Items.Count >= 3)
+            SensorWindowTests.Pump(5000, Function() log.lv.Items.Count >= 3)
             Assert.EndsWith(": " & s.SN, log.Text)
             Assert.Equal({s.SN, "-7.250"}, {log.lv.Items(0).SubItems(1).Text, log.lv.Items(0).SubItems(4).Text})
 
@@ -265,7 +257,7 @@ Public Class SendToTests
             Assert.EndsWith(": " & inc.SN & ", " & refl.SN, meas.Text)
 
             Dim log = Opened(Of frmMeasurementLogger)(m, Sub() meas.ToolStripButton1.PerformClick())
-            Pump(15000, Function() log.lv.Items.Count >= 2)
+            SensorWindowTests.Pump(15000, Function() log.lv.Items.Count >= 2)
             Dim row = log.lv.Items(log.lv.Items.Count - 1)
             Assert.Equal(1.92495, CDbl(row.SubItems(1).Text), 4)
             Assert.Equal({"VSWR", inc.SN, refl.SN}, {row.SubItems(2).Text, row.SubItems(3).Text, row.SubItems(4).Text})
@@ -281,11 +273,11 @@ Public Class SendToTests
             Dim other = Sim(m, -30)
             Dim log = Opened(Of frmLogger)(m, Sub() other.LoggerToolStripMenuItem.PerformClick())
             Dim s = Real(m, "EX0001")
-            Pump(300)
+            SensorWindowTests.Pump(300)
             Existing({log.Text}, Sub() s.ExistingWindowToolStripMenuItem.PerformClick())
             Assert.Equal(2, log.Sources.Count)
             Assert.EndsWith(": " & other.SN & ", EX0001", log.Text)
-            Pump(5000, Function() log.lv.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = "EX0001"))
+            SensorWindowTests.Pump(5000, Function() log.lv.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = "EX0001"))
             Assert.Contains(log.lv.Items.Cast(Of ListViewItem), Function(i) i.SubItems(1).Text = "EX0001" AndAlso i.SubItems(4).Text = "-15.000")
 
             Existing({}, Sub() s.ExistingWindowToolStripMenuItem.PerformClick())

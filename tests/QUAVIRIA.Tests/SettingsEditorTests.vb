@@ -13,14 +13,6 @@ Public Class SettingsEditorTests
     Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "SettingsEditor.Tests.hidsim")
     Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    Shared Sub Pump(ms As Integer)
-        Dim sw = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
     ' Runs act; each modal form that shows meanwhile goes to the next of answers.
     Shared Sub Answering(act As Action, ParamArray answers() As Action(Of Form))
         Dim seen As New HashSet(Of Form), n As Integer = 0
@@ -55,14 +47,14 @@ Public Class SettingsEditorTests
         Dim main As frmMain = QUAVIRIA.My.MyProject.Forms.frmMain
         Answering(Sub()
                       main.Show()
-                      Pump(700)
+                      SensorWindowTests.Pump(700)
                   End Sub, Sub(d)
                       DirectCast(d, dlgSensorSelection).cmdSelectAll.PerformClick()
                       DirectCast(d, dlgSensorSelection).OK_Button.PerformClick()
                   End Sub)
         Dim f = main.MdiChildren.OfType(Of frmSensor).Single
         f.Activate()
-        Pump(1500)
+        SensorWindowTests.Pump(1500)
         Assert.Same(f._snsrState, main.pg.SelectedObject)
         Return f
     End Function
@@ -81,7 +73,7 @@ Public Class SettingsEditorTests
             End Sub
             t.Start()
             act()
-            Pump(300)
+            SensorWindowTests.Pump(300)
         End Using
     End Sub
 
@@ -314,7 +306,7 @@ Public Class SettingsEditorTests
                 dlg.cmdSave.PerformClick()
                 Assert.Equal(2, dlg.lvFreqOffset.Items.Count)
                 dlg.cmdRename.PerformClick()
-                Pump(500) ' the rename is sent on its own thread
+                SensorWindowTests.Pump(500) ' the rename is sent on its own thread
                 Assert.Equal("Cable_2", dlg.lstTables.Items(2))
                 dlg.cmdOk.PerformClick()
             End Sub, Sub(d)

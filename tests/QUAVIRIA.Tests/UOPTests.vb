@@ -8,32 +8,6 @@ Imports Xunit
 Public Class UOPTests
     Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "UOP.Tests.hidsim")
 
-    Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
-        Dim sw = Stopwatch.StartNew()
-        Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Loop
-    End Sub
-
-    ' Runs act; each modal window it opens (dialog, message box) gets the next answer, in order.
-    Shared Sub Answering(act As Action, ParamArray answers() As Action(Of Form))
-        Dim seen As New HashSet(Of Form), n As Integer = 0
-        Using t As New Timer With {.Interval = 150}
-            AddHandler t.Tick, Sub()
-                                   Dim d = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not seen.Contains(x))
-                                   If d Is Nothing OrElse n = answers.Length Then Return
-                                   seen.Add(d)
-                                   Dim answer = answers(n)
-                                   n += 1
-                                   d.BeginInvoke(Sub() answer(d))
-                               End Sub
-            t.Start()
-            act()
-        End Using
-        Assert.Equal(answers.Length, n)
-    End Sub
-
     Shared Function Reply(m As Form, r As DialogResult, Optional titles As List(Of String) = Nothing) As Action(Of Form)
         Return Sub(d)
                    If titles IsNot Nothing Then titles.Add(d.Text)
@@ -66,18 +40,18 @@ Public Class UOPTests
     Shared Function Open(dBm As String) As frmSensor
         File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=UO0001" & vbLf & "HIDSIM_POWER=" & dBm & vbLf & "HIDSIM_NOISE=0" & vbLf)
         Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
-        Pump(800)
+        SensorWindowTests.Pump(800)
         Dim m As frmMain = QUAVIRIA.My.MyProject.Forms.frmMain
-        Answering(Sub()
+        SettingsEditorTests.Answering(Sub()
                       m.Show()
-                      Pump(3000, Function() m.MdiChildren.OfType(Of frmSensor).Any)
+                      SensorWindowTests.Pump(3000, Function() m.MdiChildren.OfType(Of frmSensor).Any)
                   End Sub, Sub(d)
                                For Each item As ListViewItem In DirectCast(d, dlgSensorSelection).lv.Items
                                    item.Checked = item.SubItems(1).Text = "UO0001"
                                Next
                                DirectCast(d, dlgSensorSelection).OK_Button.PerformClick()
                            End Sub)
-        Pump(1500)
+        SensorWindowTests.Pump(1500)
         Return m.MdiChildren.OfType(Of frmSensor).First
     End Function
 
@@ -92,9 +66,9 @@ Public Class UOPTests
                                End Sub
             t.Start()
             f.Close()
-            Pump(500)
+            SensorWindowTests.Pump(500)
             QUAVIRIA.My.MyProject.Forms.frmMain = Nothing ' disposes m
-            Pump(200)
+            SensorWindowTests.Pump(200)
         End Using
     End Sub
 
@@ -109,19 +83,19 @@ Public Class UOPTests
         Try
             f.mnuModeUOP.PerformClick()
             Assert.True(f.mnuUOP.Available And f.mnuStartUOP.Available)
-            Answering(Sub() f.SetUOPMeasurementIntervalToolStripMenuItem.PerformClick(),
+            SettingsEditorTests.Answering(Sub() f.SetUOPMeasurementIntervalToolStripMenuItem.PerformClick(),
                       Seconds(1))
             Assert.Equal(1.0, CDbl(Ask(f, "UOP:INT?")))
             f.SaveDataToolStripMenuItem1.PerformClick()
             Assert.Equal("BAS", Ask(f, "UOP:ACT?"))
             Assert.True(f.mnuHaltUOP.Available And Not f.cmdRetrieveUOP.Enabled)
-            Pump(2500)
+            SensorWindowTests.Pump(2500)
             f.mnuHaltUOP.PerformClick()
             Assert.Equal("OFF", Ask(f, "UOP:ACT?"))
             Assert.Equal("UOP Halted", f.lblUOPInProgress.Text)
 
             Dim first As Integer, last As Integer
-            Answering(Sub() f.cmdRetrieveUOP.PerformClick(),
+            SettingsEditorTests.Answering(Sub() f.cmdRetrieveUOP.PerformClick(),
                       Sub(d)
                           Dim s = DirectCast(d, frmUOPRetrievalSetup)
                           first = s.FirstRecord.Index : last = s.LastRecord.Index
@@ -143,7 +117,7 @@ Public Class UOPTests
             ' Send to a new logger.
             data.DBmToolStripMenuItem.PerformClick()
             data.SendToNewLoggerToolStripMenuItem.PerformClick()
-            Pump(500)
+            SensorWindowTests.Pump(500)
             Dim lg = f.MdiParent.MdiChildren.OfType(Of frmLogger).Last
             Assert.Equal(last, lg.lv.Items.Count)
             lg.Close()
@@ -151,9 +125,9 @@ Public Class UOPTests
             ' Save and the log export write the rows to the file chosen.
             Dim saved = Path.Combine(Path.GetTempPath(), "uop_saved.txt"), logged = Path.Combine(Path.GetTempPath(), "uop_log.txt")
             File.Delete(saved) : File.Delete(logged)
-            Answering(Sub() data.SaveToolStripMenuItem.PerformClick(), SaveAs(saved))
+            SettingsEditorTests.Answering(Sub() data.SaveToolStripMenuItem.PerformClick(), SaveAs(saved))
             Assert.Equal(last, File.ReadAllLines(saved).Length)
-            Answering(Sub() data.ExportToLogFileToolStripMenuItem.PerformClick(), SaveAs(logged))
+            SettingsEditorTests.Answering(Sub() data.ExportToLogFileToolStripMenuItem.PerformClick(), SaveAs(logged))
             Dim lines = File.ReadAllLines(logged)
             Assert.Equal(last + 1, lines.Length)
             Assert.Equal("UO0001", lines(1).Split(vbTab)(1))
@@ -169,19 +143,19 @@ Public Class UOPTests
         Try
             f.mnuModeUOP.PerformClick()
             f.SaveDataToolStripMenuItem1.PerformClick()
-            Pump(1200)
+            SensorWindowTests.Pump(1200)
             f.mnuHaltUOP.PerformClick()
             Dim n = CInt(Ask(f, "UOP:RBAC?").Split(vbLf)(0))
             Assert.True(n >= 1)
-            Answering(Sub() f.cmdClearUOP.PerformClick(), Reply(f, DialogResult.Yes))
+            SettingsEditorTests.Answering(Sub() f.cmdClearUOP.PerformClick(), Reply(f, DialogResult.Yes))
             Assert.Equal("0", Ask(f, "UOP:RBAC?"))
 
             f.DoNotSaveDataToolStripMenuItem1.PerformClick()
             Assert.Equal("NSAV", Ask(f, "UOP:ACT?"))
-            Pump(1200)
+            SensorWindowTests.Pump(1200)
             f.mnuHaltUOP.PerformClick()
             Dim titles As New List(Of String)
-            Answering(Sub() f.cmdRetrieveUOP.PerformClick(), Reply(f, DialogResult.OK, titles))
+            SettingsEditorTests.Answering(Sub() f.cmdRetrieveUOP.PerformClick(), Reply(f, DialogResult.OK, titles))
             Assert.Equal({"Retrieve UOP Data"}, titles)
             Assert.Empty(f.MdiParent.MdiChildren.OfType(Of frmUOPData))
         Finally
@@ -195,13 +169,13 @@ Public Class UOPTests
         Dim f = Open("-20")
         Try
             f.mnuModeUOP.PerformClick()
-            Answering(Sub() f.UOPTimerToolStripMenuItem.PerformClick(),
+            SettingsEditorTests.Answering(Sub() f.UOPTimerToolStripMenuItem.PerformClick(),
                       Seconds(1.5))
             Assert.Equal("Set UOP Timer (1.500 sec)", f.UOPTimerToolStripMenuItem.Text)
             f.mnuEnableUOPTimer.PerformClick()
             f.DoNotSaveDataToolStripMenuItem1.PerformClick()
             Assert.True(f.mnuHaltUOP.Available)
-            Pump(4000, Function() Not f.mnuHaltUOP.Available)
+            SensorWindowTests.Pump(4000, Function() Not f.mnuHaltUOP.Available)
             Assert.False(f.mnuHaltUOP.Available)
             Assert.Equal("OFF", Ask(f, "UOP:ACT?"))
         Finally

@@ -158,10 +158,10 @@ Partial Public Class frmSensor
                         ' value is put back once the loop finishes.
                         Dim sav_sens_tmo As Integer = _snsr.tmo
                         _snsr.tmo = 15000 '15 seconds
-                        ' Batches start every 1000 records and each asks for 1000. With startRec 1
-                        ' and count 2500 the loop runs for rec = 1, 1001 and 2001.
-                        For rec As Integer = startRec To startRec + count Step 1000
-                            needCmd = "UOP:RBAC? " & rec.ToString & "," & 1000.ToString
+                        ' Batches start every 1000 records and each asks for up to 1000. With
+                        ' startRec 1 and count 2500 the loop runs for rec = 1, 1001 and 2001 (500).
+                        For rec As Integer = startRec To startRec + count - 1 Step 1000
+                            needCmd = "UOP:RBAC? " & rec.ToString & "," & Math.Min(1000, startRec + count - rec).ToString
                             returnData = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, needCmd)
                             buf = returnData.rtnData
 

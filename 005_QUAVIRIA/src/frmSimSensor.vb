@@ -387,8 +387,8 @@ Public Class frmSimSensor
     End Sub
     Private WithEvents frmTrace As frmTrace
     Public _traceStart_sec As Single
-    Public _traceWidth_sec As Single
-    Public _traceLength As Integer
+    Public _traceWidth_sec As Single = 0.1                   ' 100 ms: the 25 ms pulse shows after the trace's midpoint
+    Public _traceLength As Integer = DEFAULT_TRACE_LEN
     Private _trace() As PointF
     Public Const DEFAULT_TRACE_LEN As Integer = 1000
     Public Function GenerateSimulatedTrace(ByVal numPts As Integer, ByVal avgNoisePwr As Single, ByVal noisePwrRng As Single) As PointF()
@@ -1134,6 +1134,14 @@ Public Class frmSimSensor
     End Sub
 
     Private Sub mnuModeNormal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuModeNormal.Click
+        Me.snsrMode = SENSOR_MODES.NML
+    End Sub
+
+    ''' <summary>
+    ''' Closing the trace window leaves the trace mode; the next trace opens a new one.
+    ''' </summary>
+    Private Sub frmTrace_TraceWindowClosing(ByVal frm As frmTrace) Handles frmTrace.TraceWindowClosing
+        frmTrace = Nothing
         Me.snsrMode = SENSOR_MODES.NML
     End Sub
 

@@ -123,7 +123,7 @@ Public Class frmStripChart
     End Sub
 
     Public Sub RemoveSource(ByVal source As IMeasurementSource) Implements IMeasurementSink.RemoveSource
-        If Me.MS.Count > 0 Then
+        If Not IsNothing(Me.MS) AndAlso Me.MS.Count > 0 Then
             If Me.MS.Contains(source.SN) Then
                 RemoveHandler source.NewData, AddressOf Me.NewData
                 Me.MS.Remove(source.SN)

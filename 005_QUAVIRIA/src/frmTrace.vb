@@ -107,10 +107,16 @@ Public Class frmTrace
         ' _traceState is only created here, so frmParent must be assigned before the form is
         ' shown. Handlers that use _traceState, such as NewData and TriggerLevelFinalized, expect
         ' Shown to have run first.
-        _traceState = New CSensorState_Trace(frmParent, frmParent._snsr)
-        ' The button's initial state follows the parent's SingleTrigger setting, not the radio
-        ' buttons.
-        cmdSingleSweep.Enabled = frmParent.SingleTrigger
+        ' A simulated sensor's trace (frmSimSensor) has no frmParent: no sensor to set or trigger.
+        If IsNothing(frmParent) Then
+            GroupBox2.Enabled = False
+            _sweepTimeSetOnce = True
+        Else
+            _traceState = New CSensorState_Trace(frmParent, frmParent._snsr)
+            ' The button's initial state follows the parent's SingleTrigger setting, not the radio
+            ' buttons.
+            cmdSingleSweep.Enabled = frmParent.SingleTrigger
+        End If
         If (cmdSingleSweep.Enabled = True) Then
             cmdSingleSweep.ButtonBackColor = Color.Green
             cmdSingleSweep.ButtonTextColor = Color.White
@@ -726,6 +732,7 @@ Public Class frmTrace
     ''' refreshes pgTrace so the new value is shown.
     ''' </summary>
     Private Sub xyDisplay_TriggerLevelFinalized(ByVal trgVal As Single) Handles xyDisplay.TriggerLevelFinalized
+        If IsNothing(_traceState) Then Exit Sub
         _traceState.TriggerLevel = trgVal
         pgTrace.Refresh()
     End Sub
@@ -807,7 +814,7 @@ Public Class frmTrace
         If IsNothing(_traceToSave) = False Then
             strb.AppendLine("PMA-12 TRACE 1.1")
             strb.AppendLine("LANG 1.1:" & System.Threading.Thread.CurrentThread.CurrentCulture.Name)
-            strb.AppendLine("SN: " & _traceState.SerialNumber)
+            strb.AppendLine("SN: " & IIf(IsNothing(_traceState), "", _traceState.SerialNumber))
             strb.AppendLine("X" & ControlChars.Tab & "Y")
             For Each XYVal As PointF In _traceToSave
                 strb.Append(XYVal.X.ToString & ControlChars.Tab & XYVal.Y.ToString("F3") & ControlChars.CrLf)

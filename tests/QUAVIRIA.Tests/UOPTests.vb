@@ -131,6 +131,51 @@ Public Class UOPTests
             Dim lines = File.ReadAllLines(logged)
             Assert.Equal(last + 1, lines.Length)
             Assert.Equal("UO0001", lines(1).Split(vbTab)(1))
+
+            ' Send to a new strip chart: one trace, a point a second.
+            Dim sc = SendToTests.Opened(Of frmStripChart)(f.MdiParent, Sub() data.SendToNewStripChartToolStripMenuItem.PerformClick())
+            Dim pts = sc.UStripChart1._traces.Single._trace
+            Assert.Equal(last, pts.Length)
+            Assert.Equal(New PointF(1, -20), New PointF(CSng(Math.Round(pts(1).X, 2)), pts(1).Y))
+            ' (left open: the sensor window, closing, passes over a chart with no sources)
+
+            ' The strip chart export writes the rows selected: index, seconds from the first, value.
+            Dim charted = Path.Combine(Path.GetTempPath(), "uop_chart.txt")
+            File.Delete(charted)
+            ' (every row selected, as a shift-click does: Select All's SendKeys reaches no window here)
+            data.lv.Items.Cast(Of ListViewItem).ToList.ForEach(Sub(i) i.Selected = True)
+            SettingsEditorTests.Answering(Sub() data.ExportToStripChartFileToolStripMenuItem.PerformClick(), SaveAs(charted))
+            lines = File.ReadAllLines(charted)
+            Assert.Equal({"PMA-12 Strip Chart, 1.0", "SN: UO0001"}, lines.Take(2))
+            Assert.StartsWith("Start: ", lines(2))
+            Assert.Equal("1" & vbTab & "0.000" & vbTab & "-20.000", lines(3))
+            Assert.Equal(last, lines.Length - 3)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' Over a thousand records come in batches of 1000 behind the progress window once the time
+    ' estimate is accepted; the range chosen (from 51, 1050 records) is what arrives.
+    <Fact>
+    Sub MoreThanAThousandComeInBatchesBehindTheProgressWindow()
+        Dim f = Open("-20")
+        Try
+            f.mnuModeUOP.PerformClick()
+            f.SaveDataToolStripMenuItem1.PerformClick() ' UOP:INT 0: a record every 10 ms
+            SensorWindowTests.Pump(11500)
+            f.mnuHaltUOP.PerformClick()
+            Dim titles As New List(Of String)
+            SettingsEditorTests.Answering(Sub() f.cmdRetrieveUOP.PerformClick(),
+                      Sub(d)
+                          Dim s = DirectCast(d, frmUOPRetrievalSetup)
+                          s.udFirst.Value = 51 : s.udCount.Value = 1050
+                          s.cmdOK.PerformClick()
+                      End Sub, Reply(f, DialogResult.Yes, titles))
+            Assert.Equal({"UOP Retrieve Data"}, titles)
+            Assert.Equal(2, Application.OpenForms.OfType(Of frmUOPProgress).Single.pb.Value)
+            Dim data = f.MdiParent.MdiChildren.OfType(Of frmUOPData).Single
+            Assert.Equal(Enumerable.Range(51, 1050).Select(Function(i) i.ToString("0000000")), data.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
         Finally
             Close(f)
         End Try

@@ -814,7 +814,7 @@ Public Class frmTrace
         If IsNothing(_traceToSave) = False Then
             strb.AppendLine("PMA-12 TRACE 1.1")
             strb.AppendLine("LANG 1.1:" & System.Threading.Thread.CurrentThread.CurrentCulture.Name)
-            strb.AppendLine("SN: " & IIf(IsNothing(_traceState), "", _traceState.SerialNumber))
+            strb.AppendLine("SN: " & If(IsNothing(_traceState), "", _traceState.SerialNumber))
             strb.AppendLine("X" & ControlChars.Tab & "Y")
             For Each XYVal As PointF In _traceToSave
                 strb.Append(XYVal.X.ToString & ControlChars.Tab & XYVal.Y.ToString("F3") & ControlChars.CrLf)

@@ -129,6 +129,8 @@ Public Class SimSensorTests
             Assert.Matches("^[0-9.]+ ms, -?[0-9.]+ dBm$", TraceWindowTests.Value(t, R.MKR_1))
             Assert.Matches("^-?[0-9.]+ dBm$", TraceWindowTests.Value(t, R.GATE_POWER))
             Assert.Equal("Gate", s.lblTraceGate.Text)
+            t.cmdCopyDataToClipboard.PerformClick() ' no sensor, no serial number
+            Assert.Equal({"PMA-12 TRACE 1.1", "SN: "}, Clipboard.GetText().Split({vbCrLf, vbLf}, StringSplitOptions.None).Where(Function(l, i) i <> 1).Take(2))
 
             t.Close()
             Assert.Equal(SENSOR_MODES.NML, s.snsrMode)

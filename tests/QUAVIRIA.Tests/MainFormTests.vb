@@ -13,26 +13,12 @@ Public Class MainFormTests
         SensorWindowTests.Pump(800) ' the stand-in looks for changes every half second
     End Sub
 
-    ' Runs act; the first sensor selection dialog that shows is handed to answer, which must close it.
-    Shared Sub Answering(answer As Action(Of dlgSensorSelection), act As Action)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   Dim d = Application.OpenForms.OfType(Of dlgSensorSelection).FirstOrDefault(Function(f) f.Visible)
-                                   If d Is Nothing Then Return
-                                   t.Stop()
-                                   answer(d)
-                               End Sub
-            t.Start()
-            act()
-        End Using
-    End Sub
-
     ' Starts frmMain with these sensors present; at start it offers them and answer picks.
     Shared Function Start(serials As String, answer As Action(Of dlgSensorSelection)) As frmMain
         Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
         Sensors(serials)
         Dim m As frmMain = Global.QUAVIRIA.My.MyProject.Forms.frmMain
-        Answering(answer, Sub() m.Show())
+        SensorWindowTests.Answering(answer, Sub() m.Show())
         Application.DoEvents()
         Return m
     End Function
@@ -82,10 +68,7 @@ Public Class MainFormTests
             Dim sim = OpenSim(m)
             Assert.Equal("999", sim.SN.Substring(0, 3))
             Assert.Equal(sim.SN, Serials(m.tvDevices))
-            Dim readings As New List(Of Double)
-            AddHandler DirectCast(sim, IMeasurementSource).NewData, Sub(s, v) readings.Add(v)
-            DirectCast(m.PropertyPageObject, CSimSensorState).SimulatedPower = -30
-            SensorWindowTests.Pump(3000, Function() readings.Count >= 3)
+            Dim readings = SensorWindowTests.Readings(sim, 3, Sub() DirectCast(m.PropertyPageObject, CSimSensorState).SimulatedPower = -30, 3000)
             Assert.InRange(readings.Last, -30.6, -29.4) ' 1 dB peak to peak
         End Using
     End Sub
@@ -132,20 +115,20 @@ Public Class MainFormTests
             Dim sim1 = OpenSim(m), sim2 = OpenSim(m)
             Dim meas As New frmMeasurement
             Dim rows As Integer, multi As Boolean = True
-            Answering(Sub(d)
+            SensorWindowTests.Answering(Of dlgSensorSelection)(Sub(d)
                           rows = d.lv.Items.Count : multi = d.lv.MultiSelect
                           Pick(d, sim2.SN)
                       End Sub, Sub() m.SelectMeasurementIncidentSensor(meas))
             Assert.Equal(2, rows)
             Assert.False(multi)
             Assert.Same(sim2, meas.IncidentSensor)
-            Answering(AddressOf Cancel, Sub() m.SelectMeasurementReflectedSensor(meas))
+            SensorWindowTests.Answering(Of dlgSensorSelection)(AddressOf Cancel, Sub() m.SelectMeasurementReflectedSensor(meas))
             Assert.Null(meas.ReflectedSensor)
 
             Dim logger As New frmLogger With {.MdiParent = m}
             logger.Show()
             Dim preselected As String = Nothing
-            Answering(Sub(d)
+            SensorWindowTests.Answering(Of dlgSensorSelection)(Sub(d)
                           preselected = d.lv.SelectedItems(0).SubItems(1).Text
                           Pick(d, sim2.SN)
                       End Sub, Sub() m.ReDoSensors(logger, sim1.SN & vbTab))

@@ -59,8 +59,8 @@ Public Class SensorWindowTests
         GetType(frmSensor).GetMethod("frmSensor_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {f, New KeyEventArgs(k)})
     End Sub
 
-    ' Readings the window hands its sinks (dBm).
-    Shared Function Readings(f As frmSensor, n As Integer, act As Action, Optional ms As Integer = 5000) As List(Of Double)
+    ' Readings the window (a sensor's or a simulated one's) hands its sinks (dBm).
+    Shared Function Readings(f As IMeasurementSource, n As Integer, act As Action, Optional ms As Integer = 5000) As List(Of Double)
         Dim got As New List(Of Double)
         Dim h As IMeasurementSource.NewDataEventHandler = Sub(s, v) got.Add(v)
         AddHandler f.NewData, h

@@ -31,11 +31,11 @@ Public Class SettingsEditorTests
         Assert.Equal(answers.Length, n)
     End Sub
 
-    ' A message box answered OK; its title kept in title.
-    Shared Function Box(Optional title As List(Of String) = Nothing) As Action(Of Form)
+    ' A message box answered OK (or this result); its title kept in title.
+    Shared Function Box(Optional title As List(Of String) = Nothing, Optional result As DialogResult = DialogResult.OK) As Action(Of Form)
         Return Sub(m)
                    If title IsNot Nothing Then title.Add(m.Text)
-                   m.DialogResult = DialogResult.OK
+                   m.DialogResult = result
                End Sub
     End Function
 

@@ -9,17 +9,6 @@ Imports C = QUAVIRIA.frmTrace.DATA_COLUMNS
 ' no averaging), driven through its menus and its property grid object.
 Public Class SimSensorTests
 
-    ' Readings the window hands its sinks (dBm) while act runs, until n or ms.
-    Shared Function Readings(s As frmSimSensor, n As Integer, act As Action, Optional ms As Integer = 4000) As List(Of Double)
-        Dim got As New List(Of Double)
-        Dim h As IMeasurementSource.NewDataEventHandler = Sub(o, v) got.Add(v)
-        AddHandler s.NewData, h
-        act()
-        SensorWindowTests.Pump(ms, Function() got.Count >= n)
-        RemoveHandler s.NewData, h
-        Return got
-    End Function
-
     ' 3 dB peak to peak spreads -20 dBm uniformly in mW between 2/3 and 4/3 of 0.01 mW; ten
     ' averages then hold the readings far closer together.
     <Fact>
@@ -28,11 +17,11 @@ Public Class SimSensorTests
         Try
             Dim s = SendToTests.Sim(m, -20)
             s._snsrState.Pk2PkSignalNoise = 3
-            Dim raw = Readings(s, 15, Sub() Return)
+            Dim raw = SensorWindowTests.Readings(s, 15, Sub() Return)
             Dim r = 10 ^ 0.3, hi = 10 * Math.Log10(0.01 * 2 * r / (1 + r)), lo = 10 * Math.Log10(0.01 * 2 / (1 + r))
             Assert.All(raw, Sub(v) Assert.InRange(v, lo - 0.01, hi + 0.01))
             s._snsrState.Averages = 10
-            Dim avg = Readings(s, 25, Sub() Return).Skip(15).ToList
+            Dim avg = SensorWindowTests.Readings(s, 25, Sub() Return).Skip(15).ToList
             Assert.True(avg.Max - avg.Min < (raw.Max - raw.Min) / 2, String.Join(" ", avg))
             Assert.InRange(avg.Average, -21.0, -19.0)
         Finally
@@ -47,11 +36,11 @@ Public Class SimSensorTests
             Dim s = SendToTests.Sim(m, -15)
             s.mnuTSSingle.PerformClick()
             Assert.True(s.cmdMeas.Enabled)
-            Assert.Empty(Readings(s, 1, Sub() Return, 600))
-            Assert.Equal({-15.0}, Readings(s, 2, Sub() s.cmdMeas.PerformClick(), 600).Select(Function(v) Math.Round(v, 3)))
+            Assert.Empty(SensorWindowTests.Readings(s, 1, Sub() Return, 600))
+            Assert.Equal({-15.0}, SensorWindowTests.Readings(s, 2, Sub() s.cmdMeas.PerformClick(), 600).Select(Function(v) Math.Round(v, 3)))
             s.mnuTSContinuous.PerformClick()
             Assert.False(s.cmdMeas.Enabled)
-            Assert.Equal(3, Readings(s, 3, Sub() Return).Count)
+            Assert.Equal(3, SensorWindowTests.Readings(s, 3, Sub() Return).Count)
         Finally
             SendToTests.CloseAll(m)
         End Try
@@ -66,11 +55,11 @@ Public Class SimSensorTests
             Dim s = SendToTests.Sim(m, -25)
             SendToTests.Reply("OK", Sub() SendToTests.FileDialog(file, Sub() s.mnuSendDataToFile.PerformClick()))
             Assert.True(s.mnuLogOverwriteEnabled.Enabled And s.mnuLogAppendEnabled.Enabled)
-            Readings(s, 3, Sub() s.mnuLogOverwriteEnabled.PerformClick())
+            SensorWindowTests.Readings(s, 3, Sub() s.mnuLogOverwriteEnabled.PerformClick())
             s.mnuLogOverwriteEnabled.PerformClick()
             Dim first = IO.File.ReadAllLines(file)
             Assert.Equal("PMA-12 Log" & vbTab & "1.0", first(0))
-            Readings(s, 2, Sub() s.mnuLogAppendEnabled.PerformClick())
+            SensorWindowTests.Readings(s, 2, Sub() s.mnuLogAppendEnabled.PerformClick())
             s.mnuLogAppendEnabled.PerformClick()
             Dim lines = IO.File.ReadAllLines(file)
             Assert.Equal(first, lines.Take(first.Length))

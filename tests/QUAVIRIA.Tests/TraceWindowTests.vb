@@ -164,20 +164,6 @@ Public Class TraceWindowTests
         End Try
     End Sub
 
-    ' Mono's file dialog: the name typed into its name box, then Save.
-    Shared Sub SaveAs(d As Form, name As String)
-        Dim controls As New List(Of Control)
-        Dim walk As Action(Of Control) = Sub(c)
-                                             controls.Add(c)
-                                             For Each x As Control In c.Controls
-                                                 walk(x)
-                                             Next
-                                         End Sub
-        walk(d)
-        controls.OfType(Of ComboBox).First(Function(c) c.Text.Contains("_")).Text = name
-        controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
-    End Sub
-
     <Fact>
     Sub CopySaveDataAndSaveImage()
         Dim t = OpenTrace("-3.5")
@@ -195,9 +181,9 @@ Public Class TraceWindowTests
 
             Dim txt = Path.Combine(Path.GetTempPath(), "trace_test.txt"), gif = Path.Combine(Path.GetTempPath(), "trace_test.gif")
             File.Delete(txt) : File.Delete(gif)
-            SensorWindowTests.Answering(Of Form)(Sub(d) SaveAs(d, txt), Sub() t.cmdSaveDataToFile.PerformClick(), "DialogForm")
+            SendToTests.FileDialog(txt, Sub() t.cmdSaveDataToFile.PerformClick())
             Assert.Equal(Clipboard.GetText(), File.ReadAllText(txt))
-            SensorWindowTests.Answering(Of Form)(Sub(d) SaveAs(d, gif), Sub() t.cmdSaveImageToFile.PerformClick(), "DialogForm")
+            SendToTests.FileDialog(gif, Sub() t.cmdSaveImageToFile.PerformClick())
             Using img = Image.FromFile(gif)
                 Assert.Equal(ImageFormat.Gif.Guid, img.RawFormat.Guid)
                 Assert.Equal(t.xyDisplay.Size, img.Size)

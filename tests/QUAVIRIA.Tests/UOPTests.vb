@@ -8,26 +8,6 @@ Imports Xunit
 Public Class UOPTests
     Shared ReadOnly Settings As String = Path.Combine(Path.GetTempPath(), "UOP.Tests.hidsim")
 
-    Shared Function Reply(m As Form, r As DialogResult, Optional titles As List(Of String) = Nothing) As Action(Of Form)
-        Return Sub(d)
-                   If titles IsNot Nothing Then titles.Add(d.Text)
-                   d.DialogResult = r
-               End Sub
-    End Function
-
-    ' A file dialog answered with this file: its name box filled in, its Save button clicked.
-    Shared Function SaveAs(file As String) As Action(Of Form)
-        Return Sub(d)
-                   Dim all = Controls(d).ToList
-                   all.OfType(Of ComboBox).First(Function(c) c.Text.EndsWith(".txt")).Text = file
-                   all.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
-               End Sub
-    End Function
-
-    Shared Function Controls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Controls(x)))
-    End Function
-
     ' dlgUOPTimer answered with these seconds.
     Shared Function Seconds(v As Double) As Action(Of Form)
         Return Sub(d)
@@ -58,18 +38,11 @@ Public Class UOPTests
     ' UOP halted and its memory cleared in the sensor (unless kept); frmMain closed, any sensor selection it offers cancelled.
     Shared Sub Close(f As frmSensor, Optional keep As Boolean = False)
         If Not keep Then f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "UOP:ACT OFF;UOP:ACT RESET")
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each d In Application.OpenForms.OfType(Of dlgSensorSelection).Where(Function(x) x.Visible).ToList
-                                       d.BeginInvoke(Sub() d.Cancel_Button.PerformClick())
-                                   Next
-                               End Sub
-            t.Start()
-            f.Close()
-            SensorWindowTests.Pump(500)
-            QUAVIRIA.My.MyProject.Forms.frmMain = Nothing ' disposes m
-            SensorWindowTests.Pump(200)
-        End Using
+        SettingsEditorTests.Dismissing(Sub()
+                                           f.Close()
+                                           SensorWindowTests.Pump(500)
+                                           QUAVIRIA.My.MyProject.Forms.frmMain = Nothing ' disposes m
+                                       End Sub)
     End Sub
 
     Shared Function Ask(f As frmSensor, q As String) As String
@@ -125,9 +98,9 @@ Public Class UOPTests
             ' Save and the log export write the rows to the file chosen.
             Dim saved = Path.Combine(Path.GetTempPath(), "uop_saved.txt"), logged = Path.Combine(Path.GetTempPath(), "uop_log.txt")
             File.Delete(saved) : File.Delete(logged)
-            SettingsEditorTests.Answering(Sub() data.SaveToolStripMenuItem.PerformClick(), SaveAs(saved))
+            SendToTests.FileDialog(saved, Sub() data.SaveToolStripMenuItem.PerformClick())
             Assert.Equal(last, File.ReadAllLines(saved).Length)
-            SettingsEditorTests.Answering(Sub() data.ExportToLogFileToolStripMenuItem.PerformClick(), SaveAs(logged))
+            SendToTests.FileDialog(logged, Sub() data.ExportToLogFileToolStripMenuItem.PerformClick())
             Dim lines = File.ReadAllLines(logged)
             Assert.Equal(last + 1, lines.Length)
             Assert.Equal("UO0001", lines(1).Split(vbTab)(1))
@@ -144,7 +117,7 @@ Public Class UOPTests
             File.Delete(charted)
             ' (every row selected, as a shift-click does: Select All's SendKeys reaches no window here)
             data.lv.Items.Cast(Of ListViewItem).ToList.ForEach(Sub(i) i.Selected = True)
-            SettingsEditorTests.Answering(Sub() data.ExportToStripChartFileToolStripMenuItem.PerformClick(), SaveAs(charted))
+            SendToTests.FileDialog(charted, Sub() data.ExportToStripChartFileToolStripMenuItem.PerformClick())
             lines = File.ReadAllLines(charted)
             Assert.Equal({"PMA-12 Strip Chart, 1.0", "SN: UO0001"}, lines.Take(2))
             Assert.StartsWith("Start: ", lines(2))
@@ -171,7 +144,7 @@ Public Class UOPTests
                           Dim s = DirectCast(d, frmUOPRetrievalSetup)
                           s.udFirst.Value = 51 : s.udCount.Value = 1050
                           s.cmdOK.PerformClick()
-                      End Sub, Reply(f, DialogResult.Yes, titles))
+                      End Sub, SettingsEditorTests.Box(titles, DialogResult.Yes))
             Assert.Equal({"UOP Retrieve Data"}, titles)
             Assert.Equal(2, Application.OpenForms.OfType(Of frmUOPProgress).Single.pb.Value)
             Dim data = f.MdiParent.MdiChildren.OfType(Of frmUOPData).Single
@@ -192,7 +165,7 @@ Public Class UOPTests
             f.mnuHaltUOP.PerformClick()
             Dim n = CInt(Ask(f, "UOP:RBAC?").Split(vbLf)(0))
             Assert.True(n >= 1)
-            SettingsEditorTests.Answering(Sub() f.cmdClearUOP.PerformClick(), Reply(f, DialogResult.Yes))
+            SettingsEditorTests.Answering(Sub() f.cmdClearUOP.PerformClick(), SettingsEditorTests.Box(result:=DialogResult.Yes))
             Assert.Equal("0", Ask(f, "UOP:RBAC?"))
 
             f.DoNotSaveDataToolStripMenuItem1.PerformClick()
@@ -200,7 +173,7 @@ Public Class UOPTests
             SensorWindowTests.Pump(1200)
             f.mnuHaltUOP.PerformClick()
             Dim titles As New List(Of String)
-            SettingsEditorTests.Answering(Sub() f.cmdRetrieveUOP.PerformClick(), Reply(f, DialogResult.OK, titles))
+            SettingsEditorTests.Answering(Sub() f.cmdRetrieveUOP.PerformClick(), SettingsEditorTests.Box(titles))
             Assert.Equal({"Retrieve UOP Data"}, titles)
             Assert.Empty(f.MdiParent.MdiChildren.OfType(Of frmUOPData))
         Finally

@@ -37,9 +37,15 @@ Public Class MainFormTests
         d.Cancel_Button.PerformClick()
     End Function
 
+    ' A simulated sensor as frmMain's tool button opens it. Its serial is 999 and Rnd's 0 to 100:
+    ' one that drew the serial of another open one is closed (its node dropped) and drawn again.
     Shared Function OpenSim(m As frmMain) As frmSimSensor
         m.tsbSimSensor.PerformClick()
-        Return m.MdiChildren.OfType(Of frmSimSensor).Last
+        Dim s = m.MdiChildren.OfType(Of frmSimSensor).Last
+        If m.MdiChildren.OfType(Of frmSimSensor).Count(Function(o) o.SN = s.SN) = 1 Then Return s
+        s.Close()
+        m.RefreshDeviceList(False)
+        Return OpenSim(m)
     End Function
 
     Shared Function Serials(tv As TreeView) As String

@@ -31,12 +31,9 @@ Public Class SendToTests
         Return m
     End Function
 
-    ' A simulated sensor as frmMain's tool button opens it, at a steady level.
+    ' A simulated sensor as frmMain's tool button opens it (MainFormTests.OpenSim), at a steady level.
     Shared Function Sim(m As frmMain, dBm As Double) As frmSimSensor
-        m.tsbSimSensor.PerformClick()
-        Dim s = m.MdiChildren.OfType(Of frmSimSensor).Last
-        ' Its serial is 999 and Rnd's 0 to 100: another one open may have drawn the same.
-        If m.MdiChildren.OfType(Of frmSimSensor).Count(Function(o) o.SN = s.SN) > 1 Then s.Close() : Return Sim(m, dBm)
+        Dim s = MainFormTests.OpenSim(m)
         s._snsrState.Averages = 1
         s._snsrState.Pk2PkSignalNoise = 0
         s._snsrState.SimulatedPower = dBm

@@ -101,7 +101,7 @@ static const struct { const char *hdr; const char *def; } setting_table[] = {
     { "UOP:INT",       "0"    },  /* seconds between UOP records; 0: as fast as it measures */
     { "TRAC:STAT",     "0"    },
     { "SENS:TRAC:TIME", "0.01" },  /* trace (sweep) time, seconds */
-    { "SENS:CORR:CSET2:STAT", "0" }, /* offset table applied (SENS:CORR:CSET2 picks it) */
+    { "SENS:CORR:CSET2:STAT", "0" }, /* offset table applied (SENS:CORR:CSET2 picks it, on) */
 };
 #define NSETTINGS ((int)(sizeof setting_table / sizeof setting_table[0]))
 
@@ -168,9 +168,10 @@ static void reply_reading(sensor *s)
     if (watts) v = pow(10.0, v / 10.0) / 1000.0;
     if (strncmp(setting_get(s, "FORM"), "REAL", 4) == 0) {
         float f = (float)v;                      /* x86: already little-endian */
-        unsigned char blk[3 + sizeof f];
-        memcpy(blk, "#14", 3);
+        unsigned char blk[3 + sizeof f + 1];     /* and the linefeed after the block, which */
+        memcpy(blk, "#14", 3);                   /* HID_SICL's iblread drops */
         memcpy(blk + 3, &f, sizeof f);
+        blk[3 + sizeof f] = '\n';
         reply_bytes(blk, sizeof blk);
     } else {
         char t[64];
@@ -423,13 +424,16 @@ static void q_cat_tabl(sensor *s, char *arg)
         n += snprintf(t + n, sizeof t - n, ",\"%s,TABL,%d\"", s->tbl[i].name, 3 * (s->tbl[i].nfreq + s->tbl[i].ngain));
     reply_text(t);
 }
-/* SENS:CORR:CSET2[:SEL] "name": a table with as many gains as frequencies (at least one) */
+/* SENS:CORR:CSET2[:SEL] "name": a table with as many gains as frequencies (at least one); the
+   table selected is applied (SENS:CORR:CSET2:STAT on), as the programs select a table to apply it */
 static void c_cset2(sensor *s, char *arg)
 {
-    int i = table_arg(s, arg);
+    int i = table_arg(s, arg), st = 0;
     if (i < 0) return;
     if (s->tbl[i].nfreq == 0 || s->tbl[i].nfreq != s->tbl[i].ngain) { push_error(s, -224, "Illegal parameter value"); return; }
     s->cset2 = i;
+    while (strcmp(setting_table[st].hdr, "SENS:CORR:CSET2:STAT") != 0) st++;
+    free(s->setting[st]); s->setting[st] = strdup("1");
 }
 static void q_cset2(sensor *s, char *arg) { (void)arg; reply_text(s->cset2 < 0 ? "\"\"" : s->tbl[s->cset2].name); }
 

@@ -392,17 +392,15 @@ static MonoMethod *method(MonoClass *k, const char *name, int nparams)
 }
 
 /* Posts the message to every top-level window Mono's Windows Forms knows (its Hwnd table), as
-   Windows broadcasts it to all top-level windows, hidden ones too. */
-/* Exported by Mono's runtime but declared in no installed header. A plain mono_thread_attach /
- * mono_thread_detach here left the collector waiting on this thread for good. */
-void *mono_threads_attach_coop(MonoDomain *domain, void **dummy);
-void mono_threads_detach_coop(void *cookie, void **dummy);
-
-static void post_device_change(void)
+   Windows broadcasts it to all top-level windows, hidden ones too. It runs on a thread of its
+   own that attaches to Mono, posts, detaches and ends: a thread that stays attached (as the
+   watcher did) is one that Mono waits for at exit, and no program ended after a device change. */
+static void *post_device_change(void *arg)
 {
+    (void)arg;
     MonoDomain *domain = mono_get_root_domain();
-    if (!domain) return;
-    void *dummy, *cookie = mono_threads_attach_coop(domain, &dummy);
+    if (!domain) return NULL;
+    MonoThread *self = mono_thread_attach(domain);
     MonoImage *img = NULL;
     mono_assembly_foreach((MonoFunc)find_swf, &img);
     MonoClass *hwnd = img ? mono_class_from_name(img, "System.Windows.Forms", "Hwnd") : NULL;
@@ -440,7 +438,8 @@ static void post_device_change(void)
             mono_runtime_invoke(post, NULL, pargs, &e2);
         }
     }
-    mono_threads_detach_coop(cookie, &dummy);
+    mono_thread_detach(self);
+    return NULL;
 }
 
 /* Every half second: when the settings change which sensors are present, or a sensor rebooted,
@@ -459,7 +458,9 @@ static void *watch(void *arg)
         int n = snprintf(sig, sizeof sig, "%d", cfg.count);
         for (int i = 0; i < cfg.count && n < (int)sizeof sig; i++)
             n += snprintf(sig + n, sizeof sig - n, "|%s:%x", cfg.dev[i].serial, cfg.dev[i].pid);
-        if (!first && (strcmp(sig, last) != 0 || hidsim_replugged)) post_device_change();
+        pthread_t th;
+        if (!first && (strcmp(sig, last) != 0 || hidsim_replugged) && pthread_create(&th, NULL, post_device_change, NULL) == 0)
+            pthread_join(th, NULL);
         hidsim_replugged = 0;
         memcpy(last, sig, sizeof last);
         first = 0;

@@ -47,11 +47,12 @@ Public Class HidSiclTests
         Assert.Equal("HIDSIM,SIMPS-1,SN42,1.2.300", reply.Substring(0, got))
     End Sub
 
+    ' 80 points: over 1000 characters, so the count takes four digits in each report's header.
     <Fact>
     Public Sub WritesAndReadsTextLongerThanOneReport()
         Sensors("HIDSIM_COUNT=1")
-        Dim table As String = String.Join(",", Enumerable.Range(1, 40).Select(Function(i) (i * 1000000).ToString()))
-        Assert.True(table.Length > 300)
+        Dim table As String = String.Join(",", Enumerable.Range(1, 80).Select(Function(i) (i * 10000000000L + 12345).ToString()))
+        Assert.True(table.Length > 1000)
         Assert.Equal(table, Ask("MEM:TABL:FREQ " & table & ";MEM:TABL:FREQ?"))
     End Sub
 
@@ -63,6 +64,18 @@ Public Class HidSiclTests
         Assert.True(sicl.iread_path_binary(Path(1), buf, 0, reason, got))
         Assert.Equal("#14", Text.Encoding.ASCII.GetString(buf, 0, 3))
         Assert.InRange(BitConverter.ToSingle(buf, 3), -13.6F, -13.4F)
+        Ask("*RST")
+    End Sub
+
+    <Fact>
+    Public Sub ReadsABinaryBlockIntoIntegers()
+        Sensors("HIDSIM_COUNT=1", "HIDSIM_POWER=-13.5", "HIDSIM_NOISE=0.01")
+        Dim sent As Integer, reason As Integer, got As Integer, lbuf(15) As Integer, block(7) As Byte
+        Assert.True(sicl.iwrite(1, "*RST;FORM REAL;FETC?", 20, 0, sent))
+        Assert.True(sicl.iblread(1, lbuf, lbuf.Length, reason, got))
+        Buffer.BlockCopy(lbuf, 0, block, 0, 8)
+        Assert.Equal("#14", Text.Encoding.ASCII.GetString(block, 0, 3))
+        Assert.InRange(BitConverter.ToSingle(block, 3), -13.6F, -13.4F)
         Ask("*RST")
     End Sub
 

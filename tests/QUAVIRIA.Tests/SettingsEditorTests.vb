@@ -362,7 +362,7 @@ Public Class SettingsEditorTests
             Assert.NotEqual("CUSTOM_F", back)
             Assert.Equal("CUSTOM_E", Ask(f, "SENS:CORR:CSET2:SEL?"))
             Assert.Equal("CUSTOM_E", f.selectedTableName_SENSOR)
-            Ask(f, "FREQ 2000000000;SENS:CORR:CSET2:STAT 1")
+            Ask(f, "FREQ 2000000000")
             Assert.Equal(-20 - 3.0103, Num(Ask(f, "READ?")), 3)
         Finally
             Ask(f, "SENS:CORR:CSET2:STAT 0")

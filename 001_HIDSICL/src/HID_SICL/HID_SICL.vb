@@ -141,13 +141,14 @@ Public Class HID_SICL
         Array.Resize(outBuff, REPORT_LENGTH)
         outBuff(ENUM_HeaderData.BYTE_REPORT_INDEX) = 0                   ' Fill in Device-specific command/value
         outBuff(ENUM_HeaderData.BYTE_STATUS) = 0
-        ' The same value ends a read: the read loops stop when a reply carries it at byte 2. This
-        ' sub does not set payloadIdx, so the caller's earlier value is reused.
+        ' The same value ends a read: the read loops stop when a reply carries it at byte 2. The
+        ' payload starts after the count, as in InsertIEE488HeaderIntoBuffer.
         outBuff(ENUM_HeaderData.INT16_CMD) = 42
         Dim payloadCntString() As Byte = ASCII.GetBytes(payloadCnt.ToString)
         Dim payloadCntDigits() As Byte = ASCII.GetBytes(payloadCntString.Length.ToString.Trim)
         Buffer.BlockCopy(payloadCntDigits, 0, outBuff, 3, payloadCntDigits.Length)
         Buffer.BlockCopy(payloadCntString, 0, outBuff, 4, payloadCntString.Length)
+        payloadIdx(0) = 4 + payloadCntString.Length
     End Sub
 
     ''' <summary>
@@ -572,8 +573,8 @@ Public Class HID_SICL
 
                 Array.Clear(OutReportBuffer, 0, OutReportBuffer.Length)
 
-                ' payloadIndex still holds the value from the previous header call, because the
-                ' last-report header does not set it.
+                ' The last-report header sets payloadIndex after its count: 7 for a three-digit
+                ' count, 8 for a four-digit one (999 or more bytes of text).
                 InsertIEEEHeaderIntoLastWriteBuffer(payloadIndex, payloadCnt + 1, OutReportBuffer)
                 Dim bytesLeftInBuffer As Integer = ((temp_buf.Length) - (index1))
                 ' When the text is an exact multiple of 120, the last report carries only the
@@ -870,13 +871,13 @@ Public Class HID_SICL
                         If outputReportStream.CanRead Then
                             outputReportStream.Read(InReportBuffer, 0, InReportBuffer.Length)
                             Buffer.BlockCopy(InReportBuffer, 1, lbuf1, 128 * index, 128)
+                            success = True
                             ' The marker reply is stored before leaving, so its payload is still
                             ' unpacked below.
                             If InReportBuffer(2) = 42 Then
                                 lastIndex = index
                                 Exit For
                             End If
-                            success = True
 
                         Else
                             success = False

@@ -254,14 +254,16 @@ Public Class C_iWrite_iRead
         '--- threaded read/write operations
         _rtnStruct.Reset()
 
-        '--- fork a worker thread
-        _thWkr = New Threading.Thread(AddressOf Threaded_Send)
-        _thWkr.Start()
+        '--- fork a worker thread; this thread starts and joins its own one, as the next command's
+        '--- timeout thread may put another into _thWkr meanwhile
+        Dim wkr As New Threading.Thread(AddressOf Threaded_Send)
+        _thWkr = wkr
+        wkr.Start()
 
         Try
             '--- Join on the wkr thread, ie
             '--- wait on it to finish within tmo ms
-            If _thWkr.Join(tmo) Then
+            If wkr.Join(tmo) Then
                 '--- model 1 - use volatileread
                 If VolatileRead(_wr) <> WRCONTROL.WR_ABORT Then
                     '--- get access to the return data

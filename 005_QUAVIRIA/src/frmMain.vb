@@ -42,10 +42,18 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' A sensor plugged in or unplugged rebuilds the device tree.
+    ''' A sensor plugged in or unplugged stops every sensor window (devChange), rebuilds the device
+    ''' tree and restarts the windows whose sensor is still in it.
     ''' </summary>
     Private Sub ifcSICL_DeviceAddedOrRemoved() Handles ifcSICL.DeviceAddedOrRemoved
+        Dim windows() As frmSensor = Me.MdiChildren.OfType(Of frmSensor).ToArray
+        For Each frm As frmSensor In windows
+            frm.devChange()
+        Next
         RefreshDeviceList(False)
+        For Each frm As frmSensor In windows
+            If tvDevices.Nodes.Cast(Of TreeNode).Any(Function(tn) tn.Nodes(NODES.SNSR_SERIAL_NUMBER_NODE).Text = frm.devSN) Then frm.RestartMeasurements()
+        Next
     End Sub
 
     ''' <summary>

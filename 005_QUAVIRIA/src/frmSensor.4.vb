@@ -516,6 +516,7 @@ Partial Public Class frmSensor
         SetupMenus()
 
         blnMeasurementPauseRequested = False
+        If blnROResumeMeasurements Then ResumeMeasurements()
     End Sub
 #End Region
 
@@ -739,6 +740,7 @@ Partial Public Class frmSensor
         ' and SetupMenus test: read it as the normal start does.
         SetCmdMask(AllCmds)
         ReadSensorState()
+        UpdateGUIPropertyValues()
         lblUOPInProgress.Visible = True
 
         CheckModeMenuAndSetModeMenuText(mnuModeUOP)

@@ -91,6 +91,7 @@ Partial Public Class frmSensor
 
         Me.UncheckAllModeMenus()
         Me.MinMaxOff()
+        Me.lblTraceGate.Visible = False
         ' The sender is matched by the hash code of each menu item rather than by reference; if
         ' two items shared a hash code, the first matching Case would run.
         Select Case sender.GetHashCode()
@@ -136,6 +137,7 @@ Partial Public Class frmSensor
                 Me.CheckModeMenuAndSetModeMenuText(mnuModeUOP)
                 Me.snsrMode = SENSOR_MODES.UOP
                 SetMode(Me.snsrMode)
+                Me.mnuStartUOP.Enabled = True ' TearDownRO disabled it
 
                 Me.measState.SWMeasState = STATE_ENUM.UOP_INACTIVE
 
@@ -587,6 +589,7 @@ Partial Public Class frmSensor
                     "You are currently logging data to:" + vbCrLf + vbCrLf + Me.logDataFile + vbCrLf + vbCrLf + _
                     "Do you wish to stop logging to this file and start logging to a new file?", _
                     "Log Data to File", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question))) Then
+                Me.ResumeMeasurements()
                 Exit Sub
             End If
 

@@ -16,7 +16,7 @@ Partial Public Class frmSensor
     Private Sub mnuLogAppendEnabled_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLogAppendEnabled.Click
         Dim logDataIdx As Integer
         ' Measurements are paused while the log file is checked and opened, then resumed at the
-        ' end.
+        ' end, or before a message ends the check early.
         PauseMeasurements()
         If (mnuLogAppendEnabled.Checked) Then
             StopAppendLogging()
@@ -39,6 +39,7 @@ Partial Public Class frmSensor
             If IO.File.Exists(logDataFile) = False Then
                 MessageBox.Show("File does not exist. File must exist before appending. Suggest trying Log Overwrite.", _
                        "Append Log File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                ResumeMeasurements()
                 Exit Sub
             End If
 
@@ -55,6 +56,7 @@ Partial Public Class frmSensor
                     'file language error 
                     MessageBox.Show("File type or file version or language error.", _
                                                         "Append Log File", MessageBoxButtons.OK)
+                    ResumeMeasurements()
                     Exit Sub
                 End If
             ElseIf firstLine.Contains("PMA-12 Log" & vbTab & "1.1") Then
@@ -63,12 +65,14 @@ Partial Public Class frmSensor
                     'file language error 
                     MessageBox.Show("File type or file version or language error.", _
                                                       "Append Log File", MessageBoxButtons.OK)
+                    ResumeMeasurements()
                     Exit Sub
                 End If
             Else
                 'file version error
                 MessageBox.Show("File type or file version or language error.", _
                                       "Append  Log File", MessageBoxButtons.OK)
+                ResumeMeasurements()
                 Exit Sub
             End If
             checkStream.Close()

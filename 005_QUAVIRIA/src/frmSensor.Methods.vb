@@ -35,7 +35,13 @@ Partial Public Class frmSensor
     ''' timer; in single mode the next measurement waits for the Measure button.
     ''' </summary>
     Friend Sub ResumeMeasurements()
-        frmSensor_MeasurementLoopRestart(Me, EventArgs.Empty)
+        If snsrMode = SENSOR_MODES.RECORDER_OUT And mnuTSContinuous.Checked Then
+            ' Recorder out keeps its own states (RO_INACTIVE, RO_ACTIVE) while the loop runs on.
+            measLatencyTimer.Interval = Latency()
+            measLatencyTimer.Start()
+        Else
+            frmSensor_MeasurementLoopRestart(Me, EventArgs.Empty)
+        End If
     End Sub
 
     ''' <summary>
@@ -119,6 +125,7 @@ Partial Public Class frmSensor
         If (m And ExecStateCmds.OUTP_REC_LIM_UPP) <> 0 Then st._recorderOutUpperLimit = AskNumber("OUTP:REC:LIM:UPP?", st._recorderOutUpperLimit)
         If (m And ExecStateCmds.OUTP_REC_STAT) <> 0 And st._opt_001 Then st._recorderOutState = AskSensor("OUTP:REC:STAT?", "0").Contains("1")
         If (m And ExecStateCmds.UOP_BAS_ROEN) <> 0 And st._opt_UOP Then st._UOCROEn = AskNumber("UOP:BAS:ROEN?", IIf(st._UOCROEn, 1, 0)) <> 0
+        If (m And ExecStateCmds.UOP_BAS_ROEN) <> 0 And st._opt_UOP Then st._UOP_Latency = CSng(AskNumber("UOP:INT?", st._UOP_Latency))
         Me.UpdateAveragesLabel()
     End Sub
 
@@ -245,6 +252,7 @@ Partial Public Class frmSensor
             End If
             lblMinMaxHold.Text = IIf(MinHoldToolStripMenuItem.Checked, "Min ", "Max ") & ValueString(minMaxHoldValue).Trim
         End If
+        UpdateOffsets()
         RaiseEvent NewData(Me, ReadingInDBm(rtnVal, _snsrState.Units))
         If logData And Not IsNothing(logStream) Then
             logStream.WriteLine(DataLogString(rtnVal))
@@ -252,6 +260,22 @@ Partial Public Class frmSensor
         End If
         TickleCharacter()
         Me.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Raises NewOffset, the dB the sensor adds to its readings (duty cycle and gain correction),
+    ''' when it changes or a sink window was added since, as frmSimSensor.UpdateOffsets does.
+    ''' </summary>
+    Private Sub UpdateOffsets()
+        Static lastOffset As Double = 0
+        Dim offset As Double = 0
+        If _snsrState.DutyCycleState And _snsrState.DutyCycle > 0 Then offset = 10 * Math.Log10(100 / _snsrState.DutyCycle)
+        If _snsrState.Gain2CorrectionState Then offset += _snsrState.Gain2Correction
+        If offset <> lastOffset Or _newMeasurementSink Then
+            lastOffset = offset
+            _newMeasurementSink = False
+            RaiseEvent NewOffset(Me, offset)
+        End If
     End Sub
 
     ''' <summary>

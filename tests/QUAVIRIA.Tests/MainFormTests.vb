@@ -114,6 +114,19 @@ Public Class MainFormTests
         End Using
     End Sub
 
+    ' A sensor unplugged: its window stops measuring, the other sensor's window measures on.
+    <Fact>
+    Sub ASensorUnpluggedStopsItsWindowAndTheOtherMeasuresOn()
+        Using m = Start("QM0301,QM0302", Sub(d) Pick(d, "QM0301", "QM0302"))
+            Dim windows = m.MdiChildren.OfType(Of frmSensor).ToArray
+            SensorWindowTests.Pump(2000)
+            Sensors("QM0301")
+            SensorWindowTests.Pump(3000)
+            Assert.Empty(SensorWindowTests.Readings(windows(1), 1, Sub() Return, 1500))
+            Assert.NotEmpty(SensorWindowTests.Readings(windows(0), 2, Sub() Return))
+        End Using
+    End Sub
+
     ' Derived measurements and loggers pick among the open sensor windows; Cancel leaves none.
     <Fact>
     Sub MeasurementAndLoggerSensorsArePickedAmongTheOpenWindows()

@@ -131,6 +131,22 @@ Public Class SendToTests
         End Try
     End Sub
 
+    ' A sensor window's meter: the sensor's gain correction shifts the dial by it (rounded up).
+    <Fact>
+    Sub MeterShiftsByTheSensorsCorrection()
+        Dim m = Main("SC0002", "-5")
+        Try
+            Dim s = Real(m, "SC0002")
+            Dim meter = Opened(Of frmMeter)(m, Sub() s.MeterToolStripMenuItem.PerformClick())
+            s._snsrState.Gain2Correction = 5.72
+            s._snsrState.Gain2CorrectionState = True
+            SensorWindowTests.Pump(1000)
+            Assert.Equal(-74, meter.Gauge1.MinValue)
+        Finally
+            CloseAll(m)
+        End Try
+    End Sub
+
     <Fact>
     Sub StripChartPlotsTheStandInSensorAndItsMenusWork()
         Dim m = Main("SC0001", "-12.5")

@@ -39,6 +39,11 @@ Public Class SensorWindowTests
         m.Dispose()
     End Sub
 
+    ' The sensor's power changed while the window runs.
+    Shared Sub Power(dBm As String)
+        File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=" & Serial & vbLf & "HIDSIM_POWER=" & dBm & vbLf & "HIDSIM_NOISE=0" & vbLf)
+    End Sub
+
     Shared Sub Pump(ms As Integer, Optional done As Func(Of Boolean) = Nothing)
         Dim sw = Stopwatch.StartNew()
         Do While sw.ElapsedMilliseconds < ms AndAlso (done Is Nothing OrElse Not done())
@@ -270,6 +275,38 @@ Public Class SensorWindowTests
             Assert.Equal("", QUAVIRIA.My.MySettings.Default.USER_DEFINED_STATE)
             Assert.False(QUAVIRIA.My.MySettings.Default.USER_DEFINED_STATE_STARTUP)
             Assert.False(f.mnuModeUserDefinedPreset.Enabled)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' Start RO and Halt RO: the reading follows the sensor's power after each; after recorder out
+    ' the UOP mode offers Start UOP again.
+    <Fact>
+    Sub RecorderOutMeasuresOnAfterStartAndHalt()
+        Dim f = Open()
+        Try
+            f.mnuModeRecorderOut.PerformClick()
+            f.mnuStartRO.PerformClick()
+            Assert.Equal(-6.6, Readings(f, 3, Sub() Power("-6.6")).Last, 3)
+            f.mnuHaltRO.PerformClick()
+            Assert.Equal(-1.1, Readings(f, 3, Sub() Power("-1.1")).Last, 3)
+            f.mnuModeUOP.PerformClick()
+            Assert.True(f.mnuStartUOP.Enabled)
+        Finally
+            Close(f)
+        End Try
+    End Sub
+
+    ' Log Append on a file that does not exist (a new name from Set Log File) is refused with a
+    ' message, and the window measures on.
+    <Fact>
+    Sub ARefusedLogAppendMeasuresOn()
+        Dim f = Open()
+        Try
+            SendToTests.Reply("OK", Sub() SendToTests.FileDialog(Path.Combine(Path.GetTempPath(), "no_such_log.txt"), Sub() f.mnuSendDataToFile.PerformClick()))
+            SendToTests.Reply("OK", Sub() f.mnuLogAppendEnabled.PerformClick())
+            Assert.Equal(-12.0, Readings(f, 3, Sub() Power("-12")).Last, 3)
         Finally
             Close(f)
         End Try

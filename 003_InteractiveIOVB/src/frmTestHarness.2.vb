@@ -41,8 +41,8 @@ Partial Public Class frmTestHarness
     ''' </summary>
     Public cmdCntr As Long = 0
     ''' <summary>
-    ''' Both flags are declared on one line but are separate fields, each starting False. Setting
-    ''' one never changes the other.
+    ''' This starts False. The command list's flag, bln_cboCommandsDroppedOnce, is a separate field
+    ''' (frmTestHarness.vb); setting one never changes the other.
     ''' </summary>
     Public bln_cboDeviceListDroppedOnce As Boolean = False
     ''' <summary>

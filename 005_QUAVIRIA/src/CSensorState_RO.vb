@@ -70,7 +70,7 @@ Public Class CSensorState_RO : Inherits CSensorState
     <Bindable(False)> _
     Public Overrides Property UOPInProgress() As Boolean
         Get
-            ' Without the UOP option this always reports False and does not read the base state.
+            ' Without the UOP option this always reports False.
             ' The options are read into the base state (ReadSensorState), so its flag is the one asked.
             If _baseSensorState._opt_UOP Then Return _baseSensorState.UOPInProgress Else Return False
         End Get

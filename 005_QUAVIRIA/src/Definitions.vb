@@ -63,10 +63,6 @@ Public Enum MEASUREMENT_RATE As Integer
 End Enum
 
 ''' <summary>
-''' These codes do not match PowerUnits: W is 1 here but PWR_W is 6, and 1 there is PWR_DBW, so
-''' convert by name, not by number.
-''' </summary>
-''' <summary>
 ''' Masks for ModesAttr as the trace window's state (CSensorState_Trace) names them; its own flags,
 ''' above the Mode_Attributes pairs, added to them (+ 1 adds NML_rw).
 ''' </summary>
@@ -77,6 +73,10 @@ Public Enum MODE As UInteger
     TRACEMODE = 262144UI
 End Enum
 
+''' <summary>
+''' These codes do not match PowerUnits: W is 1 here but PWR_W is 6, and 1 there is PWR_DBW, so
+''' convert by name, not by number.
+''' </summary>
 Public Enum MEAS_UNITS As Integer
     dBm = 0
     W = 1

@@ -1,6 +1,6 @@
 ''' <summary>
-''' This attribute holds a bit mask of SENSOR_MODES flags saying in which sensor modes the property
-''' is shown and editable.
+''' This attribute holds a bit mask of Mode_Attributes flags saying in which sensor modes the
+''' property is shown and editable.
 ''' </summary>
 <AttributeUsage(AttributeTargets.Property, Inherited:=False, AllowMultiple:=False)> _
 Public Class ModesAttr
@@ -8,14 +8,14 @@ Public Class ModesAttr
 
     Private _modes As UInt32 = 0
     Public Function IsEnabled(ByVal sensor_mode As SENSOR_MODES) As Boolean
-        ' A mask equal to SENSOR_MODES.NONE makes the property hidden and disabled in every mode.
+        ' A mask of Mode_Attributes.MODE_IS_UNKNOWN (0) makes the property hidden and disabled in
+        ' every mode.
         If _modes = Mode_Attributes.MODE_IS_UNKNOWN Then
             Return False
         Else
             Select Case (sensor_mode)
                 Case SENSOR_MODES.NML
-                    ' Every bit of the mode's _STD flag must be present in the mask; a partial
-                    ' overlap does not count.
+                    ' The mode's _rw flag must be set in the mask.
                     Return (_modes And Mode_Attributes.NML_rw) = Mode_Attributes.NML_rw
 
                 Case SENSOR_MODES.UOP
@@ -43,8 +43,8 @@ Public Class ModesAttr
         Else
             Select Case (sensor_mode)
                 Case SENSOR_MODES.NML
-                    ' The property is visible when the mode's _STD flag or its _MODE_HIDDEN flag
-                    ' is fully present. IsEnabled checks _STD alone.
+                    ' The property is visible when the mode's _rw flag or its _r flag is set.
+                    ' IsEnabled checks _rw alone.
                     Return ((_modes And Mode_Attributes.NML_rw) = Mode_Attributes.NML_rw) Or _
                        ((_modes And Mode_Attributes.NML_r) = Mode_Attributes.NML_r)
 
@@ -72,7 +72,7 @@ Public Class ModesAttr
         End If
     End Function
     ''' <summary>
-    ''' These negations inherit the NONE and unlisted-mode cases, so they return True there.
+    ''' These negations inherit the empty-mask and unlisted-mode cases, so they return True there.
     ''' </summary>
     Public Function IsDisabled(ByVal sensor_mode As SENSOR_MODES) As Boolean
         Return Not IsEnabled(sensor_mode)
@@ -89,7 +89,7 @@ Public Class ModesAttr
         End Set
     End Property
     ''' <summary>
-    ''' The mask is stored as given. Nothing checks that its bits are SENSOR_MODES flags.
+    ''' The mask is stored as given. Nothing checks that its bits are Mode_Attributes flags.
     ''' </summary>
     Public Sub New(ByVal modes As UInt32)
         _modes = modes

@@ -65,7 +65,7 @@ Public Class UGauge
     Private _needleWidth As Integer = 2
 
     Public Sub New()
-        SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or
+        SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or _
                  ControlStyles.ResizeRedraw Or ControlStyles.UserPaint Or ControlStyles.SupportsTransparentBackColor, True)
     End Sub
 
@@ -707,7 +707,7 @@ Public Class UGauge
         ' Base arc.
         If _baseArcRadius > 0 AndAlso _baseArcWidth > 0 Then
             Using p As New Pen(_baseArcColor, _baseArcWidth)
-                g.DrawArc(p, _center.X - _baseArcRadius, _center.Y - _baseArcRadius, 2 * _baseArcRadius, 2 * _baseArcRadius,
+                g.DrawArc(p, _center.X - _baseArcRadius, _center.Y - _baseArcRadius, 2 * _baseArcRadius, 2 * _baseArcRadius, _
                           _baseArcStart, _baseArcSweep)
             End Using
         End If
@@ -715,9 +715,9 @@ Public Class UGauge
         ' Scale lines and numbers: a major line every ScaleLinesMajorStepValue from MinValue.
         If _scaleLinesMajorStepValue > 0 AndAlso _maxValue > _minValue Then
             Dim majorCount As Integer = CInt(Math.Floor((_maxValue - _minValue) / _scaleLinesMajorStepValue + 0.0001))
-            Using pMajor As New Pen(_scaleLinesMajorColor, _scaleLinesMajorWidth),
-                  pMinor As New Pen(_scaleLinesMinorColor, _scaleLinesMinorWidth),
-                  pInter As New Pen(_scaleLinesInterColor, _scaleLinesInterWidth),
+            Using pMajor As New Pen(_scaleLinesMajorColor, _scaleLinesMajorWidth), _
+                  pMinor As New Pen(_scaleLinesMinorColor, _scaleLinesMinorWidth), _
+                  pInter As New Pen(_scaleLinesInterColor, _scaleLinesInterWidth), _
                   numBrush As New SolidBrush(_scaleNumbersColor)
                 For m As Integer = 0 To majorCount
                     Dim v As Single = _minValue + m * _scaleLinesMajorStepValue
@@ -736,7 +736,7 @@ Public Class UGauge
                         Next
                     End If
 
-                    If m >= _scaleNumbersStartScaleLine AndAlso _scaleNumbersStepScaleLines > 0 AndAlso
+                    If m >= _scaleNumbersStartScaleLine AndAlso _scaleNumbersStepScaleLines > 0 AndAlso _
                        (m - _scaleNumbersStartScaleLine) Mod _scaleNumbersStepScaleLines = 0 Then
                         Dim txt As String = If(String.IsNullOrEmpty(_scaleNumbersFormat), v.ToString(), v.ToString(_scaleNumbersFormat))
                         Dim sz As SizeF = g.MeasureString(txt, Font)

@@ -348,9 +348,6 @@ Partial Public Class UStripChart
 
         cboScrolling.SelectedIndex = 1
         ClearTraceData()
-        ' Split given a String passes only its first character, so lines are split on CR and every
-        ' following line keeps a leading LF. The Trim calls, and reading only fields 1 and 2, keep
-        ' that LF out of the values used.
         ' Lines end in CR LF on Windows and in LF under Mono; both are split here.
         Dim s() As String = strData.Replace(vbCrLf, vbLf).Split(vbLf)
         ' The sentinels are placed so that the first point replaces both the minimum and the

@@ -57,7 +57,7 @@ Partial Public Class UStripChart
         GridVisibleToolStripMenuItem.Checked = _showGrid
         _drawGridLast = My.Settings.STRIP_CHART_GRID_ON_TOP
         GridOnTopToolStripMenuItem.Checked = _drawGridLast
-        Dim styles() As Integer = {My.Settings.STRIP_CHART_MARKER1_TYPE, My.Settings.STRIP_CHART_MARKER2_TYPE,
+        Dim styles() As Integer = {My.Settings.STRIP_CHART_MARKER1_TYPE, My.Settings.STRIP_CHART_MARKER2_TYPE, _
                                    My.Settings.STRIP_CHART_MARKER3_TYPE, My.Settings.STRIP_CHART_MARKER4_TYPE}
         Dim xMenus() As ToolStripMenuItem = {mnuMarkersStyleX1, mnuMarkersStyleX2, mnuMarkersStyleX3, mnuMarkersStyleX4}
         Dim openMenus() As ToolStripMenuItem = {mnuMarkersStyleOpen1, mnuMarkersStyleOpen2, mnuMarkersStyleOpen3, mnuMarkersStyleOpen4}

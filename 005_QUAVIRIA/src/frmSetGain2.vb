@@ -55,6 +55,10 @@ Public Class frmSetGain2
     ''' </summary>
     Dim vals() As Double = {0, 5.719, -100, 100, 0}
     Private _value As Double
+    ''' <summary>
+    ''' The sensor window Load paused, measuring again once the dialog closes.
+    ''' </summary>
+    Private _pausedSensor As frmSensor
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -83,11 +87,6 @@ Public Class frmSetGain2
             End If
         Next
     End Sub
-
-    ''' <summary>
-    ''' The sensor window Load paused, measuring again once the dialog closes.
-    ''' </summary>
-    Private _pausedSensor As frmSensor
 
     Private Sub frmSetGain2_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles MyBase.FormClosed
         If Not IsNothing(_pausedSensor) Then _pausedSensor.ResumeMeasurements()

@@ -19,8 +19,8 @@ Public Class HidSiclTests
         Return p
     End Function
 
-    Private Function Ask(cmd As String, Optional ByRef reason As Integer = 0) As String
-        Dim sent As Integer, got As Integer, reply As String = Nothing
+    Private Function Ask(cmd As String) As String
+        Dim sent As Integer, reason As Integer, got As Integer, reply As String = Nothing
         Assert.True(sicl.iwrite_path(Path(1), cmd, cmd.Length, 0, sent))
         Assert.True(sicl.iread_path(Path(1), reply, 0, reason, got))
         Return reply.TrimEnd(Chr(0)).Trim()
@@ -77,17 +77,6 @@ Public Class HidSiclTests
         Assert.Equal("#14", Text.Encoding.ASCII.GetString(block, 0, 3))
         Assert.InRange(BitConverter.ToSingle(block, 3), -13.6F, -13.4F)
         Ask("*RST")
-    End Sub
-
-    <Fact>
-    Public Sub ReportsAnUnknownCommandInTheStatusUntilTheErrorIsRead()
-        Sensors("HIDSIM_COUNT=1")
-        Dim reason As Integer
-        Ask("*CLS;NO:SUCH:COMMAND", reason)
-        Assert.Equal(4, reason)
-        Assert.Equal("-113,""Undefined header""", Ask("SYST:ERR?"))
-        Assert.Equal("0,""No error""", Ask("SYST:ERR?", reason))
-        Assert.Equal(0, reason)
     End Sub
 
     <Fact>

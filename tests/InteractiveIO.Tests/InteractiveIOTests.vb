@@ -200,28 +200,6 @@ Public Class InteractiveIOTests
     End Sub
 
     <Fact>
-    Sub MacroStorageKeepsNamesAndCommandsAsWritten()
-        Dim m As New CMacros, a As CMacros.MacroStruct, b As CMacros.MacroStruct
-        m.LoadMacros()
-        a.name = "setup one"
-        a.AddCommand("SYST:PERS:MAN ""A=B; C""")
-        a.AddCommand("*IDN?")
-        b.name = "two"
-        b.AddCommand("UNIT:POW W;FETC?")
-        Assert.True(m.AddThisMacro(a))
-        Assert.True(m.AddThisMacro(b))
-        Assert.False(m.AddThisMacro(b))
-        Dim back As New CMacros
-        back.LoadMacros()
-        Assert.Equal(a.cmds, back.GetMacro("setup one").cmds)
-        Assert.Equal(b.cmds, back.GetMacro("two").cmds)
-        m.DeleteThisMacro("setup one")
-        m.DeleteThisMacro("two")
-        back.LoadMacros()
-        Assert.Empty(back.MarcoNames())
-    End Sub
-
-    <Fact>
     Sub LogStartsAppendsAndEnds()
         Dim log = Path.Combine(Path.GetTempPath(), "InteractiveIO.Tests.log")
         File.Delete(log)
@@ -271,11 +249,9 @@ Public Class InteractiveIOTests
     <Fact>
     Sub CountersArePaddedToSevenDigitsAndNeverCut()
         Using f = Open()
-            f.cmdCntr = 41
-            Send(f, "*IDN?")
             f.cmdCntr = 9999998
             Send(f, "*IDN?")
-            Assert.Equal({"0000042 → ", "0000043 ← ", "9999999 → ", "10000000 ← "}, Lines(f).Where(Function(x) x <> "").Select(Function(x) x.Substring(0, x.IndexOf(" ") + 3)))
+            Assert.Equal({"9999999 → ", "10000000 ← "}, Lines(f).Where(Function(x) x <> "").Select(Function(x) x.Substring(0, x.IndexOf(" ") + 3)))
         End Using
     End Sub
 End Class

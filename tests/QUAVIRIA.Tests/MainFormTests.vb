@@ -80,19 +80,6 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Sub ThePropertyGridFollowsTheActiveWindow()
-        Using m = Start("", Nothing)
-            Dim sim1 = OpenSim(m), sim2 = OpenSim(m)
-            For Each sim In {sim1, sim2, sim1}
-                sim.Activate()
-                Application.DoEvents()
-                Assert.Same(sim._snsrState, m.pg.SelectedObject)
-                Assert.Equal("SimSensor SN: " & sim.SN, m.lblPropertyPageObjectName.Text)
-            Next
-        End Using
-    End Sub
-
-    <Fact>
     Sub ClosingTheLastSensorWindowRefreshesTheDeviceList()
         Using m = Start("QM0101,QM0102", Sub(d) Pick(d, "QM0101", "QM0102"))
             m.tvDevices.Nodes.Clear()

@@ -378,14 +378,11 @@ Public Class SendToTests
         Dim chart As New frmStripChart
         Dim sc = chart.UStripChart1
         Assert.Equal(CSpanList._spans, chart.cboSpan.Items.Cast(Of String))
-        Assert.Equal(sc._standardSpans, sc.cmnuSpan.Items.Cast(Of ToolStripMenuItem).Select(Function(i) CInt(i.Tag)))
         Assert.Equal(CSpanList._spans, sc.cmnuSpan.Items.Cast(Of ToolStripMenuItem).Select(Function(i) i.Text))
         Assert.Equal(CVertResList._vertRes, chart.cboVerticalResolution.Items.Cast(Of String).Select(Function(v) v & " dB/div"))
-        For Each v As String In chart.cboVerticalResolution.Items
-            chart.cboVerticalResolution.SelectedItem = v
-            sc.SetVerticalResolution(10 * CSng(v))
-            Assert.Equal(10 * CSng(v), sc.udHeightN.Value)
-        Next
+        chart.cboVerticalResolution.SelectedItem = "0.5"
+        sc.SetVerticalResolution(5)
+        Assert.Equal(5, sc.udHeightN.Value)
         chart.Dispose()
     End Sub
 

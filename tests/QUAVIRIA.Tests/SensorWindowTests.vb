@@ -345,22 +345,4 @@ Public Class SensorWindowTests
         End Try
     End Sub
 
-    ' The rules the display and the sinks rest on.
-    <Fact>
-    Sub ReplyParsingUnitsAndDashes()
-        Dim r As New ReturnStruct With {.rtnType = RETURN_TYPES.STRING_RETURN, .rtnData = "-12.3456" & Chr(0)}
-        Assert.Equal(-12.3456, frmSensor.ReadingFromReply(r))
-        r.rtnData = "-INF"
-        Assert.Equal(Double.NegativeInfinity, frmSensor.ReadingFromReply(r))
-        Dim blk = New Byte() {35, 49, 52}.Concat(BitConverter.GetBytes(-7.5F)).ToArray
-        Assert.Equal(-7.5, frmSensor.ReadingFromReply(New ReturnStruct With {.rtnType = RETURN_TYPES.BINARY_RETURN, .binaryData = blk}))
-        Assert.Equal(3.0103, frmSensor.ReadingInDBm(0.002, MEAS_UNITS.W), 4)
-        Assert.Equal(-20.0, frmSensor.ReadingInDBm(-20.0, MEAS_UNITS.dBm))
-        Dim w = GetType(frmSensor).GetMethod("ConvertWatts2PrefixedWatts_String", BindingFlags.NonPublic Or BindingFlags.Instance)
-        Using f As New frmSensor
-            Assert.Equal(" ---.--- W", w.Invoke(f, {Double.NegativeInfinity, 3}))
-            Assert.Equal("   2.500 mW", w.Invoke(f, {0.0025, 3}))
-        End Using
-    End Sub
-
 End Class

@@ -205,7 +205,7 @@ Public Class UOPTests
     <Fact>
     Sub UOPActiveOnStartup()
         Dim f = Open("-20")
-        f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "UOP:ACT BAS")
+        f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "UOP:INT 1;UOP:ACT BAS")
         Close(f, True)
         f = Open("-20")
         Try
@@ -213,6 +213,8 @@ Public Class UOPTests
             Assert.True(f.mnuHaltUOP.Available And Not f.mnuStartUOP.Available)
             Assert.Equal("UOP in progress...", f.lblUOPInProgress.Text)
             Assert.True(f._snsrState.UOPInProgress)
+            Assert.Equal(1.0F, f._snsrState.UOPLatency_sec)
+            Assert.Equal("1 GHz", f.lblFreqValue.Text)
         Finally
             Close(f)
         End Try

@@ -124,8 +124,10 @@ Partial Public Class frmSensor
         If (m And ExecStateCmds.OUTP_REC_LIM_LOW) <> 0 Then st._recorderOutLowerLimit = AskNumber("OUTP:REC:LIM:LOW?", st._recorderOutLowerLimit)
         If (m And ExecStateCmds.OUTP_REC_LIM_UPP) <> 0 Then st._recorderOutUpperLimit = AskNumber("OUTP:REC:LIM:UPP?", st._recorderOutUpperLimit)
         If (m And ExecStateCmds.OUTP_REC_STAT) <> 0 And st._opt_001 Then st._recorderOutState = AskSensor("OUTP:REC:STAT?", "0").Contains("1")
-        If (m And ExecStateCmds.UOP_BAS_ROEN) <> 0 And st._opt_UOP Then st._UOCROEn = AskNumber("UOP:BAS:ROEN?", IIf(st._UOCROEn, 1, 0)) <> 0
-        If (m And ExecStateCmds.UOP_BAS_ROEN) <> 0 And st._opt_UOP Then st._UOP_Latency = CSng(AskNumber("UOP:INT?", st._UOP_Latency))
+        If (m And ExecStateCmds.UOP_BAS_ROEN) <> 0 And st._opt_UOP Then
+            st._UOCROEn = AskNumber("UOP:BAS:ROEN?", IIf(st._UOCROEn, 1, 0)) <> 0
+            st._UOP_Latency = CSng(AskNumber("UOP:INT?", st._UOP_Latency))
+        End If
         Me.UpdateAveragesLabel()
     End Sub
 

@@ -112,6 +112,14 @@ static const char *setting_get(sensor *s, const char *hdr)
     return NULL;
 }
 
+/* Sets a setting_table setting, as a command would. */
+static void setting_put(sensor *s, const char *hdr, const char *value)
+{
+    int i = 0;
+    while (strcmp(setting_table[i].hdr, hdr) != 0) i++;
+    free(s->setting[i]); s->setting[i] = strdup(value);
+}
+
 static void settings_reset(sensor *s)
 {
     for (int i = 0; i < MAX_SET; i++) { free(s->setting[i]); s->setting[i] = NULL; }
@@ -428,12 +436,11 @@ static void q_cat_tabl(sensor *s, char *arg)
    table selected is applied (SENS:CORR:CSET2:STAT on), as the programs select a table to apply it */
 static void c_cset2(sensor *s, char *arg)
 {
-    int i = table_arg(s, arg), st = 0;
+    int i = table_arg(s, arg);
     if (i < 0) return;
     if (s->tbl[i].nfreq == 0 || s->tbl[i].nfreq != s->tbl[i].ngain) { push_error(s, -224, "Illegal parameter value"); return; }
     s->cset2 = i;
-    while (strcmp(setting_table[st].hdr, "SENS:CORR:CSET2:STAT") != 0) st++;
-    free(s->setting[st]); s->setting[st] = strdup("1");
+    setting_put(s, "SENS:CORR:CSET2:STAT", "1");
 }
 static void q_cset2(sensor *s, char *arg) { (void)arg; reply_text(s->cset2 < 0 ? "\"\"" : s->tbl[s->cset2].name); }
 
@@ -536,8 +543,6 @@ static void uop_update(sensor *s)
 }
 static void c_uop_act(sensor *s, char *arg)
 {
-    int i = 0;
-    while (strcmp(setting_table[i].hdr, "UOP:ACT") != 0) i++;
     for (char *p = arg; *p; p++) *p = (char)toupper((unsigned char)*p);
     if (strcmp(arg, "RESET") == 0) { s->uop_n = 0; return; }
     if (strcmp(arg, "BAS") != 0 && strcmp(arg, "NSAV") != 0 && strcmp(arg, "OFF") != 0) {
@@ -545,7 +550,7 @@ static void c_uop_act(sensor *s, char *arg)
         return;
     }
     if (strcmp(arg, "BAS") == 0 && strcmp(setting_get(s, "UOP:ACT"), "BAS") != 0) s->uop_next = now_s();
-    free(s->setting[i]); s->setting[i] = strdup(arg);
+    setting_put(s, "UOP:ACT", arg);
 }
 static int uop_record(sensor *s, int i, char *t)
 {

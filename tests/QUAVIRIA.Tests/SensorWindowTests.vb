@@ -15,7 +15,7 @@ Public Class SensorWindowTests
 
     Shared Function Open(Optional power As String = "-20") As frmSensor
         opened += 1 : Serial = "SW" & opened.ToString("0000")
-        File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=" & Serial & vbLf & "HIDSIM_POWER=" & power & vbLf & "HIDSIM_NOISE=0" & vbLf)
+        SensorWindowTests.Power(power)
         Environment.SetEnvironmentVariable("HIDSIM_FILE", Settings)
         Pump(800) ' the stand-in looks for changes every half second
         Dim m As frmMain = Global.QUAVIRIA.My.MyProject.Forms.frmMain
@@ -39,7 +39,7 @@ Public Class SensorWindowTests
         m.Dispose()
     End Sub
 
-    ' The sensor's power changed while the window runs.
+    ' The settings of this test's sensor: its power (also changed while the window runs).
     Shared Sub Power(dBm As String)
         File.WriteAllText(Settings, "HIDSIM_COUNT=1" & vbLf & "HIDSIM_SERIALS=" & Serial & vbLf & "HIDSIM_POWER=" & dBm & vbLf & "HIDSIM_NOISE=0" & vbLf)
     End Sub

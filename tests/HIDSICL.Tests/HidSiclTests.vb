@@ -45,6 +45,11 @@ Public Class HidSiclTests
         Assert.True(sicl.iwrite(1, "*IDN?", 5, 0, sent))
         Assert.True(sicl.iread(1, reply, 0, reason, got))
         Assert.Equal("HIDSIM,SIMPS-1,SN42,1.2.300", reply.Substring(0, got))
+        ' A sensor that is gone: the read fails and leaves the reply as it was.
+        Dim gone As String = Path(1)
+        Sensors("HIDSIM_COUNT=0")
+        Assert.False(sicl.iread_path(gone, reply, 0, reason, got))
+        Assert.StartsWith("HIDSIM,SIMPS-1,SN42", reply)
     End Sub
 
     ' 80 points: over 1000 characters, so the count takes four digits in each report's header.

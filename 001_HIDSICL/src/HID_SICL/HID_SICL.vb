@@ -317,8 +317,7 @@ Public Class HID_SICL
                 bufIdx += length_array(0)
             Next
             ' Parsing also runs when the device did not open. lbuf is then all zero, every length
-            ' is 0, buf stays cleared, and True is returned.
-            success = True
+            ' is 0, buf stays cleared, and False is returned.
 
         End If
 
@@ -361,8 +360,8 @@ Public Class HID_SICL
                                     FILE_SHARE_READ + FILE_SHARE_WRITE, _
                                     IntPtr.Zero, OPEN_EXISTING, 0, 0)
 
-        ' If the path cannot be opened, the parse below sees a zeroed lbuf and the function still
-        ' returns True with an empty buf.
+        ' If the path cannot be opened, the parse below sees a zeroed lbuf and the function
+        ' returns False with an empty buf.
         If Not hOutputWriteHandle.IsInvalid Then
             outputReportStream = New FileStream(hOutputWriteHandle, FileAccess.ReadWrite, OutReportBuffer.Length, False)
             Dim num As Integer
@@ -380,6 +379,8 @@ Public Class HID_SICL
                             Debug.WriteLine(ex.Message & vbTab & ex.StackTrace & ": HID_SICL.vb:genRead_path")
                             ' A failed read returns False at once; buf keeps whatever was cleared
                             ' or copied so far.
+                            outputReportStream.Close()
+                            hOutputWriteHandle.Close()
                             Return False
                         End Try
                         Buffer.BlockCopy(InReportBuffer, 1, lbuf, 128 * num, 128)
@@ -431,7 +432,6 @@ Public Class HID_SICL
             returnedTotal += length_array(0).ToString
             bufIdx += length_array(0)
         Next
-        success = True
 
         genRead_path = success
     End Function
@@ -529,6 +529,11 @@ Public Class HID_SICL
                         outputReportStream.Write(OutReportBuffer, 0, OutReportBuffer.Length)
                     Catch ex As Exception
                         success = False
+                        If Not hOutputWriteHandle Is Nothing Then
+                            hOutputWriteHandle.Close()
+                            genWrite_path = success
+                            Exit Function
+                        End If
                     End Try
                     Try
                         outputReportStream.Read(InReportBuffer, 0, InReportBuffer.Length)

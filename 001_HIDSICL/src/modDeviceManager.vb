@@ -6,8 +6,8 @@ Module modDeviceManager
     Private hidHandle As Microsoft.Win32.SafeHandles.SafeFileHandle
     Public HIDGUID As Guid = New Guid
     ''' <summary>
-    ''' A VB bound is the last index, so this array has 128 slots, 0 to 127, one per enumerated HID
-    ''' interface.
+    ''' A VB bound is the last index, so this array starts with 128 slots, 0 to 127, one per enumerated HID
+    ''' interface, and grows when more interfaces are enumerated.
     ''' </summary>
     Public HIDDevicePaths(MAX_HID_DEVICES) As String
     Public HIDAttributes As HIDD_ATTRIBUTES
@@ -70,6 +70,9 @@ Module modDeviceManager
                     Exit Do
                 Else
                     lastValidMemberIdx += 1
+                    If lastValidMemberIdx > UBound(HIDDevicePaths) Then
+                        ReDim Preserve HIDDevicePaths(lastValidMemberIdx)
+                    End If
                     'DeviceInterfaceData describes the interface associated with lastValidMemberIdx.
                     'DeviceInterfaceData is used in a subsequent call to retrieve the device interface detail data.
                     'The full device path is returned in a variable-length structure: SP_DEVICE_INTERFACE_DETAIL_DATA.  

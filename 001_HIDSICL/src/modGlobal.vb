@@ -448,7 +448,7 @@ Module modGlobal
                 ' ***
                 '  API function
                 ' ***
-                HidD_SetNumInputBuffers(hidDeviceObject, numberBuffers)
+                SetNumberOfInputBuffers = HidD_SetNumInputBuffers(hidDeviceObject, numberBuffers)
             Else
                 Return False
             End If

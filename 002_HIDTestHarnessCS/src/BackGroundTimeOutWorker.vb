@@ -23,8 +23,8 @@ Public Class BackgroundTimeOutWorker
     End Function
 
     Friend Sub StartTimeOut()
-        ' A call made while a countdown is running is ignored. The overload below does not check,
-        ' and RunWorkerAsync throws InvalidOperationException on a busy worker.
+        ' A call made while a countdown is running is ignored, as in the overload below, since
+        ' RunWorkerAsync throws InvalidOperationException on a busy worker.
         If (_bkWrk.IsBusy) Then
             Return
         Else
@@ -32,6 +32,9 @@ Public Class BackgroundTimeOutWorker
         End If
     End Sub
     Friend Sub StartTimeOut(ByVal newtmo As Long)
+        If (_bkWrk.IsBusy) Then
+            Return
+        End If
         ' This goes through the setter, so an out-of-range value leaves the previous timeout in
         ' place.
         TimeOut_ms = newtmo
@@ -193,9 +196,9 @@ Public Class BackgroundTimeOutWorker
     End Sub
 
     Private Sub _bkWrk_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-        ' The run ends with this flag still True only when the full time elapsed without
-        ' CancelTimeOut.
-        If (workInProgress) Then
+        ' The run ends with this flag still True and not cancelled only when the full time
+        ' elapsed without CancelTimeOut.
+        If (workInProgress AndAlso Not e.Cancelled) Then
             TimeOutProgress()
             RaiseEvent TimedOut(Me)
         Else

@@ -21,8 +21,8 @@ Public Class CustomCBO
     Private _caseInsensitive As Boolean = True
 
     ''' <summary>
-    ''' An empty str lists every master entry. Contains compares case-sensitively, so
-    ''' CaseInsensitive acts only through the upper-casing of typed keys. MasterList must be set
+    ''' An empty str lists every master entry. When CaseInsensitive is True the match ignores
+    ''' case; otherwise Contains compares case-sensitively. MasterList must be set
     ''' before this runs.
     ''' </summary>
     Private Sub SelectFromMasterList(ByVal str As String)
@@ -45,7 +45,7 @@ Public Class CustomCBO
                 'This works regardless where in the current string the 
                 'characters are being entered.
                 'The current str can be any set of Unicode characters.
-                Test = S.Contains(str)
+                Test = If(_caseInsensitive, S.IndexOf(str, StringComparison.OrdinalIgnoreCase) >= 0, S.Contains(str))
                 If Test Then
                     L.Add(S)
                 End If
@@ -117,14 +117,14 @@ Public Class CustomCBO
                 Part1 = TestStr.Substring(0, SelectStart)           'Remember, SelectionStart is the beginning of the selection. The function 
                 Part2 = TestStr.Substring(SelectStart + SelLen, TestStr.Length - (SelectStart + SelLen))
                 ' With CaseInsensitive on, "ABCD" with start 1, length 2 and key "x" gives "AXD",
-                ' with the caret at the end, 3.
+                ' with the caret after the typed character, 2.
                 EnteredText = Part1 + UCase + Part2
-                SelectStart = EnteredText.Length 'SelectionStart, then, will be set to the location of the selected and UCase variables
+                SelectStart = Part1.Length + 1 'SelectionStart, then, will be set to the location of the selected and UCase variables
                 Me.Text = EnteredText
             ElseIf TestStr.Length > 0 Then
                 ' For example, "ABCD" with caret 1 and key "e" gives "AEBCD" and caret 2. Caret
-                ' positions from Length - 1 up append at the end instead.
-                If SelectStart < TestStr.Length - 1 Then 'No characters had been selected, so look at the location of the cursor
+                ' positions at Length append at the end instead.
+                If SelectStart < TestStr.Length Then 'No characters had been selected, so look at the location of the cursor
                     'then based on whether the the new character is inserted in the beginning or the in the middle of a
                     'string, begin or end, then handle it accordingly.
                     EnteredText = TestStr.Substring(0, SelectStart) + UCase + TestStr.Substring(SelectStart, TestStr.Length - SelectStart)
@@ -133,7 +133,7 @@ Public Class CustomCBO
                         SelectStart += 1
                     End If
                     SelLen = 0
-                Else    'SelectStart >= Me.Text.Length - 1
+                Else    'SelectStart >= TestStr.Length
                     EnteredText = TestStr & UCase
                     Me.Text = EnteredText
                     SelectStart = Me.Text.Length

@@ -240,11 +240,11 @@ Public Class CMacros
         End Function 'GetMacro
 
         ''' <summary>
-        ''' A duplicate name returns False without saving. Otherwise the file is rewritten right
-        ''' away.
+        ''' A duplicate name, in any letter case as INI section names ignore case, returns False
+        ''' without saving. Otherwise the file is rewritten right away.
         ''' </summary>
         Public Function AddThisMacro(ByVal newMacro As MacroStruct) As Boolean
-            If MacroCollection.ContainsKey(newMacro.name) Then
+            If MacroCollection.Keys.Any(Function(k) String.Equals(k, newMacro.name, StringComparison.OrdinalIgnoreCase)) Then
                 Return False
             Else
                 Try

@@ -16,7 +16,7 @@ Public Class CMacros
     Public Declare Function GetPrivateProfileString Lib "kernel32.dll" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     Private Declare Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Private Declare Function GetPrivateProfileInt Lib "kernel32.dll" Alias "GetPrivateProfileIntA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal nDefault As Integer, ByVal lpFileName As String) As Integer
-    Private MacroCollection As New Dictionary(Of String, MacroStruct)
+    Private MacroCollection As New Dictionary(Of String, MacroStruct)(StringComparer.OrdinalIgnoreCase)
     Public Class MacroStruct
         Public name As String
         Public cmds() As String
@@ -120,10 +120,9 @@ Public Class CMacros
 
             'save each macro's commands in a section matching the macro name 
             For Each Macro As KeyValuePair(Of String, MacroStruct) In MacroCollection
-                ' A macro whose cmds is Nothing throws here, which sends the save down the restore
-                ' path.
-                nR = Convert.ToInt32(WritePrivateProfileString(System.Convert.ToString(Macro.Key), MACRO_CNT, Macro.Value.cmds.Length.ToString, PrependPath(MACRO_FILE_NAME)))
-                For cidx = 1 To Macro.Value.cmds.Length
+                ' A macro whose cmds is Nothing is written with a count of 0.
+                nR = Convert.ToInt32(WritePrivateProfileString(System.Convert.ToString(Macro.Key), MACRO_CNT, If(Macro.Value.cmds Is Nothing, 0, Macro.Value.cmds.Length).ToString, PrependPath(MACRO_FILE_NAME)))
+                For cidx = 1 To If(Macro.Value.cmds Is Nothing, 0, Macro.Value.cmds.Length)
                     nR = Convert.ToInt32(WritePrivateProfileString(System.Convert.ToString(Macro.Key), cidx.ToString(), Macro.Value.cmds(cidx - 1).ToString, PrependPath(MACRO_FILE_NAME)))
                 Next
             Next
@@ -133,11 +132,15 @@ Public Class CMacros
         Catch
             ' Errors in the backup rotation above happen outside this Try and reach the caller.
             MessageBox.Show("File I/O error", "Update Macros", MessageBoxButtons.OK)
+            Throw
         Finally
             If Not (reboot) Then
             Else
                 If Not (System.IO.File.Exists(PrependPath(MACRO_FILE_NAME_BAK))) Then
                 Else
+                    If System.IO.File.Exists(PrependPath(MACRO_FILE_NAME)) Then
+                        System.IO.File.Delete(PrependPath(MACRO_FILE_NAME))
+                    End If
                     System.IO.File.Move(PrependPath(MACRO_FILE_NAME_BAK), PrependPath(MACRO_FILE_NAME))
                 End If
                 If Not (System.IO.File.Exists(PrependPath(MACRO_FILE_NAME_BAK2))) Then
@@ -188,8 +191,8 @@ Public Class CMacros
         End If
     End Function
     Public Function AddThisMacro(ByVal newMacro As MacroStruct) As Boolean
-        ' Keys are case-sensitive here, but INI section names are not. Names that differ only in
-        ' case share one section in the file.
+        ' Keys ignore case here, as INI section names do, so names that differ only in case count
+        ' as the same macro.
         If (MacroCollection.ContainsKey(newMacro.name)) Then 'macro with that name alread exists
             Return False
         Else
@@ -218,11 +221,11 @@ Public Class CMacros
     End Function
     Public Function UpdateMacro(ByVal macroToUpdate As MacroStruct) As Boolean
 
-        ' Delete and Add each save, so one update rewrites the file three times.
+        ' The entry is replaced in the collection and the file is saved once.
         If (MacroExists(macroToUpdate.name)) Then
             Try
-                DeleteThisMacro(macroToUpdate.name)
-                AddThisMacro(macroToUpdate)
+                MacroCollection.Remove(macroToUpdate.name)
+                MacroCollection.Add(macroToUpdate.name, macroToUpdate)
                 SaveMacros()
                 Return True
             Catch

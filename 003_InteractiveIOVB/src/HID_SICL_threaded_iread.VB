@@ -17,6 +17,7 @@ Public Class HID_SICL_threaded_iread
 
     Private WithEvents bkTMOWkr As BackgroundTimeOutWorker
     Friend readTh As Thread
+    Private readDone As Integer
     Friend blnReading As Boolean
     Friend binaryRead As Boolean
 
@@ -30,6 +31,7 @@ Public Class HID_SICL_threaded_iread
         End If
 
         readTh = New Thread(AddressOf Me.iRead)
+        readDone = 0
         If Not IsNothing(bkTMOWkr) Then
             If tmo_ms > 0 Then
                 bkTMOWkr.TimeOut_ms = Me.tmo_ms
@@ -74,14 +76,17 @@ Public Class HID_SICL_threaded_iread
                     For idx As Integer = dblArray.GetLowerBound(0) To dblArray.GetUpperBound(0)
                         strBuild.AppendLine(dblArray(idx).ToString)
                     Next
+                    If Interlocked.Exchange(readDone, 1) = 1 Then Exit Sub
                     readCallBack.Invoke(strBuild.ToString, retCnt)
                 Else
                     'got a reported error
                     strBuf = System.Text.Encoding.ASCII.GetString(binBuf)
+                    If Interlocked.Exchange(readDone, 1) = 1 Then Exit Sub
                     readCallBack.Invoke(strBuf, retCnt)
                 End If
             Else
                 hid_obj.iread_path(Me.devPath, strBuf, az, retCnt, retErr)
+                If Interlocked.Exchange(readDone, 1) = 1 Then Exit Sub
                 readCallBack.Invoke(strBuf, retCnt)
             End If
 
@@ -98,6 +103,7 @@ Public Class HID_SICL_threaded_iread
         Dim retErr As Integer
 
         Dim strCmd As String = DEVICE_CLEAR_COMMAND   'the device clear command
+        If Interlocked.Exchange(readDone, 1) = 1 Then Exit Sub
         readTh.Abort()
         hid_obj = New HID_SICL.HID_SICL.HID_SICL()
         hid_obj.iwrite_path(Me.devPath, strCmd, strCmd.Length, 0, retErr)   'send the command to stop the measurement

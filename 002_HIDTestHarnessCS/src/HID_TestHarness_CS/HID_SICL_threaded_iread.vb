@@ -15,6 +15,7 @@ Public Class HID_SICL_threaded_iread
     Private readCallBack As CallBackFunction
     Private bkTMOWkr As BackgroundTimeOutWorker
     Friend readTh As Threading.Thread
+    Private readDone As Integer
 
     Friend Sub AbortThread()
         readTh.Abort()
@@ -29,6 +30,7 @@ Public Class HID_SICL_threaded_iread
             End If
         End If
         readTh = New Threading.Thread(AddressOf iRead)
+        readDone = 0
         If Not (bkTMOWkr Is Nothing) Then
             ' A tmo_ms of zero or less means the read runs with no countdown.
             If (tmo_ms <= 0) Then
@@ -60,6 +62,7 @@ Public Class HID_SICL_threaded_iread
             blnReading = True
             MyHID = New HID_SICL.HID_SICL.HID_SICL
             MyHID.iread_path(devPath, RxTxt, rdCnt, readCount, thread_status)
+            If Threading.Interlocked.Exchange(readDone, 1) = 1 Then Return
             ' The callback runs on the read thread, so any UI work inside it must be marshalled.
             readCallBack.Invoke(RxTxt, readCount)
             If Not (bkTMOWkr Is Nothing) Then
@@ -77,6 +80,7 @@ Public Class HID_SICL_threaded_iread
         Dim MyHID As HID_SICL.HID_SICL.HID_SICL = Nothing
         Dim strCmd As String = DEVICE_CLEAR_COMMAND
         Dim cmdLen As Integer = 0
+        If Threading.Interlocked.Exchange(readDone, 1) = 1 Then Return
         readTh.Abort()
         MyHID = New HID_SICL.HID_SICL.HID_SICL
         MyHID.iwrite_path(devPath, strCmd, strCmd.Length, 0, cmdLen) 'clear device

@@ -73,8 +73,13 @@ Public Class HID_SICL_threaded_iwrite
             If Not IsNothing(bkTMOWkr) Then
                 bkTMOWkr.CancelTimeOut()
             End If
-        Catch ex As System.Exception
+        Catch ex As ThreadAbortException
             Debug.WriteLine("Aborting iWrite")
+        Catch ex As System.Exception
+            If Not IsNothing(bkTMOWkr) Then
+                bkTMOWkr.CancelTimeOut()
+            End If
+            writeCallBack.Invoke(ex.Message)
         Finally
             blnWriting = False
         End Try

@@ -278,9 +278,10 @@ Public Class BackgroundTimeOutWorker
 
     Private Sub _bkWrk_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles _bkWrk.RunWorkerCompleted
 
-        ' workInProgress is still True only when the loop ran without CancelTimeOut. A DoWork that
-        ' exits early on an incomplete setup leaves it False, which reports a cancel.
-        If workInProgress Then
+        ' A timeout is reported only when workInProgress is still True and the run was not
+        ' cancelled. A DoWork that exits early on an incomplete setup leaves it False, which
+        ' reports a cancel.
+        If workInProgress AndAlso Not e.Cancelled Then
             Me.TimeOutProgress()
             RaiseEvent TimedOut(Me)
         Else

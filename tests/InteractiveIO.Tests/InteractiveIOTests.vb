@@ -154,6 +154,26 @@ Public Class InteractiveIOTests
         End Using
     End Sub
 
+    ' A read that ends before the timeout's worker thread has started is a cancel, not a timeout.
+    <Fact>
+    Sub AReadEndingAtOnceCancelsTheTimeout()
+        Dim timedOut As Integer, cancelled As Integer
+        Using frm As New Form
+            Dim lbl As New Label
+            frm.Controls.Add(lbl)
+            frm.Show()
+            For i As Integer = 1 To 20
+                Dim w As New BackgroundTimeOutWorker(1000, lbl, New ComponentModel.BackgroundWorker)
+                AddHandler w.TimedOut, Sub() timedOut += 1
+                AddHandler w.TimeOutCancelled, Sub() cancelled += 1
+                w.StartTimeOut()
+                w.CancelTimeOut()
+                Pump(100)
+            Next
+        End Using
+        Assert.Equal({0, 20}, {timedOut, cancelled})
+    End Sub
+
     <Fact>
     Sub BinaryReadShowsTheBlocksSingles()
         Using f = Open()

@@ -137,8 +137,9 @@ Public Class CMacros
 
                 'Write Macros to CollectionFile
                 For Each key As KeyValuePair(Of String, MacroStruct) In MacroCollection
-                    RetVal = WritePrivateProfileString(key.Key, MACRO_CNT, key.Value.cmds.Length, PrependPath(MACRO_FILE_NAME))
-                    For n As Integer = 1 To key.Value.cmds.Length
+                    Dim cmdCount As Integer = If(key.Value.cmds Is Nothing, 0, key.Value.cmds.Length)
+                    RetVal = WritePrivateProfileString(key.Key, MACRO_CNT, cmdCount.ToString, PrependPath(MACRO_FILE_NAME))
+                    For n As Integer = 1 To cmdCount
                         RetVal = WritePrivateProfileString(key.Key, n.ToString, key.Value.cmds(n - 1).ToString, PrependPath(MACRO_FILE_NAME))
                     Next
                 Next
@@ -151,11 +152,13 @@ Public Class CMacros
 
             Catch ex As Exception
                 MessageBox.Show("File I/O error", "Update Macros", MessageBoxButtons.OK)
+                Throw
             Finally
                 ' The restore runs in reverse rotation order: BAK back to main, then BAK2 back to
                 ' BAK.
                 If errorCaught Then 'recover last save
                     If System.IO.File.Exists(PrependPath(MACRO_FILE_NAME_BAK)) Then
+                        System.IO.File.Delete(PrependPath(MACRO_FILE_NAME))
                         System.IO.File.Move(PrependPath(MACRO_FILE_NAME_BAK), PrependPath(MACRO_FILE_NAME))
                     End If
 
@@ -276,8 +279,8 @@ Public Class CMacros
                 Try
                     ' The entry is replaced by removing it and adding it again, so the stored
                     ' entry becomes the struct passed in.
-                    DeleteThisMacro(macroToUpdate.name)
-                    AddThisMacro(macroToUpdate)
+                    MacroCollection.Remove(macroToUpdate.name)
+                    MacroCollection.Add(macroToUpdate.name, macroToUpdate)
                     SaveMacros()
                     Return True
                 Catch ex As Exception

@@ -208,6 +208,7 @@ Public Class InteractiveIOTests
             Assert.StartsWith("-------   #io1 check# was repeated 3 times in ", l(12))
             f.txtFormattedBuffer.Select(f.txtFormattedBuffer.Text.IndexOf("0000007 → FETC?"), 16)
             f.cmdUpdateMacro.PerformClick()
+            Assert.Contains("*IDN?", File.ReadAllText(Path.Combine(Application.UserAppDataPath, "MACROS_BAK.INI")))
             Dim stored As New CMacros
             stored.LoadMacros()
             Assert.Equal({"FETC?"}, stored.GetMacro("io1 check").cmds)

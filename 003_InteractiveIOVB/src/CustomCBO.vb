@@ -23,9 +23,9 @@ Public Class CustomCBO : Inherits ComboBox
                 Dim before As String = start.Substring(0, selStart)
                 Dim after As String = start.Substring(selStart + selLength, start.Length - (selStart + selLength))
                 newText = before & newChar & after
-                ' The caret goes to the end, not after the new char: "abcd" with "bc" selected
-                ' plus "x" gives "axd", caret 3.
-                selStart = newText.Length
+                ' The caret goes after the new char: "abcd" with "bc" selected
+                ' plus "x" gives "axd", caret 2.
+                selStart = selStart + 1
                 Text = newText
             Else
                 If start.Length > 0 Then
@@ -95,8 +95,8 @@ Public Class CustomCBO : Inherits ComboBox
     End Property
 
     ''' <summary>
-    ''' Lists every master entry containing str. Contains is case-sensitive, so with
-    ''' CaseInsensitive on, typed letters match only entries stored in upper case. MasterList
+    ''' Lists every master entry containing str. With CaseInsensitive on, the match
+    ''' ignores case; otherwise it is case-sensitive. MasterList
     ''' must be set first; an empty str lists all.
     ''' </summary>
     Private Sub SelectFromMasterList(str As String)
@@ -108,7 +108,7 @@ Public Class CustomCBO : Inherits ComboBox
             Next
         Else
             For Each txt As String In _masterList
-                If txt.Contains(str) Then searchList.Add(txt)
+                If If(_caseInsensitive, txt.IndexOf(str, StringComparison.CurrentCultureIgnoreCase) >= 0, txt.Contains(str)) Then searchList.Add(txt)
             Next
         End If
         Items.AddRange((searchList.ToArray))

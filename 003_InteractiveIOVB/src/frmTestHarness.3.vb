@@ -350,7 +350,7 @@ Partial Public Class frmTestHarness
     End Sub
 
     Private Sub cmdRefreshList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRefreshList.Click
-        Dim addr As Short
+        Dim addr As Integer
         Dim i As Long
         Dim nam As String = Nothing
         Dim path As String = Nothing
@@ -366,7 +366,7 @@ Partial Public Class frmTestHarness
             ' Device numbers run from 1 to devCnt, and the number written first in each entry is
             ' what becomes devIdx.
             For i = 1 To Me.devCnt
-                If ifcSICL.idevinfo(CInt(i), nam, CInt(addr), path) Then
+                If ifcSICL.idevinfo(CInt(i), nam, addr, path) Then
                     sb.Clear()
                     sb.Append(i.ToString)
                     sb.Append(", ")

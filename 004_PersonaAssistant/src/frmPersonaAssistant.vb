@@ -87,7 +87,7 @@ Public Class frmPersonaAssistant
         Dim desc As String = Nothing
         Dim serial As String = Nothing
         Dim idx As Long
-        Dim pid As Short
+        Dim pid As Integer
         Dim sb As New StringBuilder
 
         ToastNotification.DefaultToastPosition = eToastPosition.MiddleCenter
@@ -105,7 +105,7 @@ Public Class frmPersonaAssistant
             ' Device indices start at 1, and the index shown first in each item is the one later
             ' passed to iwrite.
             For idx = 1 To devCnt
-                If (ifcSICL.idevinfo(idx, desc, CInt(pid), serial)) Then
+                If (ifcSICL.idevinfo(idx, desc, pid, serial)) Then
                     sb.Clear()
                     sb.Append(idx.ToString)
                     sb.Append(", ")

@@ -222,7 +222,7 @@ Public Class BackgroundTimeOutWorker
     End Sub
     Private Sub bkWrk_DoWork(ByVal sender As Object, _
                      ByVal e As System.ComponentModel.DoWorkEventArgs) Handles _bkWrk.DoWork
-        Static processBeingHalted As Boolean = True
+        Static processBeingHalted As Boolean = False
         Dim tmoCntr As Integer = 0
         ' Without a complete setup the run ends at once and workInProgress keeps its previous
         ' value.

@@ -241,25 +241,28 @@ Public Class CSensorState
         ' ChildForm must be set before any setter runs, because its MdiParent is read here.
         Dim mainForm As frmMain = CType(Me.ChildForm.MdiParent, frmMain)
         Thread.VolatileWrite(_refreshingPropertyPage, True)
-        If Not IsNothing(mainForm) Then
-            _sensorParent.ReadSensorState()
-        Else : Exit Sub
-        End If
-        If Not IsNothing(mainForm) Then
-            mainForm.pg.Refresh()
-        Else : Exit Sub
-        End If
-        If Not IsNothing(_sensorParent) Then
-            _sensorParent.UpdateGUIPropertyValues()
-        Else : Exit Sub
-        End If
-        Thread.VolatileWrite(_refreshingPropertyPage, False)
+        Try
+            If Not IsNothing(mainForm) Then
+                _sensorParent.ReadSensorState()
+            Else : Exit Sub
+            End If
+            If Not IsNothing(mainForm) Then
+                mainForm.pg.Refresh()
+            Else : Exit Sub
+            End If
+            If Not IsNothing(_sensorParent) Then
+                _sensorParent.UpdateGUIPropertyValues()
+            Else : Exit Sub
+            End If
+        Finally
+            Thread.VolatileWrite(_refreshingPropertyPage, False)
+        End Try
     End Sub
 
     ''' <summary>
-    ''' Holds what the latest PauseMeasurements returned. It is one flag, not a count, so a nested
-    ''' PrepareToChangeStateInfo overwrites it. This happens, for example, when TriggerSlope sets
-    ''' TriggerSource.
+    ''' True when any PauseMeasurements since the last restart returned True. It is one flag, not a
+    ''' count, so a nested PrepareToChangeStateInfo keeps it set and the nested restart resumes
+    ''' measurements. This happens, for example, when TriggerSlope sets TriggerSource.
     ''' </summary>
     Private _restartMeasurements As Boolean = False
     ''' <summary>
@@ -267,7 +270,7 @@ Public Class CSensorState
     ''' afterwards. Measurements are resumed only if they were running when they were paused.
     ''' </summary>
     Friend Sub PrepareToChangeStateInfo()
-        _restartMeasurements = _sensorParent.PauseMeasurements()
+        _restartMeasurements = _sensorParent.PauseMeasurements() Or _restartMeasurements
     End Sub
 
     Friend Sub RestartAfterChangeStateInfo()
@@ -588,6 +591,16 @@ Public Class CSensorState
             If _MRAT = MEASUREMENT_RATE.FAST Then
                 Me.RefreshStateAfterPropertyChange()
                 Me.RestartAfterChangeStateInfo()
+                _sensorParent.SetCmdMask(SERV_SENS_SNUM Or SERV_SENS_TYPE Or SERV_VERS_SYST Or SERV_VERS_PROC _
+                                        Or OPT Or SERV_SENS_FREQ_MAX Or SERV_SENS_FREQ_MIN Or SERV_SENS_POW_USAB_MAX _
+                                        Or SERV_SENS_POW_USAB_MIN Or AVER_COUN _
+                                        Or AVER_COUN_AUTO Or AVER_STAT Or AVER_SDET Or MRAT Or FREQ _
+                                        Or SENS_POW_AC_RANG Or SENS_POW_AC_RANG_AUTO Or CORR_DCYC Or CORR_DYCC_STAT Or _
+                                        CORR_GAIN2 Or CORR_GAIN2_STAT Or UNIT_POW Or INIT_CONT Or _
+                                        TRIG_SOUR Or TRIG_SLOP Or TRIG_LEV Or TRIG_HYST Or _
+                                        TRIG_DELAY Or TRIG_DELAY_AUTO Or INP_TRIG_IMP Or OUTP_REC_LIM_LOW Or _
+                                        OUTP_REC_LIM_UPP Or OUTP_REC_STAT Or UOP_BAS_ROEN Or _
+                                        SYST_DATE Or SYST_TIME Or OUTP_REC_FC)
             Else
                 _averageState = Value
                 _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, _
@@ -1150,6 +1163,16 @@ Public Class CSensorState
             _sensorParent.SetCmdMask(SERV_VERS_PROC)
             Me.RefreshStateAfterPropertyChange()
             Me.RestartAfterChangeStateInfo()
+            _sensorParent.SetCmdMask(SERV_SENS_SNUM Or SERV_SENS_TYPE Or SERV_VERS_SYST Or SERV_VERS_PROC _
+                                        Or OPT Or SERV_SENS_FREQ_MAX Or SERV_SENS_FREQ_MIN Or SERV_SENS_POW_USAB_MAX _
+                                        Or SERV_SENS_POW_USAB_MIN Or AVER_COUN _
+                                        Or AVER_COUN_AUTO Or AVER_STAT Or AVER_SDET Or MRAT Or FREQ _
+                                        Or SENS_POW_AC_RANG Or SENS_POW_AC_RANG_AUTO Or CORR_DCYC Or CORR_DYCC_STAT Or _
+                                        CORR_GAIN2 Or CORR_GAIN2_STAT Or UNIT_POW Or INIT_CONT Or _
+                                        TRIG_SOUR Or TRIG_SLOP Or TRIG_LEV Or TRIG_HYST Or _
+                                        TRIG_DELAY Or TRIG_DELAY_AUTO Or INP_TRIG_IMP Or OUTP_REC_LIM_LOW Or _
+                                        OUTP_REC_LIM_UPP Or OUTP_REC_STAT Or UOP_BAS_ROEN Or _
+                                        SYST_DATE Or SYST_TIME Or OUTP_REC_FC)
         End Set
     End Property
 
@@ -1188,16 +1211,16 @@ Public Class CSensorState
             ' Any text containing Y after upper-casing starts the copy, so "yes", "y" and also
             ' "may" all count. Value must not be Nothing, since ToUpper is called outside the Try.
             If Value.ToUpper.Trim.Contains("Y") Then
-                ' A field that is Nothing makes ToString throw before Clipboard.Clear, and the
-                ' Catch then leaves the clipboard unchanged. Clipboard calls also throw on a
-                ' thread not in STA mode, and that is swallowed as well.
+                ' The version fields are appended without ToString, so one that is Nothing adds
+                ' an empty value. Clipboard calls throw on a thread not in STA mode, and the
+                ' Catch swallows that.
                 Try
                     Dim cpy As New _
                     System.Text.StringBuilder
                     cpy.AppendLine("Model Number = " + _modelNumber.ToString())
                     cpy.AppendLine("Serial Number = " + _serialNumber.ToString())
-                    cpy.AppendLine("Firmware Version = " + _fwVer.ToString())
-                    cpy.AppendLine("Processor & FPGA Version Info = " + _HW_FPGAVer.ToString())
+                    cpy.AppendLine("Firmware Version = " + _fwVer)
+                    cpy.AppendLine("Processor & FPGA Version Info = " + _HW_FPGAVer)
                     cpy.AppendLine("Maximimum Frequency = " + LongToSensorString(CLng(_frequencyMaximum)))
                     cpy.AppendLine("Minimum Frequency = " + LongToSensorString(CLng(_frequencyMinimum)))
                     cpy.AppendLine("Maximum Power = " + DoubleToSensorString(_powerMaximum))
@@ -2033,6 +2056,8 @@ Public Class CSensorState
                                                 TRIG_DELAY Or TRIG_DELAY_AUTO Or INP_TRIG_IMP Or OUTP_REC_LIM_LOW Or _
                                                 OUTP_REC_LIM_UPP Or OUTP_REC_STAT Or UOP_BAS_ROEN Or _
                                                 SYST_DATE Or SYST_TIME Or OUTP_REC_FC)
+            Else
+                Me.RestartAfterChangeStateInfo()
             End If
 
             ' Both branches end by reading the state back and assigning this instance to

@@ -159,6 +159,7 @@ Public Class SettingsEditorTests
             Assert.Equal("64", Ask(f, "SENS:AVER:COUN?"))
             Assert.Equal(64, f._snsrState.Averages)
             Assert.Equal("64", f.lblAveragesValue.Text)
+            Assert.NotEmpty(SensorWindowTests.Readings(f, 1, Sub() f._snsrState.AutoAverage = False, 3000))
         Finally
             Close(f)
         End Try
@@ -206,6 +207,8 @@ Public Class SettingsEditorTests
             End Sub, Box())
             Assert.Equal(saved, Ask(f, "FREQ?"))
             Assert.Equal(Num(saved), f._snsrState.Frequency)
+            ' Text typed into the cell that names neither a save nor a recall: measuring goes on.
+            Assert.NotEmpty(SensorWindowTests.Readings(f, 1, Sub() f._snsrState.SaveRecall = "abc", 3000))
         Finally
             Close(f)
         End Try

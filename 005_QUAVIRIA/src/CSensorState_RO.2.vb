@@ -618,8 +618,8 @@ Public Class CSensorState_RO
             ' "any" all qualify. Value must not be Nothing, because this test sits outside the
             ' Try.
             If Value.ToUpper.Trim.Contains("Y") Then
-                ' Every exception ends the copy silently, including a Nothing field, a failing
-                ' SensorFWUpdate or a clipboard that cannot be opened.
+                ' Every exception ends the copy with a message to the user, including a Nothing
+                ' field, a failing SensorFWUpdate or a clipboard that cannot be opened.
                 Try
                     Dim sb As StringBuilder = New StringBuilder
                     ' The fields copied are this instance's own values, not the base object's
@@ -638,6 +638,7 @@ Public Class CSensorState_RO
                     Clipboard.Clear()
                     Clipboard.SetText(sb.ToString())
                 Catch ex As Exception
+                    MessageBox.Show("Service info could not be copied: " & ex.Message, "Copy Service Info", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End Try
             End If
         End Set
@@ -1304,7 +1305,7 @@ Public Class CSensorState_RO
             If _refreshingPropertyPage = True Then Exit Property
             PrepareToChangeStateInfo()
             _UOCROEn = Value
-            cmd = CStr(IIf(UOPRecorderOutEnabled, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0"))
+            cmd = CStr(IIf(_UOCROEn, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0"))
             _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()

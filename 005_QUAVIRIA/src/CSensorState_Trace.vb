@@ -463,6 +463,17 @@ Overrides ReadOnly Property PowerMinimum() As Double
 
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()
+            _sensorParent.SetCmdMask(frmSensor.ExecStateCmds.SERV_SENS_SNUM Or frmSensor.ExecStateCmds.SERV_SENS_TYPE Or frmSensor.ExecStateCmds.SERV_VERS_SYST Or frmSensor.ExecStateCmds.SERV_VERS_PROC Or _
+                                     frmSensor.ExecStateCmds.OPT Or frmSensor.ExecStateCmds.SERV_SENS_FREQ_MAX Or frmSensor.ExecStateCmds.SERV_SENS_FREQ_MIN Or frmSensor.ExecStateCmds.SERV_SENS_POW_USAB_MAX Or _
+                                     frmSensor.ExecStateCmds.SERV_SENS_POW_USAB_MIN Or frmSensor.ExecStateCmds.AVER_COUN Or frmSensor.ExecStateCmds.AVER_COUN_AUTO Or _
+                                     frmSensor.ExecStateCmds.AVER_STAT Or frmSensor.ExecStateCmds.AVER_SDET Or frmSensor.ExecStateCmds.MRAT Or frmSensor.ExecStateCmds.FREQ Or frmSensor.ExecStateCmds.SENS_POW_AC_RANG _
+                                      Or frmSensor.ExecStateCmds.SENS_POW_AC_RANG_AUTO Or frmSensor.ExecStateCmds.CORR_DCYC Or frmSensor.ExecStateCmds.CORR_DYCC_STAT Or frmSensor.ExecStateCmds.CORR_GAIN2 Or frmSensor.ExecStateCmds.CORR_GAIN2_STAT Or _
+                                      frmSensor.ExecStateCmds.UNIT_POW Or frmSensor.ExecStateCmds.INIT_CONT Or _
+                                      frmSensor.ExecStateCmds.TRIG_SOUR Or frmSensor.ExecStateCmds.TRIG_SLOP Or frmSensor.ExecStateCmds.TRIG_LEV Or frmSensor.ExecStateCmds.TRIG_HYST Or frmSensor.ExecStateCmds.TRIG_DELAY _
+                                        Or frmSensor.ExecStateCmds.TRIG_DELAY_AUTO Or frmSensor.ExecStateCmds.INP_TRIG_IMP Or _
+                                        frmSensor.ExecStateCmds.OUTP_REC_LIM_LOW Or frmSensor.ExecStateCmds.OUTP_REC_LIM_UPP Or frmSensor.ExecStateCmds.OUTP_REC_STAT Or _
+                                        frmSensor.ExecStateCmds.UOP_BAS_ROEN Or _
+                                        frmSensor.ExecStateCmds.SYST_DATE Or frmSensor.ExecStateCmds.SYST_TIME Or frmSensor.ExecStateCmds.OUTP_REC_FC)
 
         End Set
     End Property
@@ -593,9 +604,9 @@ Overrides Property INT_CONT_TRIG() As Boolean
         End Get
         Set(value As Boolean)
             If _refreshingPropertyPage = True Then Exit Property
-            ' The read-back after this change covers trigger source and trigger delay, not
+            ' The read-back after this change covers trigger source, trigger delay and
             ' INIT_CONT itself.
-            _sensorParent.SetCmdMask(frmSensor.ExecStateCmds.TRIG_SOUR Or frmSensor.ExecStateCmds.TRIG_DELAY Or frmSensor.ExecStateCmds.TRIG_DELAY_AUTO)
+            _sensorParent.SetCmdMask(frmSensor.ExecStateCmds.TRIG_SOUR Or frmSensor.ExecStateCmds.TRIG_DELAY Or frmSensor.ExecStateCmds.TRIG_DELAY_AUTO Or frmSensor.ExecStateCmds.INIT_CONT)
             PrepareToChangeStateInfo()
             _continuousTrigger = value
             If _continuousTrigger Then
@@ -1031,10 +1042,8 @@ Overrides Property TriggerOutSlope() As TRIGGER_SLOPE
             PrepareToChangeStateInfo()
 
             _UOCROEn = value
-            ' The command is built from the UOPRecorderOutEnabled getter, which reads
-            ' _baseSensorState._UOCROEn rather than the field set on the line above. The two
-            ' match only when the base is this instance.
-            cmd = IIf(UOPRecorderOutEnabled, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
+            ' The command is built from the field set on the line above.
+            cmd = IIf(_UOCROEn, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
             Me._snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()
@@ -1213,7 +1222,7 @@ Overrides Property SaveRecall() As String
                 _recorderOutFC = value
                 ' DIAG:POKE f,1,<value> writes the cutoff frequency in Hz, as the notes below
                 ' the property describe.
-                Me._snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & _recorderOutFC.ToString)
+                Me._snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & _recorderOutFC.ToString(CultureInfo.InvariantCulture))
             End If
 
             RefreshStateAfterPropertyChange()

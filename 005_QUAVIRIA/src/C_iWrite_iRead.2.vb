@@ -209,16 +209,19 @@ Public Class C_iWrite_iRead
         _thWkr = New Thread(New ThreadStart(AddressOf Threaded_Send))
         _thWkr.Start()
 
+        Dim reported As Boolean = False
         Try
             If _thWkr.Join(tmo) Then
                 ' back here when the worker thread returns 
                 If Thread.VolatileRead(_wr) <> WRCONTROL.WR_ABORT Then
+                    reported = True
                     RaiseEvent ReadReturn(_rtnStruct)
                 Else
                     '--------------------------------------------
                     ' the command was aborted - alert the program
                     '--------------------------------------------
                     _rtnStruct.rtnType = RETURN_TYPES.ABORT
+                    reported = True
                     RaiseEvent ReadReturn(Thread.VolatileRead(_rtnStruct))
                 End If
             Else
@@ -234,11 +237,14 @@ Public Class C_iWrite_iRead
                 SendAbortDCL()
                 rtnVal.Reset()
                 rtnVal.rtnType = RETURN_TYPES.TIMEDOUT
+                reported = True
                 RaiseEvent ReadReturn(Thread.VolatileRead(rtnVal))
             End If
+        Catch ex As ThreadAbortException
         Catch ex As Exception
-            ' An exception thrown by a ReadReturn handler also lands here, so a second ReadReturn
-            ' with TIMEDOUT follows.
+            ' An exception thrown by a ReadReturn handler also lands here; TIMEDOUT follows only
+            ' if nothing was reported yet.
+            If reported Then Exit Sub
             Dim rtnVal As New ReturnStruct
 
             SendAbortDCL()
@@ -441,6 +447,10 @@ Public Class C_iWrite_iRead
 
     Friend Sub ShutDown()
         Abort()
+        If Not IsNothing(_dcl_ifcsicl) Then
+            _dcl_ifcsicl.iclose()
+            _dcl_ifcsicl = Nothing
+        End If
     End Sub
 
     Public Sub New(ByVal callbk As frmSensor, ByVal newDevPath As String)

@@ -288,6 +288,7 @@ Public Class C_iWrite_iRead
 
             End If
 
+        Catch ex As Threading.ThreadAbortException
         Catch ex As Exception
             '--- treated as a timed-out command
             rtnstrct = New ReturnStruct

@@ -514,8 +514,8 @@ Public Class C_iWrite_iRead
                 rtn = New ReturnStruct
                 rtn = Unthreaded_WithTMO()
 
-                ' An empty rtnData counts as failure and starts the retries.
-                If rtn.rtnData.Length = 0 Then
+                ' An empty rtnData on a non-binary reply counts as failure and starts the retries.
+                If rtn.rtnType <> RETURN_TYPES.BINARY_RETURN AndAlso rtn.rtnData.Length = 0 Then
                     'try X number of times or until success...
 
                     For trynum = 1 To DFLT_REPEATS
@@ -535,7 +535,7 @@ Public Class C_iWrite_iRead
                         End Try
 
                         rtn = Unthreaded_WithTMO()
-                        If rtn.rtnData.Length > 0 Then Exit For
+                        If rtn.rtnType = RETURN_TYPES.BINARY_RETURN OrElse rtn.rtnData.Length > 0 Then Exit For
                     Next
 
                 Else
@@ -543,7 +543,7 @@ Public Class C_iWrite_iRead
                     Return rtn
                 End If
 
-                If rtn.rtnData.Length = 0 Then Diagnostics.Debugger.Break()
+                If rtn.rtnType <> RETURN_TYPES.BINARY_RETURN AndAlso rtn.rtnData.Length = 0 Then Diagnostics.Debugger.Break()
                 'success on retry...
                 Return rtn
 
@@ -647,6 +647,10 @@ Public Class C_iWrite_iRead
     Friend Sub ShutDown()
         '--- helper method for Abort()
         Abort()
+        If Not Information.IsNothing(_dcl_ifcsicl) Then
+            _dcl_ifcsicl.iclose()
+            _dcl_ifcsicl = Nothing
+        End If
     End Sub
 
 

@@ -109,13 +109,14 @@ Public Class CustomProgressBar
         Dim graphics As Graphics = pevent.Graphics
 
         ' Create font and brush.
-        Dim drawFont As New Font("Segoe UI", 9)
+        Using drawFont As New Font("Segoe UI", 9)
         Dim drawBrush As Brush = Brushes.Black
         ' Create point for upper-left corner of drawing.
         Dim drawPoint As New Point(0, 0)
         ' Draw string to screen.
         graphics.DrawString("hello", _
                              drawFont, drawBrush, drawPoint)
+        End Using
     End Sub
 
     Public Sub StartTMO()

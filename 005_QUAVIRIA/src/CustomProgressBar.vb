@@ -68,7 +68,9 @@ Public Class CustomProgressBar
     Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
         MyBase.OnPaintBackground(pevent)
         Dim g As Graphics = pevent.Graphics
-        g.DrawString("hello", New Font("Segoe UI", 9), Brushes.Black, New Point(0, 0))
+        Using f As New Font("Segoe UI", 9)
+            g.DrawString("hello", f, Brushes.Black, New Point(0, 0))
+        End Using
     End Sub
 
     Public Sub StartTMO()

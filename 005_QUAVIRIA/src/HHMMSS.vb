@@ -137,7 +137,7 @@ Public Class HHMMSSConverter
        ByVal value As [Object], _
        ByVal destinationType As Type) As [Object]
 
-        ' Only HHMMSS to String is handled here. Every other pair is passed to
+        ' Only HHMMSS to String and HHMMSS to HHMMSS are handled here. Every other pair is passed to
         ' ExpandableObjectConverter.
         If destinationType Is GetType(String) AndAlso TypeOf value Is HHMMSS Then
             'Get Times object
@@ -145,6 +145,8 @@ Public Class HHMMSSConverter
 
             'And return it as a delimited string
             Return t.ToString()
+        ElseIf destinationType Is GetType(HHMMSS) AndAlso TypeOf value Is HHMMSS Then
+            Return value
         Else
             Return MyBase.ConvertTo(context, culture, value, destinationType)
         End If

@@ -135,7 +135,7 @@ Public Class CLoggerControl
             Return parentForm.ShowMostRecendToolStripMenuItem.Checked
         End Get
         Set(ByVal value As Boolean)
-            parentForm.ShowMostRecendToolStripMenuItem.PerformClick()
+            If parentForm.ShowMostRecendToolStripMenuItem.Checked <> value Then parentForm.ShowMostRecendToolStripMenuItem.PerformClick()
         End Set
     End Property
     Friend Property AddBufferedData() As Boolean
@@ -143,7 +143,7 @@ Public Class CLoggerControl
             Return parentForm.AddBufferedDataToolStripMenuItem.Checked
         End Get
         Set(ByVal value As Boolean)
-            parentForm.AddBufferedDataToolStripMenuItem.PerformClick()
+            If parentForm.AddBufferedDataToolStripMenuItem.Checked <> value Then parentForm.AddBufferedDataToolStripMenuItem.PerformClick()
         End Set
     End Property
 

@@ -40,6 +40,7 @@ Public Class PropertiesEditor_Frequency
             If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 snsr.Frequency = dlg.Frequency
             End If
+            dlg.Dispose()
             ' Refreshed after both OK and cancel.
             snsr.Parent.UpdateGUIPropertyValues()
             If pausedByThisOpr Then snsr.Parent.ResumeMeasurements()
@@ -54,6 +55,7 @@ Public Class PropertiesEditor_Frequency
             If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Sensor.Frequency = dlg.Frequency
             End If
+            dlg.Dispose()
             Sensor.Parent.ResumeMeasurements()
 
             Return Sensor.Frequency

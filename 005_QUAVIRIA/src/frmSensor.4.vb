@@ -351,6 +351,7 @@ Partial Public Class frmSensor
         Catch ex As Exception
 
         Finally
+            fFreq.Dispose()
             Application.DoEvents()
             If origMeasuring Then
                 ResumeMeasurements()

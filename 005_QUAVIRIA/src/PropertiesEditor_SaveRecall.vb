@@ -39,12 +39,16 @@ Public Class PropertiesEditor_SaveRecall
                 dlg.SENSOR = snsr._snsr
                 dlg.STATE = Sensor
                 dlg.InitRegisterData()
-                If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-                    ' On OK the dialog's result string becomes the value. Cancel gives Nothing.
-                    Return dlg.ResultString()
-                Else
-                    Return Nothing
-                End If
+                Try
+                    If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
+                        ' On OK the dialog's result string becomes the value. Cancel gives Nothing.
+                        Return dlg.ResultString()
+                    Else
+                        Return Nothing
+                    End If
+                Finally
+                    dlg.Dispose()
+                End Try
             Else
                 MessageBox.Show("Option ""MIL"" does not support Save/Recall State functions", "Save/Recall", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return Nothing

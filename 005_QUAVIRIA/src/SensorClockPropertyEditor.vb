@@ -30,6 +30,7 @@ Public Class SensorClockPropertyEditor
 
         'dialog box for selecting the temperature and time
         dlg = New frmSetTimeDate
+        Try
         If (TypeOf frmMain.pg.SelectedObject Is CSensorState) = False Then
             Return value
         End If
@@ -64,6 +65,9 @@ Public Class SensorClockPropertyEditor
         End If
 
         Return Nothing
+        Finally
+            dlg.Dispose()
+        End Try
 
     End Function
 

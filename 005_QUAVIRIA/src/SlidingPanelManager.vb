@@ -124,6 +124,7 @@ Public Class SlidingPanelManager
         ElseIf _blnOpen Then 'is current opened then slide left/close
             'can not slide if it is not at the right size
             If (_slidingPanel.Width <> _panelResizingRefWidth) Then Exit Sub
+            RaiseEvent PanelClosing(Me, EventArgs.Empty)
             'hide controls if the panel was not closed
             For Each objTmp In _slidingPanel.Controls
                 If objTmp IsNot _slideCtl Then
@@ -135,7 +136,7 @@ Public Class SlidingPanelManager
             ' Remembered so that opening restores the width the panel had when closed.
             _panelSlidingWidth = _panelResizingRefWidth
             'doing the sliding effect
-            For i = _panelSlidingWidth To CLOSED_WIDTH Step (CLOSED_WIDTH - _panelSlidingWidth) / 20
+            For i = _panelSlidingWidth To CLOSED_WIDTH Step Math.Min(-1, CInt((CLOSED_WIDTH - _panelSlidingWidth) / 20))
                 _slidingPanel.Width = i
                 'pausing
                 System.Threading.Thread.Sleep(10)
@@ -149,9 +150,10 @@ Public Class SlidingPanelManager
 
             'can not slide if it is already at the closed side
             If (_slidingPanel.Width <> CLOSED_WIDTH) Then Exit Sub
+            RaiseEvent PanelOpening(Me, EventArgs.Empty)
 
             'doing the sliding effect
-            For i = CLOSED_WIDTH To _panelSlidingWidth Step (_panelSlidingWidth - CLOSED_WIDTH) / 20
+            For i = CLOSED_WIDTH To _panelSlidingWidth Step Math.Max(1, CInt((_panelSlidingWidth - CLOSED_WIDTH) / 20))
                 _slidingPanel.Width = i
                 'pausing
                 System.Threading.Thread.Sleep(10)

@@ -172,7 +172,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._markerVisible1
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowMarkers1.PerformClick()
+            If Value <> parentControl._markerVisible1 Then parentControl.mnuShowMarkers1.PerformClick()
         End Set
     End Property
 
@@ -230,7 +230,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._markerVisible2
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowMarkers2.PerformClick()
+            If Value <> parentControl._markerVisible2 Then parentControl.mnuShowMarkers2.PerformClick()
         End Set
     End Property
 
@@ -285,7 +285,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._markerVisible3
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowMarkers3.PerformClick()
+            If Value <> parentControl._markerVisible3 Then parentControl.mnuShowMarkers3.PerformClick()
         End Set
     End Property
 
@@ -340,7 +340,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._markerVisible4
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowMarkers4.PerformClick()
+            If Value <> parentControl._markerVisible4 Then parentControl.mnuShowMarkers4.PerformClick()
         End Set
     End Property
 
@@ -413,7 +413,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._traceVisible1
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowTrace1.PerformClick()
+            If Value <> parentControl._traceVisible1 Then parentControl.mnuShowTrace1.PerformClick()
         End Set
     End Property
 
@@ -462,7 +462,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._traceVisible2
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowTrace2.PerformClick()
+            If Value <> parentControl._traceVisible2 Then parentControl.mnuShowTrace2.PerformClick()
         End Set
     End Property
 
@@ -510,7 +510,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._traceVisible3
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowTrace3.PerformClick()
+            If Value <> parentControl._traceVisible3 Then parentControl.mnuShowTrace3.PerformClick()
         End Set
     End Property
 
@@ -558,7 +558,7 @@ Public Property CtlBackGroundColor() As Color
             Return parentControl._traceVisible4
         End Get
         Set(ByVal Value As Boolean)
-            parentControl.mnuShowTrace4.PerformClick()
+            If Value <> parentControl._traceVisible4 Then parentControl.mnuShowTrace4.PerformClick()
         End Set
     End Property
 

@@ -298,7 +298,7 @@ Public Class UButton
         Dim cornerTotalSize = RadiusInPixels()
         ' An arc is drawn in a square of twice the radius, so each straight edge starts and ends
         ' one radius in from the corner.
-        Dim cornerDiameter As Integer = 2 * cornerTotalSize
+        Dim cornerDiameter As Integer = Math.Max(1, 2 * cornerTotalSize)
 
         'Top left corner
         _outline.AddArc(New Rectangle(Me.ClientRectangle.Left, Me.ClientRectangle.Top, _
@@ -469,6 +469,7 @@ Public Class UButton
             Dim buttonDownMatrix As Matrix = New Matrix
             buttonDownMatrix.Translate(BUTTON_DOWN_OFFSET, BUTTON_DOWN_OFFSET)
             _outline.Transform(buttonDownMatrix)
+            buttonDownMatrix.Dispose()
             e.Graphics.SetClip(_outline)
             e.Graphics.DrawPath(buttonPen, _outline)
             e.Graphics.SetClip(Me.ClientRectangle)
@@ -479,6 +480,7 @@ Public Class UButton
             buttonUpMatrix.Translate(-BUTTON_DOWN_OFFSET, -BUTTON_DOWN_OFFSET)
             e.Graphics.SetClip(_outline)
             _outline.Transform(buttonUpMatrix)
+            buttonUpMatrix.Dispose()
 
             e.Graphics.SetClip(Me.ClientRectangle)
 

@@ -20,21 +20,21 @@ Partial Public Class UStripChart
     ''' <summary>
     ''' idx is 1-based: 1 to 4 map to _traces(0) to _traces(3). Other values change nothing. The
     ''' per-slot field is set as well, so a trace created later in that slot picks up the same
-    ''' style. The trace at that index must already exist.
+    ''' style. Without a trace at that index, only the per-slot field is set.
     ''' </summary>
     Friend Sub SetMarkerStyle(ByVal idx As Long, ByVal mkrStyle As MARKER_STYLE)
         Select Case idx
             Case 1
-                _traces(0)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 0 Then _traces(0)._markerStyle = mkrStyle
                 _markerStyle1 = mkrStyle
             Case 2
-                _traces(1)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 1 Then _traces(1)._markerStyle = mkrStyle
                 _markerStyle2 = mkrStyle
             Case 3
-                _traces(2)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 2 Then _traces(2)._markerStyle = mkrStyle
                 _markerStyle3 = mkrStyle
             Case 4
-                _traces(3)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 3 Then _traces(3)._markerStyle = mkrStyle
                 _markerStyle4 = mkrStyle
         End Select
     End Sub
@@ -317,6 +317,7 @@ Partial Public Class UStripChart
             ' mouse pixel back into chart units.
             ' Through the inverted Matrix: Mono's GDI+ has no Graphics.TransformPoints.
             Dim toWorld As Matrix = g.Transform : toWorld.Invert() : toWorld.TransformPoints(workPoints)
+            g.Dispose()
             lblMousePos.Text = "Mouse: X = " & workPoints(0).X.ToString("F2") & "  Y = " & workPoints(0).Y.ToString("F2")
         Else
             lblMousePos.Text = Nothing

@@ -25,20 +25,21 @@ Partial Public Class UStripChart
         If Me.InvokeRequired Then
             Dim d As New SetMarkerStyleDelegate(AddressOf SetMarkerStyle)
             Me.Invoke(d, New Object() {idx, mkrStyle})
+            Return
         End If
 
         Select Case idx
             Case 1
-                _traces(0)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 0 Then _traces(0)._markerStyle = mkrStyle
                 _markerStyle1 = mkrStyle
             Case 2
-                _traces(1)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 1 Then _traces(1)._markerStyle = mkrStyle
                 _markerStyle2 = mkrStyle
             Case 3
-                _traces(2)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 2 Then _traces(2)._markerStyle = mkrStyle
                 _markerStyle3 = mkrStyle
             Case 4
-                _traces(3)._markerStyle = mkrStyle
+                If Not IsNothing(_traces) AndAlso _traces.Length > 3 Then _traces(3)._markerStyle = mkrStyle
                 _markerStyle4 = mkrStyle
         End Select
 
@@ -130,8 +131,8 @@ Partial Public Class UStripChart
                         ._markerStyle = _markerStyle1
                         ._markerVisible = _markerVisible1
                         ._traceColor = _traceColor1
-                        ._markerStyle = _traceLineStyle1
-                        ._markerVisible = _traceVisible1
+                        ._traceStyle = _traceLineStyle1
+                        ._traceVisible = _traceVisible1
                     End With
                 Else
                     ' Grows the array by one element, keeping the existing traces. The new trace's
@@ -170,7 +171,7 @@ Partial Public Class UStripChart
                                 ._markerStyle = _markerStyle4
                                 ._markerVisible = _markerVisible4
                                 ._traceColor = _traceColor4
-                                ._markerVisible = _traceVisible4
+                                ._traceVisible = _traceVisible4
                             End With
                     End Select
 
@@ -352,6 +353,7 @@ Partial Public Class UStripChart
             ' Mapping from device to world inverts the transform, turning the stored pixel
             ' position into chart units.
             gr.TransformPoints(Drawing2D.CoordinateSpace.World, Drawing2D.CoordinateSpace.Device, pts)
+            gr.Dispose()
 
             lblMousePos.Text = "Mouse: X = " & pts(0).X.ToString("F2") & "  Y = " & pts(0).Y.ToString("F2")
 

@@ -114,6 +114,7 @@ Partial Public Class UStripChart
                 ' drawn after them instead.
                 If _showGrid And Not _drawGridLast Then
 
+                    pen.Dispose()
                     pen = New Pen(_gridColor, -1)
 
 
@@ -236,6 +237,7 @@ Partial Public Class UStripChart
 DoneReducing:
 
                         Catch exc As Exception
+                            dataPoolReduced = False
                             Debug.WriteLine(exc.Data)
                         End Try
 
@@ -295,6 +297,8 @@ DoneReducing:
                                     g.DrawLine(pen, pointsReduced(index), pointsReduced(index + 1))
                                 Next
                             End If
+                            brushMarker.Dispose()
+                            penMarkers.Dispose()
                         Else
                             'This part is an exact trace of the values
                             For index As Int32 = 1 To pointsSub.GetUpperBound(0)
@@ -331,6 +335,7 @@ DoneReducing:
 
 
                     ' Drawn after the traces so the grid lies on top of them.
+                    pen.Dispose()
                     pen = New Pen(_gridColor, -1)
 
                     For index As Int32 = 0 To _numMajorDivisions

@@ -116,6 +116,7 @@ Partial Public Class UStripChart
                     ' Save current transformation
                     transform = g.Transform
                     g.ResetTransform()
+                    grayPen.Dispose()
                     grayPen = New Pen(_gridColor, -1)
                     grayPen.DashStyle = DashStyle.Solid
 
@@ -256,8 +257,9 @@ Partial Public Class UStripChart
                                 End If
                             End If
                         Catch ex As Exception
-                            ' Any exception here only ends smoothing early; the paint carries on
-                            ' with what was built.
+                            ' Any exception here cancels smoothing; the paint carries on
+                            ' with the unsmoothed points.
+                            isSmoothed = False
                             Debug.WriteLine(ex.Data)
                         End Try
                         ' This drops the unused tail of smooth past index j.
@@ -353,9 +355,9 @@ Partial Public Class UStripChart
                                     End Select
                                 End If
                             Next
-                            markerBrush.Dispose()
-                            markerPen.Dispose()
                         End If
+                        markerBrush.Dispose()
+                        markerPen.Dispose()
                     End If
                 Next
 
@@ -366,6 +368,7 @@ Partial Public Class UStripChart
                     ' The grid is drawn in pixel coordinates on top of the traces, then the data
                     ' transform is put back.
                     g.ResetTransform()
+                    grayPen.Dispose()
                     grayPen = New Pen(_gridColor, -1)
                     grayPen.DashStyle = DashStyle.Solid
 

@@ -50,9 +50,6 @@ Partial Public Class UStripChart
       .STRIP_CHART_TRACE4_COLOR = _traceColor4
 
       .STRIP_CHART_TRACE1_STYLE = CInt(_traceLineStyle1)
-      .STRIP_CHART_TRACE1_STYLE = CInt(_traceLineStyle2)
-      .STRIP_CHART_TRACE1_STYLE = CInt(_traceLineStyle3)
-      .STRIP_CHART_TRACE1_STYLE = CInt(_traceLineStyle4)
     End With
   End Sub
 
@@ -76,7 +73,7 @@ Partial Public Class UStripChart
     _markerStyle1 = DEFAULT_MARKER_STYLE
     mnuShowMarkers1.Checked = True
 
-    If _traces.Count > 0 Then
+    If _traces IsNot Nothing AndAlso _traces.Count > 0 Then
       _traces(0)._traceColor = _traceColor1
       _traces(0)._traceVisible = DEFAULT_SHOW_TRACE
       _traces(0)._markerColor = _markerColor1
@@ -88,7 +85,12 @@ Partial Public Class UStripChart
     _traceVisible2 = DEFAULT_SHOW_TRACE
     mnuShowTrace2.Checked = True
 
-    If _traces.Count > 1 Then
+    _markerVisible2 = DEFAULT_SHOW_MARKERS
+    _markerColor2 = DEFAULT_GRAPH_MARKER_COLOR
+    _markerStyle2 = DEFAULT_MARKER_STYLE
+    mnuShowMarkers2.Checked = True
+
+    If _traces IsNot Nothing AndAlso _traces.Count > 1 Then
       _traces(1)._traceColor = _traceColor2
       _traces(1)._traceVisible = DEFAULT_SHOW_TRACE
       _traces(1)._markerColor = _markerColor2
@@ -100,7 +102,12 @@ Partial Public Class UStripChart
     _traceVisible3 = DEFAULT_SHOW_TRACE
     mnuShowTrace3.Checked = True
 
-    If _traces.Count > 2 Then
+    _markerVisible3 = DEFAULT_SHOW_MARKERS
+    _markerColor3 = DEFAULT_GRAPH_MARKER_COLOR
+    _markerStyle3 = DEFAULT_MARKER_STYLE
+    mnuShowMarkers3.Checked = True
+
+    If _traces IsNot Nothing AndAlso _traces.Count > 2 Then
       _traces(2)._traceColor = _traceColor3
       _traces(2)._traceVisible = DEFAULT_SHOW_TRACE
       _traces(2)._markerColor = _markerColor3
@@ -112,28 +119,18 @@ Partial Public Class UStripChart
     _traceVisible4 = DEFAULT_SHOW_TRACE
     mnuShowTrace4.Checked = True
 
-    If _traces.Count > 3 Then
+    _markerVisible4 = DEFAULT_SHOW_MARKERS
+    _markerColor4 = DEFAULT_GRAPH_MARKER_COLOR
+    _markerStyle4 = DEFAULT_MARKER_STYLE
+    mnuShowMarkers4.Checked = True
+
+    If _traces IsNot Nothing AndAlso _traces.Count > 3 Then
       _traces(3)._traceColor = _traceColor4
       _traces(3)._traceVisible = DEFAULT_SHOW_TRACE
       _traces(3)._markerColor = _markerColor4
       _traces(3)._markerStyle = _markerStyle4
       _traces(3)._markerVisible = _markerVisible4
     End If
-
-    _markerVisible2 = DEFAULT_SHOW_MARKERS
-    _markerColor2 = DEFAULT_GRAPH_MARKER_COLOR
-    _markerStyle2 = DEFAULT_MARKER_STYLE
-    mnuShowMarkers2.Checked = True
-
-    _markerVisible3 = DEFAULT_SHOW_MARKERS
-    _markerColor3 = DEFAULT_GRAPH_MARKER_COLOR
-    _markerStyle3 = DEFAULT_MARKER_STYLE
-    mnuShowMarkers3.Checked = True
-
-    _markerVisible4 = DEFAULT_SHOW_MARKERS
-    _markerColor4 = DEFAULT_GRAPH_MARKER_COLOR
-    _markerStyle4 = DEFAULT_MARKER_STYLE
-    mnuShowMarkers4.Checked = True
 
     _showTrace = DEFAULT_SHOW_TRACE
     _traceColor = DEFAULT_TRACE_COLOR
@@ -398,7 +395,8 @@ Partial Public Class UStripChart
   Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
 
     ' RunWorkerAsync throws InvalidOperationException if the worker is still busy from an earlier
-    ' click.
+    ' click, so a click during a running copy is ignored.
+    If BackgroundWorker1.IsBusy Then Exit Sub
     BackgroundWorker1.RunWorkerAsync()
     btnCopy.Text = "Working..."
 

@@ -223,9 +223,6 @@ Partial Public Class UStripChart
 
             ' trace style
             .STRIP_CHART_TRACE1_STYLE = _traceLineStyle1
-            .STRIP_CHART_TRACE1_STYLE = _traceLineStyle2
-            .STRIP_CHART_TRACE1_STYLE = _traceLineStyle3
-            .STRIP_CHART_TRACE1_STYLE = _traceLineStyle4
 
         End With
 
@@ -257,7 +254,7 @@ Partial Public Class UStripChart
 
         ' Only entries that exist in _traces are updated. Traces beyond the first four keep their
         ' settings.
-        If _traces.Count > 0 Then
+        If Not IsNothing(_traces) AndAlso _traces.Count > 0 Then
             _traces(0)._traceColor = _traceColor1
             _traces(0)._traceVisible = DEFAULT_SHOW_TRACE
             _traces(0)._markerColor = _markerColor1
@@ -270,12 +267,12 @@ Partial Public Class UStripChart
         _traceVisible2 = DEFAULT_SHOW_TRACE
         mnuShowTrace2.Checked = True
 
-        If _traces.Count > 1 Then
+        If Not IsNothing(_traces) AndAlso _traces.Count > 1 Then
             _traces(1)._traceColor = _traceColor2
             _traces(1)._traceVisible = DEFAULT_SHOW_TRACE
-            _traces(1)._markerColor = _markerColor2
-            _traces(1)._markerStyle = _markerStyle2
-            _traces(1)._markerVisible = _markerVisible2
+            _traces(1)._markerColor = DEFAULT_GRAPH_MARKER_COLOR
+            _traces(1)._markerStyle = DEFAULT_MARKER_STYLE
+            _traces(1)._markerVisible = DEFAULT_SHOW_MARKERS
         End If
 
         ' ...trace color
@@ -283,12 +280,12 @@ Partial Public Class UStripChart
         _traceVisible3 = DEFAULT_SHOW_TRACE
         mnuShowTrace3.Checked = True
 
-        If _traces.Count > 2 Then
+        If Not IsNothing(_traces) AndAlso _traces.Count > 2 Then
             _traces(2)._traceColor = _traceColor3
             _traces(2)._traceVisible = DEFAULT_SHOW_TRACE
-            _traces(2)._markerColor = _markerColor3
-            _traces(2)._markerStyle = _markerStyle3
-            _traces(2)._markerVisible = _markerVisible3
+            _traces(2)._markerColor = DEFAULT_GRAPH_MARKER_COLOR
+            _traces(2)._markerStyle = DEFAULT_MARKER_STYLE
+            _traces(2)._markerVisible = DEFAULT_SHOW_MARKERS
         End If
 
         ' ...trace color
@@ -296,12 +293,12 @@ Partial Public Class UStripChart
         _traceVisible4 = DEFAULT_SHOW_TRACE
         mnuShowTrace4.Checked = True
 
-        If _traces.Count > 3 Then
+        If Not IsNothing(_traces) AndAlso _traces.Count > 3 Then
             _traces(3)._traceColor = _traceColor4
             _traces(3)._traceVisible = DEFAULT_SHOW_TRACE
-            _traces(3)._markerColor = _markerColor4
-            _traces(3)._markerStyle = _markerStyle4
-            _traces(3)._markerVisible = _markerVisible4
+            _traces(3)._markerColor = DEFAULT_GRAPH_MARKER_COLOR
+            _traces(3)._markerStyle = DEFAULT_MARKER_STYLE
+            _traces(3)._markerVisible = DEFAULT_SHOW_MARKERS
         End If
 
         ' remaining markers get default color, style and visibility
@@ -760,7 +757,7 @@ Partial Public Class UStripChart
         ' label intermediate x-values
         Dim _tx As Single
         Dim _loc3 As Single
-        _tx += _dx
+        _tx = _l2 + _dx
 
         For _i As Integer = 1 To 9
 
@@ -803,6 +800,7 @@ Partial Public Class UStripChart
     Private Sub btnCopy_Click(sender As System.Object, e As System.EventArgs) Handles btnCopy.Click
         ' The text is built on the worker thread. The button text is restored when the clipboard
         ' is set.
+        If BackgroundWorker1.IsBusy Then Exit Sub
         BackgroundWorker1.RunWorkerAsync()
 
         btnCopy.Text = "Working..."

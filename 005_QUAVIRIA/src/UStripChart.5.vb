@@ -110,7 +110,9 @@ Partial Public Class UStripChart
         End Set
     End Property
     Friend Sub CopyData2Clipboard()
-        ' RunWorkerAsync throws InvalidOperationException if a previous copy is still running.
+        ' RunWorkerAsync throws InvalidOperationException if a previous copy is still running, so a
+        ' click during a running copy is ignored.
+        If BackgroundWorker1.IsBusy Then Exit Sub
         BackgroundWorker1.RunWorkerAsync()
     End Sub
 

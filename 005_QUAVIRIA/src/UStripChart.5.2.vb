@@ -117,19 +117,19 @@ Partial Public Class UStripChart
             ' the field always agree.
             mnuShowMarkers1.Checked = Not mnuShowMarkers1.Checked
             _markerVisible1 = mnuShowMarkers1.Checked
-            If _traces.Count > 0 Then _traces(0)._markerVisible = _markerVisible1
+            If Not IsNothing(_traces) AndAlso _traces.Count > 0 Then _traces(0)._markerVisible = _markerVisible1
         ElseIf n = mnuShowMarkers2.GetHashCode Then
             mnuShowMarkers2.Checked = Not mnuShowMarkers2.Checked
             _markerVisible2 = mnuShowMarkers2.Checked
-            If _traces.Count > 1 Then _traces(1)._markerVisible = _markerVisible2
+            If Not IsNothing(_traces) AndAlso _traces.Count > 1 Then _traces(1)._markerVisible = _markerVisible2
         ElseIf n = mnuShowMarkers3.GetHashCode Then
             mnuShowMarkers3.Checked = Not mnuShowMarkers3.Checked
             _markerVisible3 = mnuShowMarkers3.Checked
-            If _traces.Count > 2 Then _traces(2)._markerVisible = _markerVisible3
+            If Not IsNothing(_traces) AndAlso _traces.Count > 2 Then _traces(2)._markerVisible = _markerVisible3
         ElseIf n = mnuShowMarkers4.GetHashCode Then
             mnuShowMarkers4.Checked = Not mnuShowMarkers4.Checked
             _markerVisible4 = mnuShowMarkers4.Checked
-            If _traces.Count > 3 Then _traces(3)._markerVisible = _markerVisible4
+            If Not IsNothing(_traces) AndAlso _traces.Count > 3 Then _traces(3)._markerVisible = _markerVisible4
         End If
         CType(Me.Parent, frmStripChart).RefreshPropertyPage()
     End Sub
@@ -170,25 +170,25 @@ Partial Public Class UStripChart
             mnuMarkersStyleOpen1.Checked = False
             mnuMarkersStyleFilled1.Checked = False
             _markerStyle1 = MARKER_STYLE.X_MKR
-            If _traces.Count > 0 Then _traces(0)._markerStyle = MARKER_STYLE.X_MKR
+            If Not IsNothing(_traces) AndAlso _traces.Count > 0 Then _traces(0)._markerStyle = MARKER_STYLE.X_MKR
         ElseIf n = mnuMarkersStyleX2.GetHashCode Then
             mnuMarkersStyleX2.Checked = True
             mnuMarkersStyleOpen2.Checked = False
             mnuMarkersStyleFilled2.Checked = False
             _markerStyle2 = MARKER_STYLE.X_MKR
-            If _traces.Count > 1 Then _traces(1)._markerStyle = MARKER_STYLE.X_MKR
+            If Not IsNothing(_traces) AndAlso _traces.Count > 1 Then _traces(1)._markerStyle = MARKER_STYLE.X_MKR
         ElseIf n = mnuMarkersStyleX3.GetHashCode Then
             mnuMarkersStyleX3.Checked = True
             mnuMarkersStyleOpen3.Checked = False
             mnuMarkersStyleFilled3.Checked = False
             _markerStyle3 = MARKER_STYLE.X_MKR
-            If _traces.Count > 2 Then _traces(2)._markerStyle = MARKER_STYLE.X_MKR
+            If Not IsNothing(_traces) AndAlso _traces.Count > 2 Then _traces(2)._markerStyle = MARKER_STYLE.X_MKR
         ElseIf n = mnuMarkersStyleX4.GetHashCode Then
             mnuMarkersStyleX4.Checked = True
             mnuMarkersStyleOpen4.Checked = False
             mnuMarkersStyleFilled4.Checked = False
             _markerStyle4 = MARKER_STYLE.X_MKR
-            If _traces.Count > 3 Then _traces(3)._markerStyle = MARKER_STYLE.X_MKR
+            If Not IsNothing(_traces) AndAlso _traces.Count > 3 Then _traces(3)._markerStyle = MARKER_STYLE.X_MKR
         End If
         CType(Me.Parent, frmStripChart).RefreshPropertyPage()
     End Sub

@@ -385,19 +385,19 @@ Partial Public Class UStripChart
                 ' and, if present, to the matching trace.
                 mnuShowMarkers1.Checked = Not mnuShowMarkers1.Checked
                 _markerVisible1 = mnuShowMarkers1.Checked
-                If _traces.Count > 0 Then _traces(0)._markerVisible = _markerVisible1
+                If Not IsNothing(_traces) AndAlso _traces.Count > 0 Then _traces(0)._markerVisible = _markerVisible1
             Case mnuShowMarkers2.GetHashCode
                 mnuShowMarkers2.Checked = Not mnuShowMarkers2.Checked
                 _markerVisible2 = mnuShowMarkers2.Checked
-                If _traces.Count > 1 Then _traces(1)._markerVisible = _markerVisible2
+                If Not IsNothing(_traces) AndAlso _traces.Count > 1 Then _traces(1)._markerVisible = _markerVisible2
             Case mnuShowMarkers3.GetHashCode
                 mnuShowMarkers3.Checked = Not mnuShowMarkers3.Checked
                 _markerVisible3 = mnuShowMarkers3.Checked
-                If _traces.Count > 2 Then _traces(2)._markerVisible = _markerVisible3
+                If Not IsNothing(_traces) AndAlso _traces.Count > 2 Then _traces(2)._markerVisible = _markerVisible3
             Case mnuShowMarkers4.GetHashCode
                 mnuShowMarkers4.Checked = Not mnuShowMarkers4.Checked
                 _markerVisible4 = mnuShowMarkers4.Checked
-                If _traces.Count > 3 Then _traces(3)._markerVisible = _markerVisible4
+                If Not IsNothing(_traces) AndAlso _traces.Count > 3 Then _traces(3)._markerVisible = _markerVisible4
         End Select
         CType(Parent, frmStripChart).RefreshPropertyPage()
     End Sub
@@ -435,25 +435,25 @@ Partial Public Class UStripChart
                 mnuMarkersStyleOpen1.Checked = False
                 mnuMarkersStyleFilled1.Checked = False
                 _markerStyle1 = MARKER_STYLE.X_MKR
-                If _traces.Count > 0 Then _traces(0)._markerStyle = MARKER_STYLE.X_MKR
+                If Not IsNothing(_traces) AndAlso _traces.Count > 0 Then _traces(0)._markerStyle = MARKER_STYLE.X_MKR
             Case mnuMarkersStyleX2.GetHashCode
                 mnuMarkersStyleX2.Checked = True
                 mnuMarkersStyleOpen2.Checked = False
                 mnuMarkersStyleFilled2.Checked = False
                 _markerStyle2 = MARKER_STYLE.X_MKR
-                If _traces.Count > 1 Then _traces(1)._markerStyle = MARKER_STYLE.X_MKR
+                If Not IsNothing(_traces) AndAlso _traces.Count > 1 Then _traces(1)._markerStyle = MARKER_STYLE.X_MKR
             Case mnuMarkersStyleX3.GetHashCode
                 mnuMarkersStyleX3.Checked = True
                 mnuMarkersStyleOpen3.Checked = False
                 mnuMarkersStyleFilled3.Checked = False
                 _markerStyle3 = MARKER_STYLE.X_MKR
-                If _traces.Count > 2 Then _traces(2)._markerStyle = MARKER_STYLE.X_MKR
+                If Not IsNothing(_traces) AndAlso _traces.Count > 2 Then _traces(2)._markerStyle = MARKER_STYLE.X_MKR
             Case mnuMarkersStyleX4.GetHashCode
                 mnuMarkersStyleX4.Checked = True
                 mnuMarkersStyleOpen4.Checked = False
                 mnuMarkersStyleFilled4.Checked = False
                 _markerStyle4 = MARKER_STYLE.X_MKR
-                If _traces.Count > 3 Then _traces(3)._markerStyle = MARKER_STYLE.X_MKR
+                If Not IsNothing(_traces) AndAlso _traces.Count > 3 Then _traces(3)._markerStyle = MARKER_STYLE.X_MKR
         End Select
         CType(Parent, frmStripChart).RefreshPropertyPage()
     End Sub

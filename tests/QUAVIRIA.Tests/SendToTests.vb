@@ -187,10 +187,15 @@ Public Class SendToTests
             ' Copy Trace puts the readings on the clipboard in the chart's 1.0 format.
             Clipboard.Clear()
             chart.cmdCopyTraceData2Clipboard.PerformClick()
+            chart.cmdCopyTraceData2Clipboard.PerformClick() ' while the first copy runs
             SensorWindowTests.Pump(3000, Function() Clipboard.GetText.Contains("-12.500"))
             Assert.StartsWith("PMA-12 Strip Chart, 1.0" & vbLf & "SN: SC0001", Clipboard.GetText.Replace(vbCr, ""))
             Reply("Yes", Sub() chart.cmdClearTraceData.PerformClick())
             Assert.Null(sc._traces)
+            ' The trace menus work on a chart without traces.
+            sc.mnuShowMarkers1.PerformClick()
+            sc.mnuMarkersStyleX1.PerformClick()
+            sc.DefaultsToolStripMenuItem.PerformClick()
             SensorWindowTests.Pump(5000, Function() sc._traces IsNot Nothing)
             Assert.NotNull(sc._traces)
         Finally

@@ -519,7 +519,7 @@ Partial Public Class UStripChart
 
         ' A trace is only added if it has at least two points. A file with zero or one data rows
         ' adds nothing but still shows the form.
-        If T._trace.GetUpperBound(0) > 0 Then
+        If Not IsNothing(T._trace) AndAlso T._trace.GetUpperBound(0) > 0 Then
             If IsNothing(_traces) Then
                 ReDim _traces(0)
                 _traces(0) = T

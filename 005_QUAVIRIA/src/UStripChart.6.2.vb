@@ -212,7 +212,7 @@ Partial Public Class UStripChart
             Application.DoEvents()
         Next
         'If this trace has 1 or more X data, add it to self.traces collection. 
-        If trace._trace.GetUpperBound(0) > 0 Then
+        If Not IsNothing(trace._trace) AndAlso trace._trace.GetUpperBound(0) > 0 Then
             If IsNothing(Me._traces) Then
                 ReDim Me._traces(0)
                 Me._traces(0) = trace
@@ -261,7 +261,7 @@ Partial Public Class UStripChart
 
                 If FileIO.FileSystem.FileExists(Me.OpenFileDialog1.FileName) Then
                     Try
-                        Dim oFile As IO.StreamReader = New IO.StreamReader(OpenFileDialog1.FileName)
+                        Using oFile As IO.StreamReader = New IO.StreamReader(OpenFileDialog1.FileName)
                         ' ReadLine returns Nothing for an empty file. The Contains call then
                         ' throws, and the Catch below shows the message.
                         Dim ln As String = oFile.ReadLine
@@ -475,7 +475,7 @@ Partial Public Class UStripChart
 
 
                                 'If this trace has 1 or more X data, add it to self.traces collection. 
-                                If trace._trace.GetUpperBound(0) > 0 Then
+                                If Not IsNothing(trace._trace) AndAlso trace._trace.GetUpperBound(0) > 0 Then
                                     If IsNothing(Me._traces) Then
                                         ReDim Me._traces(0)
                                         Me._traces(0) = trace
@@ -498,6 +498,7 @@ Partial Public Class UStripChart
                         Else
 
                         End If
+                        End Using
                     Catch ex As Exception
                         ' Any read or parse error lands here. Traces completed before the error
                         ' stay loaded.

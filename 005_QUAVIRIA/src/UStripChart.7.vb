@@ -67,8 +67,7 @@ Partial Public Class UStripChart
                 Dim stopTime As Single = -100000000.0F
                 If FileIO.FileSystem.FileExists(OpenFileDialog1.FileName) Then
                     Try
-                        Dim fileR As StreamReader
-                        fileR = New StreamReader(OpenFileDialog1.FileName)
+                        Using fileR As StreamReader = New StreamReader(OpenFileDialog1.FileName)
 
                         Dim header As String = fileR.ReadLine()
 
@@ -293,7 +292,7 @@ Partial Public Class UStripChart
                                 _graphDimensions.X = 0
                                 udLeftN.Value = 0
                                 ' Only traces with at least two points are kept.
-                                If normTraceData._trace.GetUpperBound(0) > 0 Then
+                                If normTraceData._trace IsNot Nothing AndAlso normTraceData._trace.GetUpperBound(0) > 0 Then
 
                                     If IsNothing(_traces) Then
                                         ReDim _traces(0)
@@ -314,6 +313,7 @@ Partial Public Class UStripChart
                                 End If
                             End While
                         End If
+                        End Using
 
                     Catch ex As Exception
                         ' Any exception ends the load, but traces added before it stay on the

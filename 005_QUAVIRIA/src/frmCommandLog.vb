@@ -165,6 +165,7 @@ Public Class frmCommandLog
                     End If
                 Next
                 'Swap the old ListView with the new
+                Dim oldLv = Me.lv
                 Me.Controls.Remove(Me.Controls("lv"))
                 ' Assigning the WithEvents field moves the Handles lv.Resize handler onto the new
                 ' list, so the Command column keeps stretching after the swap.
@@ -172,6 +173,7 @@ Public Class frmCommandLog
                 tmp.Name = "lv"
                 lv = tmp
                 Me.Controls.Add(Me.lv)
+                oldLv.Dispose()
             End If
         End If
         lblCount.Text = lblCount.Tag.ToString & lv.Items.Count.ToString
@@ -187,7 +189,7 @@ Public Class frmCommandLog
         lv.Focus()
         If lv.Items.Count = 0 Then Exit Sub
         lv.Items(0).Selected = True
-        SendKeys.Send("CTRL+SHIFT+{END}")
+        SendKeys.Send("^+{END}")
     End Sub
 
     Private Sub UnselectAllToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles UnselectAllToolStripMenuItem.Click

@@ -507,6 +507,7 @@ Public Class frmLogger
                         newlv.Items.Add(newlvi)
                     End If
                 Next
+                Dim oldLv = lv
                 Me.Controls.Remove(Me.Controls("lv"))
                 lv = Nothing
                 newlv.Name = "lv"
@@ -515,6 +516,7 @@ Public Class frmLogger
                 ' because the next swap finds the old control through Controls("lv").
                 lv = DirectCast(newlv, CListViewDoubleBuffered)
                 Me.Controls.Add(lv)
+                oldLv.Dispose()
             End If
         End If
         lblCount.Text = lblCount.Tag.ToString & lv.Items.Count.ToString & " Buf: " & pausedDataBuffer.Count.ToString

@@ -227,6 +227,7 @@ Partial Public Class frmFDO
             'There is a problem, table must be nonexistant or corrupt or something.
             FREQ_POINT_STRING(lstTables.SelectedIndex) = ""
             GAIN_POINT_STRING(lstTables.SelectedIndex) = ""
+            freqStrings = New String() {}
         End If
 
         ' A pair is listed only when both sides are numeric.

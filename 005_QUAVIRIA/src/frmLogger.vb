@@ -137,7 +137,7 @@ Public Class frmLogger
             Return ShowMostRecendToolStripMenuItem.Checked
         End Get
         Set(ByVal Value As Boolean)
-            ShowMostRecendToolStripMenuItem.PerformClick()
+            If ShowMostRecendToolStripMenuItem.Checked <> Value Then ShowMostRecendToolStripMenuItem.PerformClick()
         End Set
     End Property
     Friend Property AddBufferedData() As Boolean
@@ -145,7 +145,7 @@ Public Class frmLogger
             Return AddBufferedDataToolStripMenuItem.Checked
         End Get
         Set(ByVal Value As Boolean)
-            AddBufferedDataToolStripMenuItem.PerformClick()
+            If AddBufferedDataToolStripMenuItem.Checked <> Value Then AddBufferedDataToolStripMenuItem.PerformClick()
         End Set
     End Property
 #End Region
@@ -206,6 +206,7 @@ Public Class frmLogger
         If lockHeight Then
             blnMDIResize = True
             SetToLockedHeight()
+            blnMDIResize = False
         End If
     End Sub
 #End Region
@@ -305,7 +306,7 @@ Public Class frmLogger
             End If
         End If
         If blnRemoved Then
-            Me.Text = Me.Tag.ToString & ": "
+            Me.Text = Me.Tag.ToString
             If MS.Count > 0 Then
                 Dim cntr As Int32 = 0
                 For Each l As Object In MS
@@ -332,13 +333,15 @@ Public Class frmLogger
         If IsNothing(MS) Then MS = New Collection
         If Not MS.Contains(source.SN) Then
             MS.Add(source, source.SN)
+        Else
+            Exit Sub
         End If
         If MS.Count = 1 Then
-            Me.Text = Me.Tag.ToString & ": " & source.SN
+            Me.Text = Me.Tag.ToString & source.SN
         ElseIf MS.Count > 1 Then
             Me.Text &= ", " & source.SN
         Else
-            Me.Text = Me.Tag.ToString & ": " & source.SN
+            Me.Text = Me.Tag.ToString & source.SN
         End If
         AddHandler source.NewData, AddressOf NewData
     End Sub
@@ -415,7 +418,7 @@ Public Class frmLogger
                 Else
                     ' The indexes handed to the discarded readings are given out again: the next
                     ' reading follows the last row shown.
-                    cntr = lv.Items.Count
+                    If lv.Items.Count > 0 Then cntr = CInt(lv.Items(lv.Items.Count - 1).Text) Else cntr = 0
                 End If
                 pausedDataBuffer.Clear()
                 lblCount.Text = lblCount.Tag.ToString & lv.Items.Count.ToString
@@ -459,7 +462,7 @@ Public Class frmLogger
         If lv.Items.Count > 0 Then
             lv.Focus()
             lv.Items.Item(0).Selected = True
-            SendKeys.Send("CTRL+SHIFT+{END}")
+            SendKeys.Send("^+{END}")
         End If
     End Sub
     ''' <summary>
@@ -595,6 +598,7 @@ Public Class frmLogger
                 RemoveSource(l)
             End If
         Next
+        If Not IsNothing(updateTmr) Then updateTmr.Dispose()
     End Sub
 
     Private Sub frmLogger_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
@@ -609,7 +613,7 @@ Public Class frmLogger
     Private Sub frmLogger_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If Not IsNothing(Me) And Not IsNothing(Me.MdiParent) Then
             Dim cp As Point = PointToClient(MousePosition)
-            If Me.Top <= 10 And Me.Cursor = Cursors.SizeNS And cp.Y < Me.Height / 3 Then
+            If Me.Top <= 10 And System.Windows.Forms.Cursor.Current = Cursors.SizeNS And cp.Y < Me.Height / 3 Then
                 If Me.Top = 0 Then
                     lockHeight = True
                     SetToLockedHeight()
@@ -691,7 +695,7 @@ Public Class frmLogger
                                   lvi.SubItems(1).Text & Chr(9) & _
                                   lvi.SubItems(2).Text & Chr(9) & _
                                   lvi.SubItems(3).Text & Chr(9) & _
-                                  lvi.SubItems(4).Text & Chr(9))
+                                  CType(lvi.Tag, Double).ToString("F3") & Chr(9))
                 Next
             Else
                 For Each lvi As ListViewItem In lv.SelectedItems
@@ -699,7 +703,7 @@ Public Class frmLogger
                                   lvi.SubItems(1).Text & Chr(9) & _
                                   lvi.SubItems(2).Text & Chr(9) & _
                                   lvi.SubItems(3).Text & Chr(9) & _
-                                  lvi.SubItems(4).Text & Chr(9))
+                                  CType(lvi.Tag, Double).ToString("F3") & Chr(9))
                 Next
             End If
             ' Create or overwrite the file. 
@@ -968,7 +972,7 @@ Public Class frmLogger
                     cntr = 0
                     If FileIO.FileSystem.FileExists(OpenFileDialog1.FileName) Then
                         Try
-                            Dim sr As New StreamReader(OpenFileDialog1.FileName)
+                            Using sr As New StreamReader(OpenFileDialog1.FileName)
                             Dim firstLine As String = sr.ReadLine
                             Dim langLine As String = Nothing
                             Dim logLine As String = ""
@@ -1023,6 +1027,11 @@ Public Class frmLogger
                             If oldFileFound Then
                                 lv.Items.Clear()
                                 displayUnits = MEAS_UNITS.dBm
+                                DBmToolStripMenuItem.Checked = True
+                                WToolStripMenuItem_Eng.Checked = False
+                                WToolStripMenuItem_Sci.Checked = False
+                                lv.Columns(4).Text = "Value (dBm)"
+                                newlv.Columns(4).Text = "Value (dBm)"
                                 If Not sr.EndOfStream Then
                                     Try
                                         Do
@@ -1110,7 +1119,7 @@ Public Class frmLogger
                                     End If
                                 End If
                             End If
-
+                            End Using
                         Catch ex As Exception
                             MessageBox.Show("Unable to open looger file: " & vbCrLf & vbCrLf & ex.Message, "Open Logger File", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try

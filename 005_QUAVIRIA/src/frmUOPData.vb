@@ -383,13 +383,13 @@ Public Class frmUOPData
                 Dim lvi As ListViewItem
                 For h = 0 To lv.Items.Count - 1
                     lvi = lv.Items.Item(h)
-                    sb.AppendLine(lvi.SubItems(0).Text & vbTab & _serialNumber & vbTab & lvi.SubItems(1).Text & vbTab & lvi.SubItems(2).Text & vbTab & lvi.SubItems(3).Text)
+                    sb.AppendLine(lvi.SubItems(0).Text & vbTab & _serialNumber & vbTab & lvi.SubItems(1).Text & vbTab & lvi.SubItems(2).Text & vbTab & CDbl(lvi.Tag).ToString("F3"))
                 Next
             Else
                 'If there are some selected, save them.
                 Dim tmpLVI As ListViewItem
                 For Each tmpLVI In lv.SelectedItems
-                    sb.AppendLine(tmpLVI.SubItems(0).Text & vbTab & _serialNumber & vbTab & tmpLVI.SubItems(1).Text & vbTab & tmpLVI.SubItems(2).Text & vbTab & tmpLVI.SubItems(3).Text)
+                    sb.AppendLine(tmpLVI.SubItems(0).Text & vbTab & _serialNumber & vbTab & tmpLVI.SubItems(1).Text & vbTab & tmpLVI.SubItems(2).Text & vbTab & CDbl(tmpLVI.Tag).ToString("F3"))
                 Next
             End If
 
@@ -514,13 +514,13 @@ Public Class frmUOPData
             End If
             For h = 0 To lv.Items.Count - 1
                 lvi = lv.Items.Item(h)
-                sb.AppendLine(lvi.SubItems(0).Text & vbTab & _serialNumber & vbTab & lvi.SubItems(1).Text & vbTab & lvi.SubItems(2).Text & vbTab & lvi.SubItems(3).Text)
+                sb.AppendLine(lvi.SubItems(0).Text & vbTab & _serialNumber & vbTab & lvi.SubItems(1).Text & vbTab & lvi.SubItems(2).Text & vbTab & CDbl(lvi.Tag).ToString("F3"))
             Next
         Else
             'If there are some selected, copy them.
             Dim tmpLVI As ListViewItem
             For Each tmpLVI In lv.SelectedItems
-                sb.AppendLine(tmpLVI.SubItems(0).Text & vbTab & _serialNumber & vbTab & tmpLVI.SubItems(1).Text & vbTab & tmpLVI.SubItems(2).Text & vbTab & tmpLVI.SubItems(3).Text)
+                sb.AppendLine(tmpLVI.SubItems(0).Text & vbTab & _serialNumber & vbTab & tmpLVI.SubItems(1).Text & vbTab & tmpLVI.SubItems(2).Text & vbTab & CDbl(tmpLVI.Tag).ToString("F3"))
             Next
         End If
 

@@ -240,6 +240,7 @@ Public Class SendToTests
 
             log.cmdPause.PerformClick()
             Dim rows = log.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(4).Text).ToList
+            log.WToolStripMenuItem_Sci.PerformClick() ' saved while watts are shown: the file keeps dBm
             Dim name = Path.Combine(Path.GetTempPath(), "QUAVIRIA.SendTo.log.txt")
             File.Delete(name)
             FileDialog(name, Sub() log.SaveToolStripMenuItem.PerformClick())

@@ -146,11 +146,11 @@ Public Class frmMeasurement
 
         ' Sensors are matched by SN, not by reference.
         If Not IsNothing(Me._incidentSensor) Then
-            If source.SN = Me._incidentSensor.SN Then Me._incidentSensor = Nothing
+            If source.SN = Me._incidentSensor.SN Then Me.IncidentSensor = Nothing
         End If
 
         If Not IsNothing(Me._reflectedSensor) Then
-            If source.SN = Me._reflectedSensor.SN Then Me._reflectedSensor = Nothing
+            If source.SN = Me._reflectedSensor.SN Then Me.ReflectedSensor = Nothing
         End If
         Call Me.SetText()
 
@@ -165,7 +165,7 @@ Public Class frmMeasurement
         ' This requires the MDI parent to be a frmMain.
         Dim frmMain As frmMain = CType(Me.MdiParent, frmMain)
 
-        Me._reflectedSensor = Nothing
+        Me.ReflectedSensor = Nothing
         frmMain.SelectMeasurementReflectedSensor(Me)
         Me.SetText()
 
@@ -174,7 +174,7 @@ Public Class frmMeasurement
     Private Sub mnuIncidentSensor_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuIncidentSensor.Click
         Dim frmMain As frmMain = CType(Me.MdiParent, frmMain)
 
-        Me._incidentSensor = Nothing
+        Me.IncidentSensor = Nothing
         frmMain.SelectMeasurementIncidentSensor(Me)
         Me.SetText()
 
@@ -337,7 +337,11 @@ Public Class frmMeasurement
         Dim erase_brush As New SolidBrush(Color.FromKnownColor(KnownColor.Control))
 
         ' An empty string means no pair has been computed yet, so nothing is drawn.
-        If Me.strToPost.Length <= 0 Then Return
+        If Me.strToPost.Length <= 0 Then
+            g.Dispose()
+            erase_brush.Dispose()
+            Return
+        End If
 
 
         Call CalculateNewDrawingRectangle()
@@ -357,6 +361,7 @@ Public Class frmMeasurement
 
         ' The size never goes below 8 points.
         If Me.drawFontSize < 8 Then Me.drawFontSize = 8
+        If Not IsNothing(Me.drawFont) Then Me.drawFont.Dispose()
         Me.drawFont = New Drawing.Font("Lucida Console", Me.drawFontSize)
 
         ' The flag is cleared first so that the next call draws instead of resizing again.
@@ -379,8 +384,9 @@ Public Class frmMeasurement
 
             g.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
             g.DrawString(Me.strToPost, drawFont, Brushes.Black, drawingRect.Location)
-            g.Dispose()
         End If
+        g.Dispose()
+        erase_brush.Dispose()
     End Sub
 
     Private Sub frmMeasurement_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint

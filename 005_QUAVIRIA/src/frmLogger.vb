@@ -1106,11 +1106,13 @@ Public Class frmLogger
                                         ' Swapped in only once the whole file has been read. If
                                         ' reading throws, the list that was cleared above stays in
                                         ' place.
+                                        Dim oldLv = lv
                                         Me.Controls.Remove(Me.Controls("lv"))
                                         lv = Nothing
                                         newlv.Name = "lv"
                                         lv = DirectCast(newlv, CListViewDoubleBuffered)
                                         Me.Controls.Add(lv)
+                                        oldLv.Dispose()
                                     Catch ex As Exception
                                         MessageBox.Show("Error in reading data", "Logger Read File", MessageBoxButtons.OK)
                                     End Try

@@ -200,9 +200,10 @@ Public Class frmMeasurementLogger
     End Sub
 
     ''' <summary>
-    ''' Detaches from the current linked window whatever source is passed.
+    ''' Detaches the passed source and the current linked window.
     ''' </summary>
     Public Sub RemoveSource(ByVal source As IMeasurementWindow) Implements IDerivedMeasurementSink.RemoveSource
+        If Not IsNothing(source) Then RemoveHandler source.NewData, AddressOf _measWindow_NewData
         If Not IsNothing(_measWindow) Then
             RemoveHandler _measWindow.NewData, AddressOf _measWindow_NewData
             _measWindow = Nothing
@@ -269,7 +270,7 @@ Public Class frmMeasurementLogger
                     ' When buffered rows are discarded, numbering restarts after the last shown
                     ' row. For example, with 120 rows shown and 30 discarded (cntr 150), the next
                     ' reading gets 0000121.
-                    cntr = lv.Items.Count
+                    If lv.Items.Count > 0 Then cntr = Integer.Parse(lv.Items(lv.Items.Count - 1).Text) Else cntr = 0
                 End If
                 pausedDataBuffer.Clear()
                 lblCount.Text = lblCount.Tag.ToString + lv.Items.Count.ToString
@@ -304,7 +305,7 @@ Public Class frmMeasurementLogger
         If lv.Items.Count > 0 Then
             lv.Focus()
             lv.Items(0).Selected = True
-            SendKeys.Send("CTRL+SHIFT+{END}")
+            SendKeys.Send("^+{END}")
         End If
     End Sub
 
@@ -351,7 +352,9 @@ Public Class frmMeasurementLogger
                 ' Controls("lv") finds the control by Name, so the replacement must also be named
                 ' "lv" or the next swap will not find it.
                 Controls.Remove(Controls("lv"))
+                Dim oldLV As Control = lv
                 lv = Nothing
+                If Not IsNothing(oldLV) Then oldLV.Dispose()
                 newLV.Name = "lv"
                 ' Assigning the WithEvents field moves the Handles clauses onto the new control.
                 ' The new list uses Consolas 8.25 whatever font was chosen before.
@@ -407,9 +410,13 @@ Public Class frmMeasurementLogger
     Private Sub frmMeasWindowLogger_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim obj As Object
         Me.shuttingDown = True
+        If Not IsNothing(updateTmr) Then
+            updateTmr.Stop()
+            updateTmr.Dispose()
+        End If
         SyncLock slObject
             For Each obj In Me.MS
-                If TypeOf obj Is IMeasurementSource Then
+                If TypeOf obj Is IMeasurementWindow Then
                     Me.RemoveSource(obj)
                 End If
             Next
@@ -506,7 +513,7 @@ Public Class frmMeasurementLogger
                 Dim si As Integer
                 cntr = 0
                 If FileIO.FileSystem.FileExists(OpenFileDialog1.FileName) Then
-                    Dim sr As New System.IO.StreamReader(OpenFileDialog1.FileName)
+                    Using sr As New System.IO.StreamReader(OpenFileDialog1.FileName)
 
                     header_ = sr.ReadLine
                     vstr = Nothing
@@ -607,6 +614,7 @@ Public Class frmMeasurementLogger
                             End If
                         End If
                     End If
+                    End Using
                 End If
 
 

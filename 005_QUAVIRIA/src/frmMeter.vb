@@ -113,7 +113,7 @@ Public Class frmMeter
             ' Only the first reading starts the timer and sets the needle directly. Later readings
             ' move only the target.
             If Not blnInitialValueSet Then
-                Gauge1.Value = value
+                Gauge1.Value = targetValue
                 blnInitialValueSet = True
                 Timer1.Enabled = True
             End If
@@ -149,6 +149,7 @@ Public Class frmMeter
             If MS.Contains(source.SN) = True Then
                 If Not IsNothing(source) Then
                     RemoveHandler source.NewData, AddressOf NewData
+                    RemoveHandler source.NewOffset, AddressOf NewOffset
                     MS.Remove(source.SN)
                     Me.Close()
                 End If
@@ -204,7 +205,7 @@ Public Class frmMeter
         ' dBm.
         Dim targetVoltage As Double = 10 ^ (targetValue / 10.0)
         Dim meterVoltage As Double = 10 ^ (Gauge1.Value / 10.0)
-        Dim step_size As Single = meterVoltage - targetVoltage
+        Dim step_size As Double = meterVoltage - targetVoltage
         Select Case SmoothingRate
             Case SMOOTHING_RATE.OFF
                 Gauge1.Value = targetValue

@@ -61,8 +61,8 @@ Partial Class frmSaveRecall
         Me.tblSaveRecall.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
         Me.tblSaveRecall.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 33.33333!))
         Me.tblSaveRecall.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 20.0!))
-        Me.tblSaveRecall.Controls.Add(Me.cmdOk, 0, 0)
-        Me.tblSaveRecall.Controls.Add(Me.cmdSave, 0, 0)
+        Me.tblSaveRecall.Controls.Add(Me.cmdOk, 2, 0)
+        Me.tblSaveRecall.Controls.Add(Me.cmdSave, 1, 0)
         Me.tblSaveRecall.Controls.Add(Me.cmdRecall, 0, 0)
         Me.tblSaveRecall.Location = New System.Drawing.Point(28, 277)
         Me.tblSaveRecall.Name = "tblSaveRecall"

@@ -49,6 +49,7 @@ Public Class frmSaveRecall
 
     Friend Sub InitRegisterData()
         Try
+            ReDim allRegInfo.regs(9)
             If Not IsNothing(_snsr) Then
                 Dim rtnString As ReturnStruct
                 rtnString = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "MEM:CAT:STAT?")
@@ -63,7 +64,7 @@ Public Class frmSaveRecall
                     Dim corpora() As String = allCorpora.Split(CChar(","))
 
                     If (corpora.Count <> CORPORA_CNT) Then
-                        Stop
+                        Throw New FormatException("Unexpected register catalog reply: " & corpora.Count.ToString & " fields.")
                     End If
 
                     For corpIdx As Integer = 0 To corpora.Length - 1
@@ -88,8 +89,9 @@ Public Class frmSaveRecall
                 End If
             End If
         Catch ex As Exception
-            ' Any failure while reading or parsing the reply closes the dialog.
-            Me.Close()
+            ' Any failure while reading or parsing the reply is reported and leaves all ten
+            ' registers empty.
+            MessageBox.Show(ex.Message, "Save/Recall", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

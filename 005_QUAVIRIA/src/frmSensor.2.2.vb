@@ -256,12 +256,15 @@ Partial Public Class frmSensor
                 'Clean up SICL
                 'iclose also kills command line process if it is running
 
-                If snsrMode <> SENSOR_MODES.UOP _
-                    And snsrMode <> SENSOR_MODES.RECORDER_OUT Then
-                    _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DCL")
+                Try
+                    If snsrMode <> SENSOR_MODES.UOP _
+                        And snsrMode <> SENSOR_MODES.RECORDER_OUT Then
+                        _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DCL")
 
-                End If
-                Call ifcSICL.iclose()
+                    End If
+                Finally
+                    Call ifcSICL.iclose()
+                End Try
 
             End If
 

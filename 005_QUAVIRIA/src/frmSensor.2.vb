@@ -211,11 +211,13 @@ Partial Public Class frmSensor
         Try
             ' After a surprise disconnect no command is sent and the interface is not closed.
             If Not SurpriseDisconnect Then
-                If ((Me.snsrMode <> SENSOR_MODES.UOP) And (Me.snsrMode <> SENSOR_MODES.RECORDER_OUT)) Then
-                    _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DCL")
-                End If
-
-                ifcSICL.iclose()
+                Try
+                    If ((Me.snsrMode <> SENSOR_MODES.UOP) And (Me.snsrMode <> SENSOR_MODES.RECORDER_OUT)) Then
+                        _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DCL")
+                    End If
+                Finally
+                    ifcSICL.iclose()
+                End Try
             End If
         Catch ex As Exception
 

@@ -396,13 +396,15 @@ Partial Public Class frmSensor
                         suggestedFontSize = (Me.lblUOPInProgress.Width / sizefDraw.Width) * 10 * 0.5
                         limitingDimension = LIMITING_DIMENSION.WIDTH
                     Else
-                        suggestedFontSize = (Me.drawingRect.Height / sizefDraw.Height) * 10 * 0.5
+                        suggestedFontSize = (Me.lblUOPInProgress.Height / sizefDraw.Height) * 10 * 0.5
                         limitingDimension = LIMITING_DIMENSION.HEIGHT
                     End If
 
                     ' Same guard as the reading text: a size below 1 keeps the current font.
                     If suggestedFontSize >= 1 Then
+                        Dim oldUOPFont As Font = Me.lblUOPInProgress.Font
                         Me.lblUOPInProgress.Font = New Font("Lucida Console", suggestedFontSize)
+                        If oldUOPFont IsNot Me.Font Then oldUOPFont.Dispose()
                     End If
 
 
@@ -523,6 +525,7 @@ Partial Public Class frmSensor
 
                             CalculateNewDrawingRectangle()
 
+                            fntDraw.Dispose()
                             Return
 
                         End If

@@ -425,14 +425,16 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
                 fontSize = lblUOPInProgress.Width / strSize.Width * 10 * 0.5
                 limitingDimension = LIMITING_DIMENSION.WIDTH
             Else
-                fontSize = drawingRect.Height / strSize.Height * 10 * 0.5
+                fontSize = lblUOPInProgress.Height / strSize.Height * 10 * 0.5
                 limitingDimension = LIMITING_DIMENSION.HEIGHT
             End If
 
             'Try to make the font size of lblUOPInProgress from forms designer
             'equal to the "best fit" font size
             If fontSize >= 1 Then
+                Dim oldFont As Font = lblUOPInProgress.Font
                 lblUOPInProgress.Font = New Font("Lucida Console", fontSize)
+                If oldFont IsNot Me.Font Then oldFont.Dispose()
             End If
         ElseIf (snsrMode = SENSOR_MODES.NML) Or _
                (snsrMode = SENSOR_MODES.RECORDER_OUT) Or _
@@ -567,6 +569,7 @@ ExecStateCmds.SYST_TIME Or ExecStateCmds.OUTP_REC_FC)
                     ' uses it.
                     CalculateNewDrawingRectangle()
 
+                    testFont.Dispose()
                     Exit Sub
                 Else
                     'Change the smoothing mode to desired value

@@ -125,9 +125,9 @@ Partial Public Class frmSensor
                     UOPRetrievalSetup.Hide()
 
                     ' The estimate allows 1.5 seconds per 1000 records. For example, count 10000
-                    ' and start 1 gives 9999 / 1000 * 1.5 = 14.9985, which becomes 15 seconds and
+                    ' gives 10000 / 1000 * 1.5 = 15 seconds and
                     ' a progress bar maximum of 30.
-                    Dim estTimeInSeconds As Int32 = CType((UOPRetrievalSetup.CountToRetieve - UOPRetrievalSetup.IndexofFirstRecordToRetieve) / 1000 * 1.5, Int32)
+                    Dim estTimeInSeconds As Int32 = CType(UOPRetrievalSetup.CountToRetieve / 1000 * 1.5, Int32)
                     frmProgress.pb.Minimum = 0
                     frmProgress.pb.Maximum = estTimeInSeconds * 2 ' Assume 2 updates per second.
                     frmProgress.Width = CType(Me.Width * 0.7, Integer)
@@ -159,9 +159,9 @@ Partial Public Class frmSensor
                         ' Requests go out in chunks of UOP_PROGRESS_BAR_UPDATE_INTERVAL records,
                         ' and each reply is appended to frmUOP in order. With start 1, count 2500
                         ' and an interval of 1000, the requests start at 1, 1001 and 2001. The
-                        ' loop bound is inclusive.
-                        For artifical_index As Int32 = startIndex To startIndex + count Step UOP_PROGRESS_BAR_UPDATE_INTERVAL
-                            uopCommand = "UOP:RBAC? " & artifical_index.ToString & "," & UOP_PROGRESS_BAR_UPDATE_INTERVAL.ToString()
+                        ' last request is trimmed so that it ends at the final record.
+                        For artifical_index As Int32 = startIndex To startIndex + count - 1 Step UOP_PROGRESS_BAR_UPDATE_INTERVAL
+                            uopCommand = "UOP:RBAC? " & artifical_index.ToString & "," & Math.Min(CInt(UOP_PROGRESS_BAR_UPDATE_INTERVAL), startIndex + count - artifical_index).ToString()
 
                             returnMessage = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, uopCommand)
                             buf = returnMessage.rtnString
@@ -184,7 +184,7 @@ Partial Public Class frmSensor
                         Next
 
                         _snsr.tmo = originalTMO
-                        frmProgress.Hide()
+                        frmProgress.Close()
                         Me.Enabled = True
 
                     Else
@@ -355,6 +355,7 @@ Partial Public Class frmSensor
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Unable to set the frequency: " & ex.Message, "Error: Frequency Value", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             System.Windows.Forms.Application.DoEvents()

@@ -133,10 +133,9 @@ Partial Public Class frmSensor
                     '1000 UOP records takes about 1.5 seconds to retrieve
                     Dim fUOPProgress As New frmUOPProgress
                     frmUOP.Hide()
-                    ' Estimated seconds at 1.5 s per 1000 records, taken from CountToRetieve minus
-                    ' IndexofFirstRecordToRetieve. For example, 5000 and 1 give 4999 / 1000 * 1.5
-                    ' = 7.4985, which CInt rounds to 7.
-                    Dim estimatedTime As Integer = CInt((CSng(frmUOP.CountToRetieve) - CSng(frmUOP.IndexofFirstRecordToRetieve)) / 1000.0F * 1.5)
+                    ' Estimated seconds at 1.5 s per 1000 records, taken from CountToRetieve. For
+                    ' example, 5000 gives 5000 / 1000 * 1.5 = 7.5, which CInt rounds to 8.
+                    Dim estimatedTime As Integer = CInt(CSng(frmUOP.CountToRetieve) / 1000.0F * 1.5)
                     fUOPProgress.pb.Minimum = 0
                     ' The bar runs to twice the estimate, matching the "estimate to 2x estimate"
                     ' range in the prompt. It moves one step per batch and is capped at its
@@ -349,6 +348,7 @@ Partial Public Class frmSensor
                 lblFreqValue.Text = fFreq.FrequencyString()
             End If
         Catch ex As Exception
+            MessageBox.Show("Unable to set the frequency: " & ex.Message, "Error: Frequency Value", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Finally
             fFreq.Dispose()

@@ -99,9 +99,9 @@ Public Class frmSetFrequency
             ' Rounds to whole kHz, e.g. 1234567 becomes 1235000 and shows as "1.235 MHz". CLng
             ' rounds halves to even, so 12500 becomes 12000.
             rtnVal = CLng(rtnVal / 1000.0) * 1000.0  'MOD: v1.6.0.T
-            For index = LBound(unitStrings) To UBound(unitStrings)
+            For index = LBound(freqScaleDivisor) To UBound(freqScaleDivisor)
                 ' Picks the first scale that brings the value under 1000.
-                If rtnVal / freqScaleDivisor(index) < 1000.0 Or index = UBound(unitStrings) Then
+                If rtnVal / freqScaleDivisor(index) < 1000.0 Or index = UBound(freqScaleDivisor) Then
                     txtEntry.Text = (rtnVal / freqScaleDivisor(index)).ToString & freqUnitStrings(index)
                     Exit For
                 End If

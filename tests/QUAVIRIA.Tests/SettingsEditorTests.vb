@@ -139,6 +139,8 @@ Public Class SettingsEditorTests
             Assert.Equal("1.5 MHz", dlg.FrequencyString)
             dlg.Frequency = 1234567
             Assert.Equal("1.235 MHz", dlg.txtEntry.Text)
+            dlg.Frequency = 2000000000000.0
+            Assert.Equal("2000 GHz", dlg.txtEntry.Text)
         End Using
     End Sub
 

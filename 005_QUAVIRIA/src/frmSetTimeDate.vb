@@ -13,11 +13,12 @@ Public Class frmSetTimeDate
             Dim ActualMillisecond As Integer = Now.Millisecond
 
             ' Wait for one millisecond to pass (to get a more accurate time)
-            While Now.Millisecond > ActualMillisecond
+            While Now.Millisecond = ActualMillisecond
                 Thread.Yield()
             End While
             ' Return date and time in MM,dd,yyyy|HH,mm,ss format
-            Return Now.ToString("MM,dd,yyyy") & "|" & Now.ToString("HH,mm,ss")
+            Dim ActualNow As Date = Now
+            Return ActualNow.ToString("MM,dd,yyyy") & "|" & ActualNow.ToString("HH,mm,ss")
         End Get
         Set(ByVal Value As String)
             Dim bRtn As Boolean = False
@@ -103,7 +104,7 @@ Public Class frmSetTimeDate
                 Thread.Sleep(100)
             Loop While Reply.Trim.Length <= 0 And Cntr < 10
             If Reply.Trim.Length <= 0 Then
-                Stop
+                Exit Sub
             End If
             ' The reply is read by index as year,month,day, so fewer than three fields throws
             ' below.
@@ -117,7 +118,7 @@ Public Class frmSetTimeDate
                 Thread.Sleep(100)
             Loop While TimeReply.Trim.Length <= 0 And Cntr < 10
             If TimeReply.Trim.Length <= 0 Then
-                Stop
+                Exit Sub
             End If
             HourMinSec = TimeReply.Split(",")
 

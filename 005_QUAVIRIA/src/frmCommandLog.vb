@@ -206,9 +206,10 @@ Public Class frmCommandLog
         ' Comments and markers share the command index, so all rows form one numbered sequence.
         _idx += 1
         Dim v = lv.Items.Add(_idx.ToString("0000000"))
+        Dim stamp As Date = Now
         ' The parts are not padded, and the separator follows the current culture. For example,
         ' 9:05:03.007 shows as "9:5:3.7", or "9:5:3,7" where the decimal separator is a comma.
-        v.SubItems.Add(Now.Hour.ToString & ":" & Now.Minute.ToString & ":" & Now.Second.ToString & sDecimalSeparator & Now.Millisecond.ToString)
+        v.SubItems.Add(stamp.Hour.ToString & ":" & stamp.Minute.ToString & ":" & stamp.Second.ToString & sDecimalSeparator & stamp.Millisecond.ToString)
         v.SubItems.Add("Comment")
         v.SubItems.Add(sComment)
         v.EnsureVisible()
@@ -224,7 +225,8 @@ Public Class frmCommandLog
         _idx += 1
         _mrkr += 1
         Dim v = lv.Items.Add(_idx.ToString("0000000"))
-        v.SubItems.Add(Now.Hour.ToString & ":" & Now.Minute.ToString & ":" & Now.Second.ToString & sDecimalSeparator & Now.Millisecond.ToString)
+        Dim stamp As Date = Now
+        v.SubItems.Add(stamp.Hour.ToString & ":" & stamp.Minute.ToString & ":" & stamp.Second.ToString & sDecimalSeparator & stamp.Millisecond.ToString)
         v.SubItems.Add("Mkr")
         v.SubItems.Add("Marker #" & _mrkr.ToString)
         v.EnsureVisible()

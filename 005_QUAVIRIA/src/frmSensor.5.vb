@@ -560,10 +560,11 @@ Partial Public Class frmSensor
         ' is written as "0000042".
         nfd_s.Append(Me.logDataIndex.ToString("0000000") + Chr(9))
         nfd_s.Append(Me._snsrState.SerialNumber + Chr(9))
-        nfd_s.Append(DateAndTime.Now.ToShortDateString + Chr(9))
+        Dim stamp As Date = DateAndTime.Now
+        nfd_s.Append(stamp.ToShortDateString + Chr(9))
         ' Milliseconds are joined with the culture's decimal separator so the time field matches
         ' the number format named in the LANG header.
-        nfd_s.Append(DateAndTime.Now.ToString("H:mm:ss") + decimalSeperator + DateAndTime.Now.Millisecond.ToString("D3") + Chr(9))
+        nfd_s.Append(stamp.ToString("H:mm:ss") + decimalSeperator + stamp.Millisecond.ToString("D3") + Chr(9))
 
         If (Me._snsrState.Units = MEAS_UNITS.W) Then
             ' Watts are logged as dBm, referenced to 1 mW. For example, 0.002 W gives 10 *
@@ -633,6 +634,7 @@ Partial Public Class frmSensor
     Private Sub StopOverwriteLogging()
         If Not (IsNothing(Me.logStream)) Then
             Me.logStream.Close()
+            Me.logStream = Nothing
         End If
         Me.logData = False
         ' Both log menus are re-enabled so either overwrite or append can be started next.
@@ -672,6 +674,7 @@ Partial Public Class frmSensor
     Private Sub StopAppendLogging()
         If Not (IsNothing(Me.logStream)) Then
             Me.logStream.Close()
+            Me.logStream = Nothing
         End If
         Me.logData = False
         Me.mnuLogAppendEnabled.Enabled = True

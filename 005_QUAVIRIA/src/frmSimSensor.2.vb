@@ -281,11 +281,13 @@ Public Class frmSimSensor : Implements IMeasurementSource
                     End If
                     CalculateNewDrawingRectangle()
                     Me.Invalidate()
+                    fnt.Dispose()
                     Return
                 End If
 
                 e.Graphics.SmoothingMode = SmoothingMode.HighSpeed
                 e.Graphics.DrawString(dispText, fnt, System.Drawing.Brushes.Black, drawingRect.Location)
+                fnt.Dispose()
                 fnt = Nothing
 
             ElseIf snsrMode = SENSOR_MODES.PAUSED Then
@@ -404,10 +406,11 @@ Public Class frmSimSensor : Implements IMeasurementSource
         sb.Append(devSN & vbTab)
 
         ' Col C: Date
-        sb.Append(Now.ToShortDateString & vbTab)
+        Dim stamp As Date = Now
+        sb.Append(stamp.ToShortDateString & vbTab)
 
         ' Col D: Time
-        sb.Append(Now.ToString("H:mm:ss") & dlmtr & Now.Millisecond.ToString("D3") & vbTab)
+        sb.Append(stamp.ToString("H:mm:ss") & dlmtr & stamp.Millisecond.ToString("D3") & vbTab)
 
         ' Col E: Power (dBm)
         sb.Append(FormatNumber(value, 5))
@@ -911,6 +914,9 @@ Public Class frmSimSensor : Implements IMeasurementSource
                                      "Log Data to File", MessageBoxButtons.YesNoCancel)
             ' Cancel or not yes -> leave
             If result <> Windows.Forms.DialogResult.Yes Then
+                If Not cmdMeas.Enabled Then
+                    tmrSimGen.Enabled = True
+                End If
                 Return
             End If
             ' retruned DialogResult.Yes then set up to continue..
@@ -969,6 +975,7 @@ Public Class frmSimSensor : Implements IMeasurementSource
         tmrSimGen.Enabled = False
         If mnuLogOverwriteEnabled.Checked Then
             logStream.Close()
+            logStream = Nothing
             logData = False
             mnuLogAppendEnabled.Enabled = True
             mnuLogOverwriteEnabled.Checked = False
@@ -992,6 +999,7 @@ Public Class frmSimSensor : Implements IMeasurementSource
         tmrSimGen.Enabled = False
         If mnuLogAppendEnabled.Checked Then
             logStream.Close()
+            logStream = Nothing
             logData = False
             mnuLogOverwriteEnabled.Enabled = True
             mnuLogAppendEnabled.Checked = False

@@ -290,12 +290,14 @@ Public Class frmSimSensor
                     End If
                     CalculateNewDrawingRectangle()
                     Me.Invalidate()
+                    drawingFont.Dispose()
                     Exit Sub
                 End If
 
                 e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
                 e.Graphics.DrawString(str, drawingFont, Brushes.Black, drawingRect.Location)
 
+                drawingFont.Dispose()
                 drawingFont = Nothing
             ElseIf snsrMode = SENSOR_MODES.PAUSED Then
             End If
@@ -352,10 +354,11 @@ Public Class frmSimSensor
         ' the append scan relies on.
         logStr.Append(logDataIndex.ToString("0000000") + vbTab)     ' index
         logStr.Append(devSN + vbTab)                                ' serial number
-        logStr.Append(Now.ToShortDateString + vbTab)                ' date
+        Dim stamp As Date = Now
+        logStr.Append(stamp.ToShortDateString + vbTab)              ' date
         ' Uses the culture's decimal separator so the milliseconds join the time the way the
         ' locale expects.
-        logStr.Append(Now.ToString("H:mm:ss") + decimalSeparator + Now.Millisecond.ToString("D3") + vbTab)    ' time with milliseconds
+        logStr.Append(stamp.ToString("H:mm:ss") + decimalSeparator + stamp.Millisecond.ToString("D3") + vbTab)    ' time with milliseconds
         If _snsrState.Units = MEAS_UNITS.W Then
             ' In W mode the value is taken as watts and logged in dBm: 0.001 W becomes 0.00000.
             value = 10 * Math.Log10(value / (1 / 1000))
@@ -982,6 +985,7 @@ Public Class frmSimSensor
 
         If mnuLogOverwriteEnabled.Checked = True Then
             logStream.Close()
+            logStream = Nothing
             logData = False
             mnuLogAppendEnabled.Enabled = True
             mnuLogOverwriteEnabled.Checked = False
@@ -1013,6 +1017,7 @@ Public Class frmSimSensor
 
         If mnuLogAppendEnabled.Checked = True Then
             logStream.Close()
+            logStream = Nothing
             logData = False
             mnuLogOverwriteEnabled.Enabled = True
             mnuLogAppendEnabled.Checked = False

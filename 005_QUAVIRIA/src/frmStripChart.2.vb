@@ -159,6 +159,7 @@ Public Class frmStripChart
     Friend Sub CreateImage()
         Me.Refresh()
 
+        If tmpImg IsNot Nothing Then tmpImg.Dispose()
         tmpImg = New Bitmap(Me.ClientRectangle.Width, Me.ClientRectangle.Height)
         Dim g As Graphics = System.Drawing.Graphics.FromImage(tmpImg)
         g.CopyFromScreen(Me.PointToScreen(Me.ClientRectangle.Location), New Point(0, 0), Me.ClientRectangle.Size)
@@ -218,6 +219,7 @@ Public Class frmStripChart
         ' Kept on top so the screen capture in CreateImage does not pick up other windows lying
         ' over the chart.
         Me.TopMost = True
+        Try
         szSave = Me.Size
         Me.CreateImage()
         Me.Size = szSave
@@ -229,6 +231,7 @@ Public Class frmStripChart
         ' with the print colours already applied.
         Me.PrintDoc.Print()
 
+        Finally
         Me.TopMost = False           ' Do not need this form on top.
         'Restore the original settings
 
@@ -253,6 +256,7 @@ Public Class frmStripChart
 
         End If
         Me.UStripChart1.Refresh()
+        End Try
 
     End Sub
 
@@ -275,7 +279,7 @@ Public Class frmStripChart
 
         Dim bnds As Rectangle = e.MarginBounds
 
-        bnds.Size = New Size(bnds.Size.Width + Me.Location.X - 10, bnds.Size.Height + Me.Location.Y - 10)
+        bnds.Size = New Size(bnds.Size.Width + bnds.Location.X - 10, bnds.Size.Height + bnds.Location.Y - 10)
         bnds.Location = New Point(10, 10)
         Dim imgAR As Double
 

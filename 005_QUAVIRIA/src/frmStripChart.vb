@@ -187,6 +187,7 @@ Public Class frmStripChart
         ' CopyFromScreen copies whatever is on screen at the chart's position, so the form must be
         ' painted and in front first. That is why Refresh runs here and the callers set
         ' BringToFront and TopMost.
+        If tmpImg IsNot Nothing Then tmpImg.Dispose()
         tmpImg = New Bitmap(UStripChart1.Width, UStripChart1.Height)
         Dim g As Graphics = Graphics.FromImage(tmpImg)
         g.CopyFromScreen(PointToScreen(UStripChart1.Location), New Point(0, 0), UStripChart1.Size)
@@ -234,6 +235,7 @@ Public Class frmStripChart
         End If
         ' TopMost keeps other windows from covering the chart while the screen capture runs.
         Me.TopMost = True
+        Try
         Dim savedsize As Size = Me.Size
         CreateImage()
         Me.Size = savedsize
@@ -241,6 +243,7 @@ Public Class frmStripChart
         ' Landscape suits the chart's wide shape.
         PrintDoc.DefaultPageSettings.Landscape = True
         PrintDoc.Print()
+        Finally
         Me.TopMost = False
 
         If useDefaultPrintColors = True Then
@@ -261,6 +264,7 @@ Public Class frmStripChart
             End With
         End If
         UStripChart1.Refresh()
+        End Try
     End Sub
 
     Private Structure SavedSizeAndColors
@@ -293,7 +297,7 @@ Public Class frmStripChart
         ' The page area is aspect-fitted to the captured image. Example: an 800x400 image (ratio
         ' 2.0) on a 1000x700 area (ratio 1.43) is wider, so the height becomes 400/800*1000 = 500
         ' and the width stays 1000.
-        printLoc.Size = New Size((printLoc.Size.Width + Me.Location.X - 10), (printLoc.Size.Height + Me.Location.Y - 10))
+        printLoc.Size = New Size((printLoc.Size.Width + printLoc.Location.X - 10), (printLoc.Size.Height + printLoc.Location.Y - 10))
         printLoc.Location = New Point(10, 10)
         If tmpImg.Width / tmpImg.Height > printLoc.Width / printLoc.Height Then
             printLoc.Height = tmpImg.Height / tmpImg.Width * printLoc.Width

@@ -39,7 +39,7 @@ Public Class frmUOPData
     ''' Searched for in Double.ToString output, which follows the current culture's decimal
     ''' separator.
     ''' </summary>
-    Private decimalPoint As String = "."
+    Private decimalPoint As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
 
     Friend Sub AddData(ByVal buf As String)
         Dim rcd As frmUOPRetrievalSetup.UOPRecord
@@ -58,14 +58,14 @@ Public Class frmUOPData
                     If dateStringArr.GetUpperBound(0) >= 2 Then
                         ' The date field is read as month/day/year: element 0 is the month, 1 the
                         ' day and 2 the year.
-                        rcd.Date.YYYY = IIf(IsNumeric(dateStringArr(0)), CLng(dateStringArr(2)), 0)
-                        rcd.Date.MM = IIf(IsNumeric(dateStringArr(1)), CLng(dateStringArr(0)), 0)
-                        rcd.Date.DD = IIf(IsNumeric(dateStringArr(2)), CLng(dateStringArr(1)), 0)
+                        rcd.Date.YYYY = If(IsNumeric(dateStringArr(2)), CLng(dateStringArr(2)), 0)
+                        rcd.Date.MM = If(IsNumeric(dateStringArr(0)), CLng(dateStringArr(0)), 0)
+                        rcd.Date.DD = If(IsNumeric(dateStringArr(1)), CLng(dateStringArr(1)), 0)
                     End If
                     If timeStringArr.GetUpperBound(0) >= 2 Then
-                        rcd.Time.HH = IIf(IsNumeric(timeStringArr(0)), CLng(timeStringArr(0)), 0)
-                        rcd.Time.MM = IIf(IsNumeric(timeStringArr(1)), CLng(timeStringArr(1)), 0)
-                        rcd.Time.SS = IIf(IsNumeric(timeStringArr(2)), CSng(timeStringArr(2)).ToString("F3"), 0)
+                        rcd.Time.HH = If(IsNumeric(timeStringArr(0)), CLng(timeStringArr(0)), 0)
+                        rcd.Time.MM = If(IsNumeric(timeStringArr(1)), CLng(timeStringArr(1)), 0)
+                        rcd.Time.SS = If(IsNumeric(timeStringArr(2)), CSng(timeStringArr(2)).ToString("F3"), "0")
                     End If
 
                     '# Only take "-INF" and "INF" into consideration.
@@ -183,7 +183,7 @@ Public Class frmUOPData
         If lv.Items.Count > 0 Then
             lv.Focus()
             lv.Items.Item(0).Selected = True
-            SendKeys.Send("CTRL+SHIFT+{END}")
+            SendKeys.Send("^+{END}")
         End If
     End Sub
 
@@ -413,7 +413,7 @@ Public Class frmUOPData
 
     ''' <summary>
     ''' Takes the digits after decimalPoint in d.ToString and rounds them to three places. For
-    ''' example, 7.2504 gives "0.2504", then 0.25. Text with no "." (such as "7" or "1E-05") returns
+    ''' example, 7.2504 gives "0.2504", then 0.25. Text with no decimalPoint (such as "7" or "1E-05") returns
     ''' 0, and a negative d still gives a positive fraction.
     ''' </summary>
     Public Function GetFraction_m(ByVal d As Double) As Double 'To milliseconds
@@ -462,7 +462,12 @@ Public Class frmUOPData
         If SaveFileDialog3.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim fn As String = SaveFileDialog3.FileName
             Dim tfn As String = "converted_file.txt"
+            If lv.Items.Count <= 0 Then
+                MessageBox.Show("No items to save", "Save Strip Chart Data", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                Exit Sub
+            End If
             Dim sw As New System.IO.StreamWriter(fn, False)
+            Try
             Dim sb As New Text.StringBuilder
             sb.AppendLine("PMA-12 Strip Chart, 1.0")
             sb.AppendLine("SN: " & _serialNumber)
@@ -480,7 +485,7 @@ Public Class frmUOPData
             ' 9:5:07.25".
             sb.AppendLine("Start: " & start_dt.Hour.ToString & ":" & start_dt.Minute.ToString & ":" & (start_dt.Second + (start_dt.Millisecond / 1000)).ToString("00.00"))
             Dim lastTime As Date = start_dt
-            For Each lvi In lv.SelectedItems
+            For Each lvi In If(lv.SelectedItems.Count > 0, CType(lv.SelectedItems, System.Collections.IEnumerable), CType(lv.Items, System.Collections.IEnumerable))
                 Dim d As String = lvi.SubItems(1).Text
                 Dim d2() As String = d.Split("/")
                 Dim t As String = lvi.SubItems(2).Text
@@ -493,7 +498,9 @@ Public Class frmUOPData
                 sb.AppendLine(tmp)
             Next
             sw.Write(sb.ToString)
-            sw.Close()
+            Finally
+                sw.Close()
+            End Try
         End If
 
     End Sub
@@ -536,6 +543,10 @@ Public Class frmUOPData
         sb.AppendLine("PMA-12 Strip Chart, 1.0")
         sb.AppendLine("SN: " & _serialNumber)
         Dim lvi As ListViewItem
+        If lv.Items.Count <= 0 Then
+            MessageBox.Show("No items to send", "Send Strip Chart Data", MessageBoxButtons.OK, MessageBoxIcon.Stop)
+            Exit Sub
+        End If
         lvi = lv.Items.Item(0)
 
         Dim d1() As String = lvi.SubItems(1).Text.Split("/")

@@ -233,4 +233,14 @@ Public Class UOPTests
             Assert.Equal({"0000012", "3/7/2011", "09:05:09.500", "-12.250", "1"}, d.lv.Items(2).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text).ToArray)
         End Using
     End Sub
+
+    ' An empty list sent to a strip chart: a message, no chart.
+    <Fact>
+    Sub AnEmptyListSendsNothing()
+        Using d As New frmUOPData
+            Dim titles As New List(Of String)
+            SettingsEditorTests.Answering(Sub() d.SendToNewStripChartToolStripMenuItem.PerformClick(), SettingsEditorTests.Box(titles))
+            Assert.Equal({"Send Strip Chart Data"}, titles)
+        End Using
+    End Sub
 End Class

@@ -108,8 +108,8 @@ Public Class frmUOPRetrievalSetup
     End Sub
 
     Private Sub cmdRetrieveAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRetrieveAll.Click
-        ' Uses the whole recorded range and ignores the first record chosen in udFirst.
-        udCount.Value = CInt(_lastRecord.Index - _firstRecord.Index + 1)
+        ' Takes every record from the first record chosen in udFirst up to the last one.
+        udCount.Value = CInt(_lastRecord.Index - udFirst.Value + 1)
     End Sub
 
     '#End Region

@@ -353,6 +353,7 @@ Module modMarkerShapes
         Dim bm As New System.Drawing.Bitmap(48, 48)
         Dim gr As Graphics = Graphics.FromImage(bm)
         DrawMarkerShape(gr, bm, New CMarker(0, MARKER_STYLE.X_Marker, clr))
+        gr.Dispose()
         Return (bm)
     End Function
     Public Function Image_PLUS(ByVal clr As System.Drawing.Color) As System.Drawing.Image

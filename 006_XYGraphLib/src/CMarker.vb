@@ -181,8 +181,8 @@ TypeConverter(GetType(CMarkerConverter))> Public Class CMarker
                     mkrTop = canvassRect.Top - canvassRect.Height + canvassRect.Height * 0.1
                     mkrBottom = canvassRect.Top - canvassRect.Height * 0.1
                 Else
-                    mkrTop = mousePt.Y - traceDelta / 2
-                    mkrBottom = mousePt.Y + traceDelta / 2
+                    mkrTop = Position.Y - traceDelta / 2
+                    mkrBottom = Position.Y + traceDelta / 2
                 End If
                 TestForCapture = TestForCapture And (mousePt.Y >= mkrTop) And (mousePt.Y <= mkrBottom)
             Else

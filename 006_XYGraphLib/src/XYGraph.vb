@@ -184,7 +184,7 @@ Public Class XYGraph
 
     Friend ReadOnly Property _grBottom() As Single
         Get
-            Return _grTop + _grHeight
+            Return _grTop - _grHeight
         End Get
     End Property
 
@@ -648,10 +648,10 @@ Public Class XYGraph
 
             ' Turns each gate edge into a fraction of the grid width and then into a trace index,
             ' and the Single-to-Integer assignment rounds it. With _grLeft 0, _grWidth 0.01 s,
-            ' _gateLeft 0.002 s and _traceLength 500, the left index is 0.2 * 500 = 100. The scale
-            ' is _traceLength, not _trace.Length.
+            ' _gateLeft 0.002 s and a trace upper bound of 500, the left index is 0.2 * 500 = 100.
+            ' The scale is the upper bound of _trace, not _traceLength.
             lftPos = ((_gateLeft - _grLeft) / (_grWidth))
-            lftIdx = lftPos * _traceLength
+            lftIdx = lftPos * _trace.GetUpperBound(0)
             ' For a trace of at least two points, the left index stays at least one below the
             ' upper bound and the right index is forced above the left. This means at least two
             ' points are averaged and the divisor is never zero.
@@ -662,7 +662,7 @@ Public Class XYGraph
             End If
 
             rgtPos = ((_gateRight - _grLeft) / _grWidth)
-            rgtIdx = rgtPos * _traceLength
+            rgtIdx = rgtPos * _trace.GetUpperBound(0)
             If rgtIdx > _trace.GetUpperBound(0) Then
                 rgtIdx = _trace.GetUpperBound(0)
             ElseIf rgtIdx <= lftIdx Then
@@ -741,6 +741,7 @@ Public Class XYGraph
         End If
         DefaultPen.Dispose()
         gr.Transform = ori
+        ori.Dispose()
 
     End Sub
 
@@ -1641,6 +1642,7 @@ GotItNow:
         ' The legend is drawn after the reset, so it is positioned in pixels.
         g.ResetTransform()
         DrawLegend(g)
+        inBuiltPen.Dispose()
 
     End Sub
 

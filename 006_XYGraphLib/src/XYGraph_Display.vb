@@ -183,11 +183,11 @@ Public Class XYGraph_Display
         End If
 
 		
-		' When already zoomed, the recorded centre is the previous window's left edge plus half
+		' When already zoomed, the recorded centre is the new window's left edge plus half
 		' the new width, not the point under the wheel.
 		If (XyGraph1._horzZoomFactor <> 1) Then
 			len = CSng(e.X / XyGraph1.Width)
-			ptPos = XyGraph1._zoomLeft + (zWidth / 2)
+			ptPos = zLeft + (zWidth / 2)
 		End If
 
 
@@ -514,7 +514,7 @@ Public Class XYGraph_Display
                 ' crowded labels are skipped rather than overlapped.
                 If loc.X > rhs_endpoint Then
                     rhs_endpoint = loc.X + size.Width
-                    gr.DrawString(str, XyGraph1.Font, lgndBrush, loc)
+                    gr.DrawString(str, XyGraph1._legendFont, lgndBrush, loc)
                 End If
 
                 val += offset
@@ -560,7 +560,7 @@ Public Class XYGraph_Display
                         loc = New PointF(XyGraph1.Left - size.Width, Vwt - (size.Height / 2))
                     End If
 
-                    gr.DrawString(str, XyGraph1.Font, lgndBrush, loc)
+                    gr.DrawString(str, XyGraph1._legendFont, lgndBrush, loc)
 
                     val -= offset
                     Vwt += Hwt

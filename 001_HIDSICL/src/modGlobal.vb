@@ -52,7 +52,7 @@ Module modGlobal
         '
         ' Get API call win32 formated result.
         '
-        Dim hnd As Integer = Runtime.InteropServices.Marshal.GetLastWin32Error
+        Dim lastError As Integer = Runtime.InteropServices.Marshal.GetLastWin32Error
         ' The message comes from the system message table, so the source argument is not used and
         ' is passed as 0.
         Dim dwFlags As Integer = FORMAT_MESSAGE_FROM_SYSTEM
@@ -67,7 +67,7 @@ Module modGlobal
         sizeReturned = FormatMessage( _
            dwFlags, _
            SourceString, _
-           hnd, _
+           lastError, _
            langid, _
            resultText, _
            128, _
@@ -76,7 +76,7 @@ Module modGlobal
         ' Trim the resultText so it doesn't contain the null(s) from the API call:
         resultText = resultText.TrimEnd(sArray)
         ' Example output: "Exception--> Hid; 5; Result = Access is denied." followed by CR LF.
-        Return "Exception--> " & sourceName & "; " & hnd.ToString & _
+        Return "Exception--> " & sourceName & "; " & lastError.ToString & _
             "; Result = " & resultText & vbCrLf
     End Function
     ''' <summary>
@@ -568,8 +568,7 @@ Module modGlobal
 
         Dim deviceInterface As DEV_BROADCAST_DEVICEINTERFACE
 
-        RegisterForDeviceNotifications = True
-        Return RegisterForDeviceNotifications
+        Return True
 
     End Function
 

@@ -665,7 +665,7 @@ Public Class HID_SICL
         ' is the way to check.
         If InitHasBeenCalled Then Return True
 
-        Dim devFound As Boolean = FindHIDDevices()
+        FindHIDDevices()
 
         ' The callback form is shared by every HID_SICL of the process: the first one initialised
         ' gets its events, so a later session (a sensor window's) does not take them away; once
@@ -754,7 +754,7 @@ Public Class HID_SICL
         ' later calls do not rerun iinit.
         InitHasBeenCalled = False
         UnregisterAllDevices()
-        Dim devFound As Boolean = FindHIDDevices()
+        FindHIDDevices()
         InitHasBeenCalled = True
         Return True
     End Function

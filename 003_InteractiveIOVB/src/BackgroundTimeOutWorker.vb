@@ -302,15 +302,15 @@ Public Class BackgroundTimeOutWorker
         Dim t As Integer = 0, progIncr As Integer = 1
         ' The step is the timeout divided by 100, giving one percent per sleep. For 10000 ms, that
         ' is a 100 ms step.
-        Dim pBarIterations As Integer = CInt(_TimeOut_ms / PROGRESS_BAR_MAX_VALUE)
+        Dim sleepInterval_ms As Integer = CInt(_TimeOut_ms / PROGRESS_BAR_MAX_VALUE)
 
         ' Short timeouts step at 50 ms with larger increments. For 2000 ms: 50/2000*100 = 2.5, and
         ' CInt rounds this to 2.
-        If pBarIterations < MIN_TIMEOUT_ms Then
-            pBarIterations = MIN_TIMEOUT_ms
-            progIncr = CInt(pBarIterations / _TimeOut_ms * PROGRESS_BAR_MAX_VALUE)
-        ElseIf pBarIterations > MAX_UPDATE_INTERVAL_ms Then
-            pBarIterations = MAX_UPDATE_INTERVAL_ms
+        If sleepInterval_ms < MIN_TIMEOUT_ms Then
+            sleepInterval_ms = MIN_TIMEOUT_ms
+            progIncr = CInt(sleepInterval_ms / _TimeOut_ms * PROGRESS_BAR_MAX_VALUE)
+        ElseIf sleepInterval_ms > MAX_UPDATE_INTERVAL_ms Then
+            sleepInterval_ms = MAX_UPDATE_INTERVAL_ms
             progIncr = 1
         End If
 
@@ -319,12 +319,12 @@ Public Class BackgroundTimeOutWorker
         ' stop.
         Do While t < _TimeOut_ms And Not _bkWrk.CancellationPending
 
-            System.Threading.Thread.Sleep(pBarIterations) 'Sleep
-            t += pBarIterations 'Increment
+            System.Threading.Thread.Sleep(sleepInterval_ms) 'Sleep
+            t += sleepInterval_ms 'Increment
 
             ' Progress is sent only when elapsed percent passes the last shown value, and it never
             ' moves more than progIncr per step.
-            If (t * 100 / TimeOut_ms) > lastProgressVal Then
+            If (t * PROGRESS_BAR_MAX_VALUE / TimeOut_ms) > lastProgressVal Then
                 'update progress bar and/or progress label
                 lastProgressVal += progIncr
                 IncrementProgress(progIncr, lastProgressVal)

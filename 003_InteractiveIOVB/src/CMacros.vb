@@ -229,11 +229,9 @@ Public Class CMacros
         ''' both Nothing. The returned copy still shares the cmds array with the stored entry.
         ''' </summary>
         Public Function GetMacro(ByVal strName As String) As MacroStruct
-            Dim retVal As MacroStruct
             If MacroCollection.ContainsKey(strName) Then
                 Try
-                    retVal = MacroCollection.Item(strName)
-                    Return retVal
+                    Return MacroCollection.Item(strName)
                 Catch ex As Exception
                     Return Nothing
                 End Try

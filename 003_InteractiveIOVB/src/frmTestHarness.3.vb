@@ -341,7 +341,7 @@ Partial Public Class frmTestHarness
                 ' This relies on the "index, name, address, path" layout built in
                 ' cmdRefreshList_Click. A comma inside the name or the path would move the path
                 ' out of field 3. The path field keeps the space that followed its comma.
-                Dim tempstr() As String = CStr(cboDeviceList.SelectedItem.ToString).Split(","c)
+                Dim tempstr() As String = cboDeviceList.SelectedItem.ToString.Split(","c)
                 devIdx = CInt(tempstr(LBound(tempstr)))
                 devPath = tempstr(3).Trim ' <- care is set to Trim here
             End If
@@ -421,7 +421,7 @@ Partial Public Class frmTestHarness
 
     Private Sub cmdDecreaseFontSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDecreaseFontSize.Click
 
-        If currFontSize > 8 Then
+        If currFontSize > MIN_FONT_SIZE Then
             currFontSize -= 1
             Dim f As New System.Drawing.Font("Consolas", CSng(currFontSize))
             txtUnformattedBuffer.Font = f
@@ -722,7 +722,7 @@ Partial Public Class frmTestHarness
                 logStream.Close()
                 logStream = Nothing
             End If
-            logDataFile = CStr(dlgSendDataToFile.FileName)
+            logDataFile = dlgSendDataToFile.FileName
             If logFileNameRequested = False Then
                 logFileNameRequested = True
                 ' First time through, give them some instructions

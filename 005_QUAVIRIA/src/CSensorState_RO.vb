@@ -831,10 +831,10 @@ Public Class CSensorState_RO : Inherits CSensorState
                 Dim fwSplit() As String = _fwVer.Split("."c)
                 Dim htSplit() As String = _HW_FPGAVer.Split(","c)
 
-                Dim FPgateLadderToLarge As Boolean = True
-                Dim FWBad As Boolean = True
+                Dim fpga_rev_validated As Boolean = True
+                Dim firm_rev_validated As Boolean = True
 
-                If FPgateLadderToLarge And FWBad Then
+                If fpga_rev_validated And firm_rev_validated Then
                     _triggerSource = Value
                 Else
                     MessageBox.Show("Internal trigger not supported by this version of firmware/FPGA. Trigger source forced to immediate. Consult the factory for upgrade information.", "Set Trigger Source", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -22,7 +22,7 @@ Public Class SensorClockPropertyEditor
     Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
         Dim edSvc As IWindowsFormsEditorService
         Dim dlg As frmSetTimeDate
-        Dim ssen As frmSensor
+        Dim snsr As frmSensor
         Dim Sensor As CSensorState
 
         edSvc = CType(provider.GetService(GetType(IWindowsFormsEditorService)), _
@@ -41,10 +41,10 @@ Public Class SensorClockPropertyEditor
             MessageBox.Show("Option ""MIL"" does not support time/date functions", "Set Time & Date", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End If
-        ssen = Sensor.Parent()
+        snsr = Sensor.Parent()
         ' Measurements pause for the dialog and resume whatever its outcome.
-        ssen.PauseMeasurements()
-        dlg.comm = ssen._snsr
+        snsr.PauseMeasurements()
+        dlg.comm = snsr._snsr
         ' Without the editor service no dialog is shown, DialogResult stays None and Nothing is
         ' returned.
         If Not IsNothing(edSvc) Then
@@ -55,10 +55,10 @@ Public Class SensorClockPropertyEditor
         If dlg.DialogResult = Windows.Forms.DialogResult.OK Then
             Dim dateTime() As String = dlg.DateTimeString.Split("|"c)
             Dim mdy() As String = dateTime(0).Split(","c)
-            ssen._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SYST:DATE " & mdy(2) & "," & mdy(0) & "," & mdy(1))
-            ssen._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SYST:TIME " & dateTime(1))
+            snsr._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SYST:DATE " & mdy(2) & "," & mdy(0) & "," & mdy(1))
+            snsr._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "SYST:TIME " & dateTime(1))
         End If
-        ssen.ResumeMeasurements()
+        snsr.ResumeMeasurements()
         ' The result is read from the dialog because the service's return value is not kept.
         If dlg.DialogResult = Windows.Forms.DialogResult.OK Then
             Return dlg.DateTimeString

@@ -78,7 +78,7 @@ Partial Public Class UStripChart
                         Dim langOK As Boolean = False
                         Dim chanData As Boolean = False
                         Dim ncount As Integer = 0
-                        Dim blastrace As Boolean = False
+                        Dim bDataListComplete As Boolean = False
 
                         Dim sourcename As String = Nothing
 
@@ -122,7 +122,7 @@ Partial Public Class UStripChart
                             ' traces are read from a file. Traces dropped for having fewer than
                             ' two points do not count toward the four.
                             While (_traces.GetUpperBound(0) < 3 And Not fileR.EndOfStream)
-                                blastrace = False
+                                bDataListComplete = False
                                 lineStr = Nothing
                                 ' Blank lines between traces are skipped. If the stream ends
                                 ' first, lineStr stays Nothing and reading stops.
@@ -282,11 +282,11 @@ Partial Public Class UStripChart
                                             End If
 
                                         Else
-                                            blastrace = True
+                                            bDataListComplete = True
                                         End If
                                     End If
                                     Application.DoEvents()
-                                Loop While (Not blastrace And Not fileR.EndOfStream())
+                                Loop While (Not bDataListComplete And Not fileR.EndOfStream())
 
                                 'if the trace contains more than 1 points
                                 _graphDimensions.X = 0

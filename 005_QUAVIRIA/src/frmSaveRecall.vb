@@ -53,38 +53,38 @@ Public Class frmSaveRecall
             If Not IsNothing(_snsr) Then
                 Dim rtnString As ReturnStruct
                 rtnString = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "MEM:CAT:STAT?")
-                Dim allCorpora As String = rtnString.rtnData.Trim(CChar(vbNullChar)).Trim
+                Dim allFields As String = rtnString.rtnData.Trim(CChar(vbNullChar)).Trim
                 ' Quotes become spaces so the per-field Trim below strips them from the names.
-                allCorpora = allCorpora.Replace(Chr(34), " ")
+                allFields = allFields.Replace(Chr(34), " ")
 
-                If (allCorpora.Length > 0) Then
+                If (allFields.Length > 0) Then
                     ' Two memory fields plus three fields for each of ten registers: 2 + 10 * 3 =
                     ' 32.
-                    Const CORPORA_CNT As Integer = 32
-                    Dim corpora() As String = allCorpora.Split(CChar(","))
+                    Const FIELD_CNT As Integer = 32
+                    Dim fields() As String = allFields.Split(CChar(","))
 
-                    If (corpora.Count <> CORPORA_CNT) Then
-                        Throw New FormatException("Unexpected register catalog reply: " & corpora.Count.ToString & " fields.")
+                    If (fields.Count <> FIELD_CNT) Then
+                        Throw New FormatException("Unexpected register catalog reply: " & fields.Count.ToString & " fields.")
                     End If
 
-                    For corpIdx As Integer = 0 To corpora.Length - 1
-                        corpora(corpIdx) = corpora(corpIdx).Trim
+                    For fieldIdx As Integer = 0 To fields.Length - 1
+                        fields(fieldIdx) = fields(fieldIdx).Trim
                     Next
 
                     ReDim allRegInfo.regs(9)
 
-                    allRegInfo.usedMem = CInt(corpora(0))       ' but not used at this time
-                    allRegInfo.availMem = CInt(corpora(1))      ' but not used at this time
+                    allRegInfo.usedMem = CInt(fields(0))       ' but not used at this time
+                    allRegInfo.availMem = CInt(fields(1))      ' but not used at this time
 
                     Dim idx As Integer
                     For idx = LBound(allRegInfo.regs) To UBound(allRegInfo.regs)
                         ' Register fields start at index 2 in groups of three: name at idx*3+2,
                         ' flag at idx*3+4. For register 3 that is fields 11 and 13; register 9's
                         ' flag is field 31, the last of 32.
-                        allRegInfo.regs(idx).name = corpora((idx * 3) + 2)
+                        allRegInfo.regs(idx).name = fields((idx * 3) + 2)
                         ' Any flag other than "0" counts as holding saved data, so the register
                         ' can be recalled.
-                        allRegInfo.regs(idx).valid = CBool(IIf(corpora((idx * 3) + 4).Trim = "0", False, True))
+                        allRegInfo.regs(idx).valid = CBool(IIf(fields((idx * 3) + 4).Trim = "0", False, True))
                     Next
                 End If
             End If

@@ -595,7 +595,7 @@ Partial Public Class frmSensor
         Static Dim inDepth As Boolean = False
         Dim needResumeUOP As Boolean = False
         Dim returnData As ReturnStruct
-        Dim mdl As String
+        Dim opt As String
 
         If Not _snsrState.Opt_001 And Not _snsrState.Opt_UOP Then
             snsrMode = SENSOR_MODES.NML
@@ -606,13 +606,13 @@ Partial Public Class frmSensor
         If mode = SENSOR_MODES.MODE_IS_UNKNOWN Then
             'Query Options
             returnData = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "*OPT?")
-            mdl = returnData.rtnData
-            If mdl.Length <= 0 Then
-                mdl = " "
+            opt = returnData.rtnData
+            If opt.Length <= 0 Then
+                opt = " "
             End If
             ' Sensors reporting MIL never enter UOP mode, and the UOP menu is disabled.
-            If mdl.Contains("MIL") = False Then
-                If mdl.Contains(_snsrState.Opt_UOP_STR) Then
+            If opt.Contains("MIL") = False Then
+                If opt.Contains(_snsrState.Opt_UOP_STR) Then
                     'SENSOR HAS UOP, Determine if UOP (Bas) or UOP (Nsav) or Neither
                     cmd = "UOP:ACT?"
                     returnData = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
@@ -631,7 +631,7 @@ Partial Public Class frmSensor
             Else
                 mnuModeUOP.Enabled = False
             End If
-            If mdl.Contains(_snsrState.Opt_001_STR) Then
+            If opt.Contains(_snsrState.Opt_001_STR) Then
                 'SENSOR HAS REC
                 'Only need to determine mode if mode has not yet been determined from the UOP (BAS) or
                 ' UOP (Nsav) options

@@ -581,7 +581,7 @@ Partial Public Class frmSensor
     Private Sub mnuSendDataToFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSendDataToFile.Click
         ' Static keeps the value between calls, so the how-to-begin message is shown only once per
         ' form instance.
-        Static ShowAFioveFile As Boolean = False
+        Static ReadMeShownOnce As Boolean = False
 
         Me.PauseMeasurements()
 
@@ -620,8 +620,8 @@ Partial Public Class frmSensor
                 Me.logStream = Nothing
             End If
             Me.logDataFile = dlgSendDataToFile.FileName
-            If (ShowAFioveFile = False) Then
-                ShowAFioveFile = True
+            If (ReadMeShownOnce = False) Then
+                ReadMeShownOnce = True
                 System.Windows.Forms.MessageBox.Show("To begin logging select ""Log Overwrite"" or you can select ""Log Append"" if the file exists.", "Log Data", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
             Me.mnuLogOverwriteEnabled.Enabled = True

@@ -162,7 +162,7 @@ Public Class frmSimSensor
         Dim drawingFont As Font
         Dim drawingFontSize As Integer
         Dim dim_length As SizeF
-        Dim drawing_Width As LIMITING_DIMENSION
+        Dim limitingDimension As LIMITING_DIMENSION
         Dim strSize As SizeF
 
         Dim localValue As Double
@@ -175,10 +175,10 @@ Public Class frmSimSensor
 
                 If dim_length.Width / lblUOPInProgress.Width > dim_length.Height / lblUOPInProgress.Height Then
                     drawingFontSize = lblUOPInProgress.Width / dim_length.Width * 10 * 0.5
-                    drawing_Width = LIMITING_DIMENSION.WIDTH
+                    limitingDimension = LIMITING_DIMENSION.WIDTH
                 Else
                     drawingFontSize = drawingRect.Height / dim_length.Height * 10 * 0.5
-                    drawing_Width = LIMITING_DIMENSION.HEIGHT
+                    limitingDimension = LIMITING_DIMENSION.HEIGHT
                 End If
                 lblUOPInProgress.Font = New Font("Lucida Console", drawingFontSize)
 
@@ -266,10 +266,10 @@ Public Class frmSimSensor
                     ' an Integer, so the result is rounded and must stay above zero for the Font
                     ' constructor.
                     drawingFontSize = drawingRect.Width / strSize.Width * 10
-                    drawing_Width = LIMITING_DIMENSION.WIDTH
+                    limitingDimension = LIMITING_DIMENSION.WIDTH
                 Else
                     drawingFontSize = drawingRect.Height / strSize.Height * 10
-                    drawing_Width = LIMITING_DIMENSION.HEIGHT
+                    limitingDimension = LIMITING_DIMENSION.HEIGHT
                 End If
                 drawingFont = New Font("Lucida Console", drawingFontSize)
 
@@ -283,7 +283,7 @@ Public Class frmSimSensor
                 If OptimizeSize Then
                     OptimizeSize = False
                     dim_length = e.Graphics.MeasureString(str, drawingFont)
-                    If drawing_Width = LIMITING_DIMENSION.WIDTH Then
+                    If limitingDimension = LIMITING_DIMENSION.WIDTH Then
                         Me.ClientSize = New Size(Me.ClientRectangle.Width, dim_length.Height + t_DockingOffset + b_DockingOffset)
                     Else
                         Me.ClientSize = New Size(dim_length.Width, Me.ClientRectangle.Height)

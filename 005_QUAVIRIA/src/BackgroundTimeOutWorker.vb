@@ -261,7 +261,7 @@ Public Class BackgroundTimeOutWorker
             tmoCntr += progressInterval_ms
             ' Compares the elapsed percentage with what is displayed and advances only when it has
             ' fallen behind.
-            If tmoCntr * 100 / TimeOut_ms > progressCtr Then
+            If tmoCntr * PROGRESS_BAR_MAX_VALUE / TimeOut_ms > progressCtr Then
                 'new percentage
                 progressCtr += progressIncr
                 IncrementProgress(progressIncr, progressCtr)

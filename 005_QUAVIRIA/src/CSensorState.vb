@@ -469,7 +469,7 @@ Public Class CSensorState
                     Exit Property
                 End If
                 _sensorParent.SetCmdMask(ExecStateCmds.AVER_COUN)
-                _averages = CInt(Value)
+                _averages = Value
                 If _averages < 0 Then Debugger.Break()
                 _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, _
                                        "SENS:AVER:COUN " + _averages.ToString)

@@ -1522,7 +1522,7 @@ Public Class CSensorState_RO : Inherits CSensorState
             ' The accepted range is 0.001..32 Hz, bounds included. Outside it nothing is stored or
             ' sent, but the refresh and restart still run.
             If (Value <= RECORDER_OUT_AVG_CUTOFF_MAX And Value >= RECORDER_OUT_AVG_CUTOFF_MIN) Then
-                _recorderOutFC = CDbl(Value)
+                _recorderOutFC = Value
                 ' Double.ToString formats the value with the current culture's decimal separator.
                 ' 0.5 sends "DIAG:POKE f,1,0.5".
                 _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," + _recorderOutFC.ToString)

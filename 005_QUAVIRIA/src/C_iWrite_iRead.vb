@@ -147,8 +147,8 @@ Public Class C_iWrite_iRead
         Dim testStr As String
         Dim blnNoBinCmd As Boolean
 
-        retStr = New String(" ", 65535)
-        outLen = 65535
+        retStr = New String(" ", MAX_BUFFER_SIZE)
+        outLen = MAX_BUFFER_SIZE
         retval = iNO_ERR '(no error)
         retLen = 0
 
@@ -192,7 +192,7 @@ Public Class C_iWrite_iRead
                         End If
                         ifcsicl.iwrite_path(_devPath, _cmd, _cmd.Length, 0, retval)
                         ifcsicl.iread_path_binary(_devPath, retB, _
-                            65535, retLen, binBuf)
+                            MAX_BUFFER_SIZE, retLen, binBuf)
 
                         testStr = System.Text.ASCIIEncoding.ASCII.GetString(retB, _
                                 0, 1)
@@ -317,8 +317,8 @@ Public Class C_iWrite_iRead
         Dim iCnt As Integer
         Dim fNo As Integer
 
-        retStr = New String(" ", 65535)
-        outLen = 65535
+        retStr = New String(" ", MAX_BUFFER_SIZE)
+        outLen = MAX_BUFFER_SIZE
         retval = iNO_ERR '(no error)
         retLen = 0
 
@@ -370,7 +370,7 @@ Public Class C_iWrite_iRead
                         ' as the read length.
                         ReDim retB(65535)
                         ifcsicl.iread_path_binary(_devPath, retB, _
-                            65535, retLen, binBuf)
+                            MAX_BUFFER_SIZE, retLen, binBuf)
 
                         messageLine = "288"
 

@@ -374,8 +374,8 @@ Partial Public Class UStripChart
         Dim _width As Single = udWidthN.Value / ZOOM_FACTOR
 
         ' The span is kept between 1 second and MAX_SPAN.
-        If _width < 1 Then
-            _width = 1                      ' dont dive below 1 second
+        If _width < MIN_SPAN Then
+            _width = MIN_SPAN               ' dont dive below 1 second
         ElseIf _width > MAX_SPAN Then
             _width = MAX_SPAN
         End If
@@ -407,8 +407,8 @@ Partial Public Class UStripChart
         Dim _width As Single = udWidthN.Value * ZOOM_FACTOR
 
         ' The span is kept between 1 second and MAX_SPAN.
-        If _width < 1 Then
-            _width = 1                      ' dont dive below 1 second
+        If _width < MIN_SPAN Then
+            _width = MIN_SPAN               ' dont dive below 1 second
         ElseIf _width > MAX_SPAN Then
             _width = MAX_SPAN
         End If

@@ -517,7 +517,7 @@ Public Class frmLogger
                 ' lv is WithEvents, so this assignment moves the Handles lv.Resize and
                 ' lv.SelectedIndexChanged handlers to the new control. The Name must stay "lv"
                 ' because the next swap finds the old control through Controls("lv").
-                lv = DirectCast(newlv, CListViewDoubleBuffered)
+                lv = newlv
                 Me.Controls.Add(lv)
                 oldLv.Dispose()
             End If
@@ -1110,7 +1110,7 @@ Public Class frmLogger
                                         Me.Controls.Remove(Me.Controls("lv"))
                                         lv = Nothing
                                         newlv.Name = "lv"
-                                        lv = DirectCast(newlv, CListViewDoubleBuffered)
+                                        lv = newlv
                                         Me.Controls.Add(lv)
                                         oldLv.Dispose()
                                     Catch ex As Exception

@@ -239,7 +239,7 @@ Public Class frmMeter
     Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton1.Click
         ' Shrinks whichever dimension is in excess so the gauge reaches a 2:1 ratio.
         If Gauge1.Width > Gauge1.Height * 2 Then
-            Me.Width = CInt(Me.Width - Me.ClientRectangle.Width + Gauge1.Height * 2)
+            Me.Width = Me.Width - Me.ClientRectangle.Width + Gauge1.Height * 2
         Else
             Me.Height = CInt(Me.Height - Me.ClientRectangle.Height + Gauge1.Width / 2)
         End If

@@ -207,7 +207,7 @@ Partial Public Class frmSensor
             If remainingUOPTime_ms > 1000 Then
                 pbTimeOut.Value += 1
             ElseIf remainingUOPTime_ms < 1000 And remainingUOPTime_ms > 50 Then
-                tmrUOP.Interval = CInt(remainingUOPTime_ms)
+                tmrUOP.Interval = remainingUOPTime_ms
             ElseIf remainingUOPTime_ms <= 50 Then
                 tmrUOP.Enabled = False
                 mnuHaltUOP.PerformClick()

@@ -9,7 +9,6 @@ Partial Public Class UStripChart
     Inherits System.Windows.Forms.UserControl
     Implements IStripChart
 #Region "Variables"
-    ' The four members below come from UStripChart.2.vb, whose other members this file repeats.
     Private _originalMDIParent As System.Windows.Forms.Form
     Public Event SelectedTraceChanged As SelectedTraceChangedEventHandler
     Public WithEvents ControlInterface As StripChartControl

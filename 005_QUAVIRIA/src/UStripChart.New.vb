@@ -124,7 +124,7 @@ Partial Public Class UStripChart
     End Sub
 
     ''' <summary>
-    ''' From UStripChart.3.2.vb: the scale depends on the client size, so the graph repaints.
+    ''' The scale depends on the client size, so the graph repaints.
     ''' </summary>
     Private Sub pbGraph_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles pbGraph.Resize
         pbGraph.Refresh()

@@ -535,8 +535,8 @@ Partial Public Class frmSensor
             Dim returnData As ReturnStruct = _snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             buf = returnData.rtnData
             buf = buf.Trim(Chr(0))
-            ' VB's And binds tighter than Or, so this reads as ("0" And "NO ERROR") Or "410" ("0" as in
-            ' frmSensor.4.2.vb: the queue's end reads 0,"No error" or +0,"No error"). The
+            ' VB's And binds tighter than Or, so this reads as ("0" And "NO ERROR") Or "410" (the
+            ' queue's end reads 0,"No error" or +0,"No error"). The
             ' loop ends on a no-error reply or on any reply containing "410".
             If buf.Contains("0") And buf.ToUpper.Contains("NO ERROR") Or buf.Contains("410") Then
                 Exit While
@@ -683,7 +683,6 @@ Partial Public Class frmSensor
         mnuMode.Text = mnuMode.Tag.ToString & mnu.Text
     End Sub
 
-    ' Joined from frmSensor.4.2.vb (the other copy of this part, out of the build).
     Private Sub presetTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles presetTimer.Elapsed
 
         ' System.Timers.Timer raises Elapsed on a worker thread, so the handler re-enters itself

@@ -1097,7 +1097,7 @@ Public Class frmSimSensor
          MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 
-    ' Joined from frmSimSensor.2.vb (the other version, out of the build): the size menu.
+    ' The size menu.
     Private Sub ToolStripButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOptimizeSize.Click, _
             cmdLockSize.Click, cmdUnlockSize.Click, cmdOptimizeAndLock.Click
         cmdLockSize.Checked = False

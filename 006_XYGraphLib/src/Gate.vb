@@ -49,7 +49,7 @@ Public Class CGate
             _gateSides(1).Enabled = True
             ' Listeners are notified only after both sides have been updated, so a handler reads
             ' the new state.
-            RaiseEvent GateEnabledChanged(CType(Me, CGate), value)
+            RaiseEvent GateEnabledChanged(Me, value)
         End Set
         Get
             Return _enabled

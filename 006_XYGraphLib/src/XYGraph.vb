@@ -794,18 +794,18 @@ Public Class XYGraph
             cnt = 0
 
             tx(0) = "Top: " & _grTop.ToString("F3") & " dBm"
-            tx(1) = "Bottom: " & CSng(_grTop - _grHeight).ToString("F3") & " dBm"
+            tx(1) = "Bottom: " & (_grTop - _grHeight).ToString("F3") & " dBm"
             ' Times are kept in seconds and shown in milliseconds.
-            tx(3) = "Start: " & CDbl(_grLeft * 1000.0).ToString("F3") & " ms"
-            tx(4) = "Stop: " & CDbl((_grLeft + _grWidth) * 1000.0).ToString("F3") & " ms"
+            tx(3) = "Start: " & (_grLeft * 1000.0).ToString("F3") & " ms"
+            tx(4) = "Stop: " & ((_grLeft + _grWidth) * 1000.0).ToString("F3") & " ms"
             If _gateEnabled Then
-                tx(6) = "Gate Left: " & CDbl(_gateLeft * 1000.0).ToString("F3") & " ms"
-                tx(7) = "Gate Right: " & CDbl(_gateRight * 1000.0).ToString("F3") & " ms"
+                tx(6) = "Gate Left: " & (_gateLeft * 1000.0).ToString("F3") & " ms"
+                tx(7) = "Gate Right: " & (_gateRight * 1000.0).ToString("F3") & " ms"
                 tx(8) = "Gate Power: " & _gateAveragePower.ToString("F3") & " dBm"
             End If
 
             If _updateCursorPosition Then
-                tx(9) = "Cursor: " & CDbl(_mousePos(0).X * 1000.0).ToString("F3") & " ms, " & _mousePos(0).Y.ToString("F3") & " dBm"
+                tx(9) = "Cursor: " & (_mousePos(0).X * 1000.0).ToString("F3") & " ms, " & _mousePos(0).Y.ToString("F3") & " dBm"
             End If
 
             For ln = 0 To 9
@@ -1064,12 +1064,10 @@ Public Class XYGraph
 
         Dim i As Long
         Dim gotIt As Boolean = False
-        Dim tmpPt As PointF
 
         For i = _trace.GetLowerBound(0) To _trace.GetUpperBound(0) - 1
             If (mos(0).X >= _trace(i).X And mos(0).X <= _trace(i + 1).X) Then
-                tmpPt = IIf(Math.Abs(mos(0).X - _trace(i).X) < Math.Abs(mos(0).X - _trace(i + 1).X), _trace(i), _trace(i + 1))
-                Return tmpPt
+                Return IIf(Math.Abs(mos(0).X - _trace(i).X) < Math.Abs(mos(0).X - _trace(i + 1).X), _trace(i), _trace(i + 1))
             End If
         Next
 

@@ -72,8 +72,8 @@ Public Class XYGraph_Display
         Dim ptPos As Single
         Dim idxCPt As Integer
         Dim len As Single
-        Dim next_left As Single
-        Dim loopplx As Single
+        Dim visiblePoints As Single
+        Dim wheelFraction As Single
         Dim numpts As Integer
 
         If XyGraph1.ZoomReset Then
@@ -92,37 +92,37 @@ Public Class XYGraph_Display
         If e.Delta < 0 Then
             If XyGraph1.HorizontalZoomFactor >= 1 Then zr2 = CInt(XyGraph1.HorizontalZoomFactor / 2) Else Return
         ElseIf e.Delta > 0 Then
-            If XyGraph1.HorizontalZoomFactor <= 128 Then zr2 = XyGraph1.HorizontalZoomFactor * 2 Else Return
+            If XyGraph1.HorizontalZoomFactor <= XYGraph.MAXIMUM_ZOOM Then zr2 = XyGraph1.HorizontalZoomFactor * 2 Else Return
         End If
 
         ' Halving a factor of 1 gives CInt(0.5) = 0 under banker's rounding, and doubling 128
         ' gives 256. This clamp keeps zr2 within 1..128.
-        If zr2 < 1 Then
-            zr2 = 1
-        ElseIf zr2 > 128 Then
-            zr2 = 128
+        If zr2 < XYGraph.MINIMUM_ZOOM Then
+            zr2 = XYGraph.MINIMUM_ZOOM
+        ElseIf zr2 > XYGraph.MAXIMUM_ZOOM Then
+            zr2 = XYGraph.MAXIMUM_ZOOM
         End If
 
         'verify zoom_factor is within bounds
-        If XyGraph1._horzZoomFactor < 1 Then
-            XyGraph1._horzZoomFactor = 1
-        ElseIf XyGraph1._horzZoomFactor > 128 Then
-            XyGraph1._horzZoomFactor = 128
+        If XyGraph1._horzZoomFactor < XYGraph.MINIMUM_ZOOM Then
+            XyGraph1._horzZoomFactor = XYGraph.MINIMUM_ZOOM
+        ElseIf XyGraph1._horzZoomFactor > XYGraph.MAXIMUM_ZOOM Then
+            XyGraph1._horzZoomFactor = XYGraph.MAXIMUM_ZOOM
         End If
 
         ' Fully zoomed out, the centre is the middle of the trace and every point is kept.
         If zr2 = 1 And XyGraph1._horzZoomFactor = 1 Then
             len = 0.5
-            loopplx = len
-            ptPos = CSng(XyGraph1._trLeft + ((XyGraph1._trRight - XyGraph1._trLeft) / 2))
+            wheelFraction = len
+            ptPos = XyGraph1._trLeft + ((XyGraph1._trRight - XyGraph1._trLeft) / 2)
             idxCPt = CInt(XyGraph1._trace.Count / 2)
-            next_left = XyGraph1._trace.Count
-            numpts = CInt(Math.Ceiling(next_left))
+            visiblePoints = XyGraph1._trace.Count
+            numpts = CInt(Math.Ceiling(visiblePoints))
         Else
             ' The fraction of the control's width where the wheel turned. For example, e.X = 200
             ' of 800 gives 0.25.
             len = CSng(e.X / XyGraph1.Width)
-            loopplx = len
+            wheelFraction = len
 
             If XyGraph1._horzZoomFactor = 1 Then
                 ' Unzoomed, the fraction maps onto the full graph range. For example, left 0,
@@ -135,8 +135,8 @@ Public Class XYGraph_Display
             idxCPt = XyGraph1.IndexOfClosestPoint(New PointF(ptPos, 0))
             ' The number of points left visible at the new zoom. For example, 1000 points at zoom
             ' 16 gives 62.5, rounded up to 63.
-            next_left = CSng(XyGraph1._trace.Count / zr2)
-            numpts = CInt(Math.Ceiling(next_left))
+            visiblePoints = CSng(XyGraph1._trace.Count / zr2)
+            numpts = CInt(Math.Ceiling(visiblePoints))
         End If
       
         ' A zoomed view keeps at least five points, and the count is made odd so one point sits at
@@ -205,12 +205,12 @@ Public Class XYGraph_Display
         ' Maps the wheel position, as a fraction of the width, to a new cursor x. The middle half
         ' snaps to the centre, and outside it the distance from the nearer edge doubles: at Width
         ' 800, 0.1 gives x = 160 and 0.9 gives x = 640.
-        If loopplx >= 0.25 And loopplx <= 0.75 Then
+        If wheelFraction >= 0.25 And wheelFraction <= 0.75 Then
             Cursor.Position = XyGraph1.PointToScreen(New Point(CInt(XyGraph1.ClientRectangle.Width / 2), CInt(XyGraph1.ClientRectangle.Height / 2)))
-        ElseIf loopplx > 0.75 Then
-            Cursor.Position = XyGraph1.PointToScreen(New Point(CInt((XyGraph1.ClientRectangle.Width - (XyGraph1.ClientRectangle.Width * (1 - loopplx) * 2))), CInt(XyGraph1.ClientRectangle.Height / 2)))
+        ElseIf wheelFraction > 0.75 Then
+            Cursor.Position = XyGraph1.PointToScreen(New Point(CInt((XyGraph1.ClientRectangle.Width - (XyGraph1.ClientRectangle.Width * (1 - wheelFraction) * 2))), CInt(XyGraph1.ClientRectangle.Height / 2)))
         Else
-            Cursor.Position = XyGraph1.PointToScreen(New Point(CInt(XyGraph1.ClientRectangle.Width * loopplx * 2), CInt(XyGraph1.ClientRectangle.Height / 2)))
+            Cursor.Position = XyGraph1.PointToScreen(New Point(CInt(XyGraph1.ClientRectangle.Width * wheelFraction * 2), CInt(XyGraph1.ClientRectangle.Height / 2)))
         End If
 
         Me.Refresh()
@@ -538,7 +538,7 @@ Public Class XYGraph_Display
             ' designer values 20, 80 and 8, they read 20.0, 10.0, 0.0 ... -60.0.
             val = XyGraph1._grTop
             offset = XyGraph1._grHeight / XyGraph1._grVertDivs
-            Vwt = CInt(XyGraph1.Top)
+            Vwt = XyGraph1.Top
 
             Dim str As String
             Dim size As SizeF

@@ -1222,7 +1222,7 @@ Overrides Property SaveRecall() As String
                 _recorderOutFC = value
                 ' DIAG:POKE f,1,<value> writes the cutoff frequency in Hz, as the notes below
                 ' the property describe.
-                Me._snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & _recorderOutFC.ToString(CultureInfo.InvariantCulture))
+                Me._snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, "DIAG:POKE f,1," & DoubleToSensorString(_recorderOutFC))
             End If
 
             RefreshStateAfterPropertyChange()

@@ -19,7 +19,7 @@ Public Class HID_SICL_threaded_iwrite
     Friend Sub AbortThread()
         writeTh.Abort()
     End Sub
-    Friend Sub StartWrite()
+    Friend Sub StartWrite(ByVal buf As String)
         If Not IsNothing(writeTh) Then
             If writeTh.ThreadState = ThreadState.Running Then Exit Sub
             If Not IsNothing(bkTMOWkr) AndAlso bkTMOWkr.IsBusy Then Exit Sub
@@ -30,7 +30,7 @@ Public Class HID_SICL_threaded_iwrite
             bkTMOWkr.TimeOut_ms = Me.tmo_ms
             bkTMOWkr.StartTimeOut()
         End If
-        writeTh.Start()
+        writeTh.Start(buf)
     End Sub
     Friend Function ThreadState() As ThreadState
         If IsNothing(writeTh) Then Return Threading.ThreadState.Stopped

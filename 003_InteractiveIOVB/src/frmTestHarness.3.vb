@@ -112,7 +112,7 @@ Partial Public Class frmTestHarness
                         txtFormattedBuffer.Text = sb2.ToString
                     Else
                         Dim str1 As String
-                        str1 = txtUnformattedBuffer.Text + NxtCntrStrIn + ControlChars.CrLf
+                        str1 = NxtCntrStrIn + ControlChars.CrLf
                         If logData Then
                             If Not IsNothing(logStream) Then
                                 logStream.WriteLine(str1.Trim(Chr(0)))
@@ -144,7 +144,7 @@ Partial Public Class frmTestHarness
                                 logStream.Flush()
                             End If
                         End If
-                        txtFormattedBuffer.Text = txtUnformattedBuffer.Text + CurCntrStrIn() + txt.Trim
+                        txtFormattedBuffer.Text = txtFormattedBuffer.Text + CurCntrStrIn() + txt.Trim
                     Else
                         lblRead.Text = txt
                         Dim str As String
@@ -747,7 +747,7 @@ Partial Public Class frmTestHarness
                 End If
             Catch ex As Exception
                 MessageBox.Show("File I/O Error", "Start Logging", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Debugger.Break()
+                If Debugger.IsAttached Then Debugger.Break()
             End Try
 
         End If
@@ -755,7 +755,7 @@ Partial Public Class frmTestHarness
     End Sub
 
     Private Sub cmdEndLog_Click(sender As System.Object, e As System.EventArgs) Handles cmdEndLog.Click
-        If Not IsNothing(logStream) Then
+        If Not IsNothing(logStream) AndAlso Me.logData Then
             logStream.Flush()
             logStream.Close()
             ' Every log write checks logData before it touches logStream, so clearing the flag

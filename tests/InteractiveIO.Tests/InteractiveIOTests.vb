@@ -89,6 +89,11 @@ Public Class InteractiveIOTests
             f.cmdGetBuffer.PerformClick()
             Pump(500)
             Assert.Equal("0000004 ← -12.5000", Lines(f)(3))
+            ' With Log All off a reply still follows the formatted history, once.
+            f.chkLog.Checked = False
+            f.chkAutoQuery.Checked = True
+            Send(f, "*IDN?")
+            Assert.Equal({"0000003 → FETC?", "0000004 ← -12.5000", "0000005 → *IDN?", "0000006 ← " & IDN}, Lines(f).Skip(2))
         End Using
     End Sub
 
@@ -229,9 +234,19 @@ Public Class InteractiveIOTests
             GetType(frmTestHarness).GetField("logDataFile", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, log)
             f.cmdStartLog.PerformClick()
             Send(f, "*IDN?")
+            ' A reply of several lines, with Pretty Format: each reply is logged once.
+            Send(f, "UOP:ACT BAS")
+            Pump(300)
+            Send(f, "UOP:ACT OFF")
+            Send(f, "UOP:RBAC? 1,2")
+            Send(f, "UOP:RBAC? 1,2")
+            f.cmdEndLog.PerformClick()
             f.cmdEndLog.PerformClick()
             Send(f, "FETC?")
-            Assert.Equal({"Interactive I/O 1.0", "0000001 → *IDN?", "0000002 ← " & IDN}, File.ReadAllLines(log))
+            Dim lines = File.ReadAllLines(log).Where(Function(l) l <> "").ToArray
+            Assert.Equal({"Interactive I/O 1.0", "0000001 → *IDN?", "0000002 ← " & IDN, "0000003 → UOP:ACT BAS", "0000004 → UOP:ACT OFF", "0000005 → UOP:RBAC? 1,2", "0000006 ← "}, lines.Take(7))
+            Assert.Equal({"0000007 → UOP:RBAC? 1,2", "0000008 ← "}, lines.Skip(10).Take(2))
+            Assert.Equal(15, lines.Length)
         End Using
     End Sub
 

@@ -24,7 +24,7 @@ Public Class HID_SICL_threaded_iwrite
     ''' <summary>
     ''' Returns without starting while the previous thread is Running or the timer is busy.
     ''' </summary>
-    Friend Sub StartWrite()
+    Friend Sub StartWrite(ByVal buf As String)
         If Not IsNothing(writeTh) Then
             If writeTh.ThreadState = Threading.ThreadState.Running Then
                 Exit Sub
@@ -43,7 +43,7 @@ Public Class HID_SICL_threaded_iwrite
             bkTMOWkr.StartTimeOut()
         End If
 
-        writeTh.Start()
+        writeTh.Start(buf)
     End Sub
 
     Friend Function ThreadState() As Threading.ThreadState

@@ -353,6 +353,8 @@ Public Class C_iWrite_iRead
     ''' ReadReturn. Unthreaded calls block until done. A null cmd throws at Contains.
     ''' </summary>
     Friend Function SendCommand(ByVal threaded As THREADING_MODEL, ByVal cmd As String) As ReturnStruct
+        ' A threaded command still under way keeps _cmd, _wr and _rtnStruct until it has finished.
+        If Not IsNothing(_tmoThread) Then _tmoThread.Join()
         _cmd = cmd
         Thread.VolatileWrite(_wr, IIf(_cmd.Contains("?"), WRCONTROL.WRITE_THEN_READ, WRCONTROL.WRITE_ONLY))
 

@@ -457,6 +457,8 @@ Public Class C_iWrite_iRead
         Dim blnInitError As Boolean = False
         Dim initError As Exception
         Dim rtnstrct As ReturnStruct
+        ' A threaded command still under way keeps _cmd, _wr and _rtnStruct until it has finished.
+        If Not Information.IsNothing(_tmoThread) Then _tmoThread.Join()
         _cmd = cmd
 
         ' A Nothing cmd throws here, before the null checks inside the send methods.
@@ -543,7 +545,7 @@ Public Class C_iWrite_iRead
                     Return rtn
                 End If
 
-                If rtn.rtnType <> RETURN_TYPES.BINARY_RETURN AndAlso rtn.rtnData.Length = 0 Then Diagnostics.Debugger.Break()
+                If rtn.rtnType <> RETURN_TYPES.BINARY_RETURN AndAlso rtn.rtnData.Length = 0 AndAlso Diagnostics.Debugger.IsAttached Then Diagnostics.Debugger.Break()
                 'success on retry...
                 Return rtn
 

@@ -89,6 +89,18 @@ Public Class SensorWindowTests
             Assert.Empty(Readings(f, 1, Sub() Return, 600))
             Assert.Single(Readings(f, 2, Sub() Click(f.cmdMeasure), 800))
             Assert.Single(Readings(f, 2, Sub() Key(f, Keys.Enter), 800))
+
+            ' Two threaded commands sent at once each get their own reply.
+            Pump(300)
+            Dim want = {"*IDN?", "FREQ?"}.Select(Function(c) f._snsr.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, c).rtnData).ToList
+            Dim got As New List(Of String)
+            Dim h As C_iWrite_iRead.ReadReturnEventHandler = Sub(r) got.Add(r.rtnData)
+            AddHandler f._snsr.ReadReturn, h
+            f._snsr.SendCommand(THREADING_MODEL.THREADED, "*IDN?")
+            f._snsr.SendCommand(THREADING_MODEL.THREADED, "FREQ?")
+            Pump(2000, Function() got.Count >= 2)
+            RemoveHandler f._snsr.ReadReturn, h
+            Assert.Equal(want, got)
         Finally
             Close(f)
         End Try

@@ -46,9 +46,13 @@ Partial Public Class frmSensor
             checkStream = New StreamReader(logDataFile)
             firstLine = checkStream.ReadLine()
             tmpRcd = checkStream.ReadLine()
+            checkStream.Close()
+            checkStream.Dispose()
             ' For the current file type, both the type name and the version must be on the first
             ' line, and the current culture name must contain "en".
-            If (firstLine.Contains(frmLogger.FILE_TYPE_NAME_1) And _
+            If IsNothing(firstLine) Then
+                'An empty file gets the header below
+            ElseIf (firstLine.Contains(frmLogger.FILE_TYPE_NAME_1) And _
                     firstLine.Contains(frmLogger.FILE_TYPE_VERSION_1)) Then
                 If Thread.CurrentThread.CurrentCulture.Name.Contains("en") Then
                     'Cool this is a match
@@ -60,7 +64,7 @@ Partial Public Class frmSensor
                     Exit Sub
                 End If
             ElseIf firstLine.Contains("PMA-12 Log" & vbTab & "1.1") Then
-                If tmpRcd.Contains(Thread.CurrentThread.CurrentCulture.Name) Then
+                If Not IsNothing(tmpRcd) AndAlso tmpRcd.Contains(Thread.CurrentThread.CurrentCulture.Name) Then
                 Else
                     'file language error 
                     MessageBox.Show("File type or file version or language error.", _
@@ -75,8 +79,6 @@ Partial Public Class frmSensor
                 ResumeMeasurements()
                 Exit Sub
             End If
-            checkStream.Close()
-            checkStream.Dispose()
 
             logStream = New System.IO.StreamWriter(logDataFile, True)
             logData = True

@@ -319,6 +319,17 @@ Public Class SensorWindowTests
             SendToTests.Reply("OK", Sub() SendToTests.FileDialog(Path.Combine(Path.GetTempPath(), "no_such_log.txt"), Sub() f.mnuSendDataToFile.PerformClick()))
             SendToTests.Reply("OK", Sub() f.mnuLogAppendEnabled.PerformClick())
             Assert.Equal(-12.0, Readings(f, 3, Sub() Power("-12")).Last, 3)
+            ' One of another type is refused and left free; an empty one gets the header.
+            Dim file = Path.Combine(Path.GetTempPath(), "other_log.txt")
+            GetType(frmSensor).GetField("logDataFile", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, file) ' as Set Log File does
+            IO.File.WriteAllText(file, "not a log" & vbCrLf)
+            SendToTests.Reply("OK", Sub() f.mnuLogAppendEnabled.PerformClick())
+            IO.File.WriteAllText(file, "")
+            f.mnuLogAppendEnabled.PerformClick()
+            Readings(f, 1, Sub() Return)
+            f.mnuLogAppendEnabled.PerformClick()
+            Assert.Equal("PMA-12 Log" & vbTab & "1.1", IO.File.ReadLines(file).First)
+            IO.File.Delete(file)
         Finally
             Close(f)
         End Try

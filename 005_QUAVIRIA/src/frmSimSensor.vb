@@ -518,7 +518,7 @@ Public Class frmSimSensor
             If (IsNumeric(rtnVal)) Then
                 If (Not IsNothing(logStream)) And logData Then
                     ' Flushing after each line keeps the file current if the program stops.
-                    logStream.WriteLine(DataLogString(rtnVal))
+                    logStream.WriteLine(DataLogString(IIf(_snsrState.Units = MEAS_UNITS.W, 0.001 * 10 ^ (rtnVal / 10), rtnVal)))
                     logStream.Flush()
                 End If
             End If
@@ -559,7 +559,7 @@ Public Class frmSimSensor
                     Case MEAS_UNITS.DBM
                         lblMinMaxHold.Text = String.Format("{0,8}", minMaxHoldValue.ToString("F3")) + " dBm"
                     Case MEAS_UNITS.W
-                        lblMinMaxHold.Text = ConvertWatts2PrefixedWatts_String(minMaxHoldValue, DISPLSAY_RESOLUTION.Digits_3)
+                        lblMinMaxHold.Text = ConvertWatts2PrefixedWatts_String(0.001 * 10 ^ (minMaxHoldValue / 10), DISPLSAY_RESOLUTION.Digits_3)
                 End Select
             End If
             Me.Refresh()

@@ -59,7 +59,11 @@ Public Class SimSensorTests
             s.mnuLogOverwriteEnabled.PerformClick()
             Dim first = IO.File.ReadAllLines(file)
             Assert.Equal("PMA-12 Log" & vbTab & "1.0", first(0))
+            ' Shown in W, logged in dBm; the hold is shown in W too.
+            s._snsrState.Units = MEAS_UNITS.W
+            s.ctxOff.PerformClick()
             SensorWindowTests.Readings(s, 2, Sub() s.mnuLogAppendEnabled.PerformClick())
+            Assert.Matches("^ *3\.16[23] uW$", s.lblMinMaxHold.Text)
             s.mnuLogAppendEnabled.PerformClick()
             Dim lines = IO.File.ReadAllLines(file)
             Assert.Equal(first, lines.Take(first.Length))

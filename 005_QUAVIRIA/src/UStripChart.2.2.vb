@@ -161,7 +161,7 @@ Partial Public Class UStripChart
                     ' rewritten here.
                     _changingGraphDimensions = True
                     _graphDimensions.X = T._trace(0).X
-                    _graphDimensions.Width = _xtrace(_xtrace.GetUpperBound(0)).X - _xtrace(0).X
+                    _graphDimensions.Width = T._trace(T._trace.GetUpperBound(0)).X - T._trace(0).X
                     udLeftN.Value = _graphDimensions.Left
                     udWidthN.Value = _graphDimensions.Width
                     _changingGraphDimensions = False

@@ -194,7 +194,7 @@ Partial Public Class UStripChart
                     ' Using this method scrolls the graph
                     _changingGraphDimensions = True
                     _graphDimensions.X = dest._trace(0).X
-                    _graphDimensions.Width = _xtrace(_xtrace.GetUpperBound(0)).X - _xtrace(0).X
+                    _graphDimensions.Width = dest._trace(dest._trace.GetUpperBound(0)).X - dest._trace(0).X
                     udLeftN.Value = _graphDimensions.Left
                     udWidthN.Value = _graphDimensions.Width
 

@@ -157,7 +157,7 @@ Partial Public Class UStripChart
                                 'Changing the width dimension
                                 Me._changingGraphDimensions = True
                                 Me._graphDimensions.X = trace._trace(0).X
-                                Me._graphDimensions.Width = Me._xtrace(Me._xtrace.GetUpperBound(0)).X - Me._xtrace(0).X
+                                Me._graphDimensions.Width = trace._trace(trace._trace.GetUpperBound(0)).X - trace._trace(0).X
                                 Me.udLeftN.Value = Me._graphDimensions.Left
                                 Me.udWidthN.Value = Me._graphDimensions.Width
                                 Me._changingGraphDimensions = False
@@ -418,7 +418,7 @@ Partial Public Class UStripChart
                                                         'Changing the width dimension
                                                         Me._changingGraphDimensions = True
                                                         Me._graphDimensions.X = trace._trace(0).X
-                                                        Me._graphDimensions.Width = Me._xtrace(Me._xtrace.GetUpperBound(0)).X - Me._xtrace(0).X
+                                                        Me._graphDimensions.Width = trace._trace(trace._trace.GetUpperBound(0)).X - trace._trace(0).X
                                                         Me.udLeftN.Value = Me._graphDimensions.Left
                                                         Me.udWidthN.Value = Me._graphDimensions.Width
                                                         Me._changingGraphDimensions = False

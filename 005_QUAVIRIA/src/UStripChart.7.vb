@@ -246,7 +246,7 @@ Partial Public Class UStripChart
                                                         ' next point is read.
                                                         _changingGraphDimensions = True
                                                         _graphDimensions.X = (normTraceData._trace(0)).X
-                                                        _graphDimensions.Width = _xtrace(_xtrace.GetUpperBound(0)).X - _xtrace(0).X
+                                                        _graphDimensions.Width = normTraceData._trace(normTraceData._trace.GetUpperBound(0)).X - normTraceData._trace(0).X
                                                         udLeftN.Value = _graphDimensions.Left
                                                         udWidthN.Value = _graphDimensions.Width
                                                         _changingGraphDimensions = False

@@ -348,6 +348,7 @@ Public Class SendToTests
             Dim sources = {"AA0001", "AA0002", "AA0003", "AA0004"}.Select(AddressOf Fake).ToList
             sources.ForEach(Sub(f) chart.AddSource(f))
             chart.Show()
+            chart.UStripChart1._fixWidth = False ' Fix Width unchecked: the view spans the traces
             For i = 1 To 3
                 For Each f In sources
                     chart.NewData(f, -i - sources.IndexOf(f) * 10)

@@ -310,12 +310,11 @@ Public Class frmTrace
 
     ''' <summary>
     ''' Picks the unit from the size: s from 1 up, ms from 1e-3, us from 1e-6, ns from 1e-9.
-    ''' Example: 0.0025 gives "2.500 ms", and 12345 gives "12345.000 s" because "##0" grows as
-    ''' needed. Values below 1 ns, including zero and negatives, match no case and the function
-    ''' returns Nothing.
+    ''' Example: 0.0025 gives "2.500 ms", -0.0025 "-2.500 ms", and 12345 gives "12345.000 s"
+    ''' because "##0" grows as needed. Sizes below 1 ns, zero among them, are shown in s.
     ''' </summary>
     Private Function Time2String(ByVal val As Single) As String
-        Select Case val
+        Select Case Math.Abs(val)
             Case Is >= 1.0
                 Return val.ToString("##0.000 s")
             Case Is >= 0.001
@@ -325,6 +324,7 @@ Public Class frmTrace
             Case Is >= 0.000000001
                 Return (val * 1000000000.0).ToString("##0.000 ns")
             Case Else
+                Return val.ToString("##0.000 s")
         End Select
     End Function
 

@@ -97,6 +97,10 @@ Public Class TraceWindowTests
             Assert.Equal("-7.250 dBm", Value(t, R.GATE_POWER))
             Dim g = t.xyDisplay.XyGraph1._gate
             Assert.Equal((g.RightGate.Position.X - g.LeftGate.Position.X) * 1000, CDbl(Value(t, R.GATE_DELTA_T).Split(" "c)(0)), 2)
+            ' The right side moved left of the left one: a negative Δt.
+            g.RightGate.Position = New PointF(g.LeftGate.Position.X - 0.001F, g.RightGate.Position.Y)
+            t.xyDisplay.XyGraph1.Refresh()
+            Assert.Equal("-1.000 ms", Value(t, R.GATE_DELTA_T))
 
             CellClick(t, R.MKR_1, C.ENABLED)
             Assert.Equal("- - -.- - -, - - -.- - -", Value(t, R.MKR_1))

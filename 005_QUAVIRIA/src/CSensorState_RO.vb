@@ -1321,7 +1321,7 @@ Public Class CSensorState_RO : Inherits CSensorState
             ' Written straight to the base state, which the getter reads, rather than to this
             ' object's own field.
             _baseSensorState._FDOEnabled = value
-            cmd = IIf(_FDOEnabled, "SENS:CORR:CSET2:STAT 1", "SENS:CORR:CSET2:STAT 0")
+            cmd = IIf(_baseSensorState._FDOEnabled, "SENS:CORR:CSET2:STAT 1", "SENS:CORR:CSET2:STAT 0")
             _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()
@@ -1403,7 +1403,7 @@ Public Class CSensorState_RO : Inherits CSensorState
             If _refreshingPropertyPage Then Exit Property
             PrepareToChangeStateInfo()
             _UOCROEn = Value
-            cmd = IIf(UOPRecorderOutEnabled, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
+            cmd = IIf(_UOCROEn, "UOP:BAS:ROEN 1", "UOP:BAS:ROEN 0")
             _snsrComm.SendCommand(THREADING_MODEL.UNTHREADED_PSEUDO, cmd)
             RefreshStateAfterPropertyChange()
             RestartAfterChangeStateInfo()

@@ -45,8 +45,8 @@ Public Class CGate
     Public Property Enabled() As Boolean
         Set(value As Boolean)
             _enabled = value
-            _gateSides(0).Enabled = True
-            _gateSides(1).Enabled = True
+            _gateSides(0).Enabled = value
+            _gateSides(1).Enabled = value
             ' Listeners are notified only after both sides have been updated, so a handler reads
             ' the new state.
             RaiseEvent GateEnabledChanged(Me, value)

@@ -239,6 +239,7 @@ Public Class SendToTests
             Assert.Equal({s.SN, "-7.250"}, {log.lv.Items(0).SubItems(1).Text, log.lv.Items(0).SubItems(4).Text})
 
             log.cmdPause.PerformClick()
+            SensorWindowTests.Pump(300) ' readings queued before the pause reach the list
             Dim rows = log.lv.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(4).Text).ToList
             log.WToolStripMenuItem_Sci.PerformClick() ' saved while watts are shown: the file keeps dBm
             Dim name = Path.Combine(Path.GetTempPath(), "QUAVIRIA.SendTo.log.txt")

@@ -63,7 +63,7 @@ Public Class SimSensorTests
             s._snsrState.Units = MEAS_UNITS.W
             s.ctxOff.PerformClick()
             SensorWindowTests.Readings(s, 2, Sub() s.mnuLogAppendEnabled.PerformClick())
-            Assert.Matches("^ *3\.16[23] uW$", s.lblMinMaxHold.Text)
+            Assert.Matches("^ *3\.16[2-4] uW$", s.lblMinMaxHold.Text) ' 3.162 uW and the floor of up to 1.5 nW
             s.mnuLogAppendEnabled.PerformClick()
             Dim lines = IO.File.ReadAllLines(file)
             Assert.Equal(first, lines.Take(first.Length))

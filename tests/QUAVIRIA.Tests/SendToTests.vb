@@ -279,7 +279,7 @@ Public Class SendToTests
             Dim log = Opened(Of frmMeasurementLogger)(m, Sub() meas.ToolStripButton1.PerformClick())
             SensorWindowTests.Pump(15000, Function() log.lv.Items.Count >= 2)
             Dim row = log.lv.Items(log.lv.Items.Count - 1)
-            Assert.Equal(1.92495, CDbl(row.SubItems(1).Text), 4)
+            Assert.InRange(CDbl(row.SubItems(1).Text), 1.9249, 1.9251) ' 1.92495 and the floor of up to 1.5 nW on each reading
             Assert.Equal({"VSWR", inc.SN, refl.SN}, {row.SubItems(2).Text, row.SubItems(3).Text, row.SubItems(4).Text})
         Finally
             CloseAll(m)
